@@ -1,0 +1,52 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents EXECUTE_STOP As System.Windows.Forms.ToolStripButton
+    Friend WithEvents EXECUTE_REPLAY As System.Windows.Forms.ToolStripButton
+    Friend WithEvents INSERT_COMMAND As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Timer5 As System.Windows.Forms.Timer
+    Friend WithEvents picWatch As System.Windows.Forms.PictureBox
+    Friend WithEvents _theTab_TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents Timer6 As System.Windows.Forms.Timer
+    Friend WithEvents txtMacroCode As System.Windows.Forms.RichTextBox
+    Friend WithEvents BackgroundWorker1 As System.ComponentModel.BackgroundWorker
+    Friend WithEvents ContextMenuStripEditor As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents CutCTRLXToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CopyCTRLCToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PasteCTRLVToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileNew As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileOpen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuLoadTemp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuFileSave As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileSaveAs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSaveTemp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents _mnuFileRecentFiles_0 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents _mnuFileRecentFiles_1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents _mnuFileRecentFiles_2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents _mnuFileRecentFiles_3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents _mnuFileRecentFiles_4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents _mnuFileRecentFiles_5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents _mnuFileRecentFiles_6 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents _mnuFileRecentFiles_7 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents _mnuFileRecentFiles_8 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator13 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuFileExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuEdit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuEditUndo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator14 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuEditCut As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuEditCopy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuEditPaste As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator22 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuEditSelectAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator23 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuEditFind As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuEditFindAgain As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuView As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewToolbar As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewStatusbar As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuInsert As System.Windows.Forms.ToolStripMenuItem
+End Class

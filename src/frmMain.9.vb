@@ -1,0 +1,544 @@
+Option Strict Off
+Option Explicit On
+
+Imports Microsoft.Win32
+Imports VB = Microsoft.VisualBasic
+Imports System.Math
+Imports System.IO
+Imports HWND = System.IntPtr
+Partial Friend Class frmMain
+  Inherits System.Windows.Forms.Form
+  Implements Eval3.iEvalFunctions
+
+  Sub WriteVariable(ByRef p_Command As String, ByRef p_FileNo As Integer, ByRef p_VarNo As String, ByRef p_svValue As Object, ByRef p_szVarName As String)
+    Dim i As Integer
+    Dim Line_Renamed1 As String
+    Dim bflag1 As Boolean
+    Dim bflag2, bflag3 As Boolean
+    Dim bflag4 As Boolean
+    Dim bflag_string As Boolean
+    Dim iAnfangslaenge As Integer
+    Dim x As Integer
+    Dim ierror As Integer
+    Dim row As Integer
+    Dim bVersion5 As Boolean
+    Dim cstr_temp As String
+    Dim svEOL As String
+    Dim svCommandDummy As String
+    Dim iLoop As Integer
+    Dim iStringLength As Integer
+
+    On Error Resume Next
+    ' The critical section entered here is left only at L5, so every exit path, including the L2,
+    ' L3 and L4 error branches, has to fall through to L5.
+    EnterCriticalSection(CS)
+    On Error GoTo 0
+
+    iAnfangslaenge = 0
+    svCommandDummy = ""
+
+    'EOL
+    iStringLength = Len(p_Command)
+    ' CR, LF and Tab are replaced with {{CR}, {{LF} and {{Tab} so that the command cannot split a
+    ' line of the one-line-per-variable file.
+    For iLoop = 1 To iStringLength
+      cstr_temp = Mid(p_Command, iLoop, 1)
+      svEOL = vbCr
+      If cstr_temp = svEOL Then
+        cstr_temp = "{{CR}"
+      End If
+      svEOL = vbLf
+      If cstr_temp = svEOL Then
+        cstr_temp = "{{LF}"
+      End If
+      svEOL = vbTab
+      If cstr_temp = svEOL Then
+        cstr_temp = "{{Tab}"
+      End If
+      svCommandDummy = svCommandDummy & cstr_temp
+    Next iLoop
+    p_Command = svCommandDummy
+
+    bflag4 = False
+
+    '|get value
+    '|SETvariable var1=2                          (new)
+    '|SETvariablevalue var1= 2
+    If p_svValue = "" Then
+      i = InStr(p_Command, " ")
+      If i = 0 Then
+        bflag2 = SetForegroundWindow(hMOdWinHdlKeyRec)
+        Beep()
+        MsgBox(Translation.Lang(523) & " " & p_szVarName & p_VarNo & Translation.Lang(526) & p_Command & "." & vbCr & vbCr & Translation.Lang(427), MsgBoxStyle.OkOnly)
+        PlacePointerInMacroWindow(1, 1, 1, 1, False)
+        bMOdAbortFlag = True
+        bGLObMasterFlag = False
+        p_svValue = "0"
+      Else
+        '|new
+        If p_szVarName = "var" Then
+          ' For "var", Val reads the leading number and ignores the rest; Str adds a sign space,
+          ' so Trim is needed. For example, " 12abc" becomes "12".
+          p_svValue = VB.Trim(Str(Val(Mid(p_Command, i))))
+        Else
+          p_svValue = Mid(p_Command, i + 1)
+        End If
+      End If
+    Else
+    End If
+
+    bflag1 = True
+    bflag_string = False
+    bflag3 = False
+
+    Dim szTempfilename As String
+    ' New contents go to this side file first and replace the original only after the whole file
+    ' has been written.
+    szTempfilename = MODVarFileName & "4107Kra"
+    x = FreeFile
+    FileOpen(x, szTempfilename, OpenMode.Output)
+
+    On Error GoTo L2
+
+    Do While Not EOF(p_FileNo)
+
+      Line_Renamed1 = LineInput(p_FileNo)
+
+      '|first line?
+      If bflag1 Then
+        If Line_Renamed1 <> "" Then
+          bflag3 = True
+        End If
+        If Line_Renamed1 = "version=v5.4" Then
+          bVersion5 = True
+        End If
+        ' Names are compared case-insensitively only when the first line is empty or is exactly
+        ' "version=v5.4"; any other first line makes the match case-sensitive.
+        If (bflag3 = False) Or (bVersion5 = True) Then
+          bflag_string = True
+        End If
+        bflag1 = False
+      End If
+
+      i = InStr(Line_Renamed1, "=")
+      ' A line without "=" gives i = 0 and a length of -1, which raises an error and jumps to L2;
+      ' L2 then deletes both the variable file and the temporary file.
+      cstr_temp = Mid(Line_Renamed1, 1, i - 1)
+
+      If bflag_string Then
+        cstr_temp = LCase(cstr_temp)
+        ' p_VarNo is ByRef, so lowercasing it here also changes the caller's value.
+        p_VarNo = LCase(p_VarNo)
+      End If
+
+      '|new var value
+      If cstr_temp = p_szVarName & p_VarNo Then
+        Line_Renamed1 = p_szVarName & p_VarNo & "=" & p_svValue
+        bflag4 = True
+      End If
+
+      PrintLine(x, Line_Renamed1)
+    Loop
+    On Error GoTo 0
+
+    '|add var With value
+    If bflag4 = False Then
+      ' bflag3 is still False when the file had no lines or an empty first line, so a version line
+      ' is written before the new variable.
+      If bflag3 = False Then
+        PrintLine(x, "version=v5.4")
+      End If
+      If bflag_string Then
+        Line_Renamed1 = p_szVarName & LCase(p_VarNo) & "=" & p_svValue
+      Else
+        Line_Renamed1 = p_szVarName & p_VarNo & "=" & p_svValue
+      End If
+      PrintLine(x, Line_Renamed1)
+    End If
+
+    '| debug ***
+    If bMOdDebugOn Then
+      If p_szVarName = "varstring" Then
+        cstr_temp = "Write_Str: "
+      Else
+        cstr_temp = "Write_Var: "
+      End If
+      frmDebug.txtDebug.Text = cstr_temp & p_VarNo & "=" & p_svValue & vbTab & "   _____" & svMOdCommandReal & vbCrLf & frmDebug.txtDebug.Text
+    End If
+
+    '|Copy var-file
+    row = 0
+    Do
+      ' Both files must be closed before the original can be deleted and the temporary file
+      ' renamed over it.
+      FileClose(p_FileNo, x)
+
+      Application.DoEvents()
+      Application.DoEvents()
+
+      On Error Resume Next
+      Kill(MODVarFileName)
+      ierror = Err.Number
+      ' Error 53 means the file is already gone, which counts as success here. Any other error
+      ' retries up to 200 times, then goes to L3.
+      If (ierror = 0) Or (ierror = 53) Then
+        GoTo L0
+      Else
+        On Error GoTo 0
+        If row >= 200 Then
+          Exit Do
+        Else
+          row = row + 1
+          MySleep(10, "")
+        End If
+      End If
+
+    Loop
+    On Error GoTo 0
+    GoTo L3
+
+L0:
+    On Error GoTo 0
+
+    row = 0
+    Do
+      Application.DoEvents()
+      On Error Resume Next
+      Rename(MODVarFileName & "4107Kra", MODVarFileName)
+      If Err.Number <> 0 Then
+        On Error GoTo 0
+        ' After 200 failed retries the original is already deleted and only the temporary file
+        ' remains.
+        If row >= 200 Then
+          GoTo L4
+        Else
+          row = row + 1
+          MySleep(10, "")
+        End If
+      Else
+        Exit Do
+      End If
+    Loop
+    On Error GoTo 0
+    GoTo L5
+L2:
+    bflag2 = SetForegroundWindow(hMOdWinHdlKeyRec)
+    Beep()
+    MsgBox(Translation.Lang(527) & MODVarFileName & vbCr & Translation.Lang(528) & vbCr & Translation.Lang(529) & vbCr & vbCr & Translation.Lang(427))
+    PlacePointerInMacroWindow(1, 1, 1, 1, False)
+    bMOdAbortFlag = True
+    bGLObMasterFlag = False
+    p_svValue = "0"
+    FileClose(p_FileNo, x)
+    Kill(MODVarFileName)
+    Kill(MODVarFileName & "4107Kra")
+    On Error GoTo 0
+    GoTo L5
+L3:
+    bflag2 = SetForegroundWindow(hMOdWinHdlKeyRec)
+    Beep()
+    MsgBox(Translation.Lang(527) & MODVarFileName & vbCr & Translation.Lang(695) & vbCr & vbCr & Translation.Lang(427))
+    PlacePointerInMacroWindow(1, 1, 1, 1, False)
+    bMOdAbortFlag = True
+    bGLObMasterFlag = False
+    p_svValue = "0"
+    FileClose(p_FileNo, x)
+    On Error GoTo 0
+    GoTo L5
+L4:
+    bflag2 = SetForegroundWindow(hMOdWinHdlKeyRec)
+    Beep()
+    MsgBox(Translation.Lang(527) & MODVarFileName & vbCr & Translation.Lang(966) & vbCr & vbCr & Translation.Lang(427))
+    PlacePointerInMacroWindow(1, 1, 1, 1, False)
+    bMOdAbortFlag = True
+    bGLObMasterFlag = False
+    p_svValue = "0"
+    FileClose(p_FileNo, x)
+    On Error GoTo 0
+
+L5:
+
+    ' Clears the stored VariableLock setting so that it is reset on every exit path that sets the
+    ' flag.
+    If bGLObLockFlag = True Then
+      Call AppSaveSetting("Replay", "VariableLock", 0)
+      MySleep(30, "")
+      bGLObLockFlag = False
+    End If
+
+    On Error Resume Next
+    LeaveCriticalSection(CS)
+    On Error GoTo 0
+  End Sub
+
+  Sub WriteVariableInRAM(ByRef p_Command As String, ByRef p_FileNo As Integer, ByRef p_VarNo As String, ByRef p_svValue As Object, ByRef p_szVarName As String)
+    Dim bflag2 As Boolean
+    Dim i As Integer
+    Dim j As Integer
+    Dim cstr_temp As String
+    Dim svCommandDummy As String
+    Dim iLoop As Integer
+    Dim iStringLength As Integer
+
+    svCommandDummy = ""
+
+    'EOL
+    iStringLength = Len(p_Command)
+    For iLoop = 1 To iStringLength
+      cstr_temp = Mid(p_Command, iLoop, 1)
+      If cstr_temp = vbCr Then
+        cstr_temp = "{{CR}"
+      End If
+      If cstr_temp = vbLf Then
+        cstr_temp = "{{LF}"
+      End If
+      If cstr_temp = vbTab Then
+        cstr_temp = "{{Tab}"
+      End If
+      svCommandDummy = svCommandDummy & cstr_temp
+    Next iLoop
+    p_Command = svCommandDummy
+
+    '|SETvariable var1=2                         (new)
+    '|SETvariablevalue var1= 2
+    bflag2 = False
+    If p_svValue = "" Then
+      i = InStr(p_Command, " ")
+      If i = 0 Then
+        bflag2 = SetForegroundWindow(hMOdWinHdlKeyRec)
+        Beep()
+        MsgBox(Translation.Lang(523) & " " & p_szVarName & p_VarNo & Translation.Lang(526) & p_Command & "." & vbCr & vbCr & Translation.Lang(427), MsgBoxStyle.OkOnly)
+        PlacePointerInMacroWindow(1, 1, 1, 1, False)
+        bMOdAbortFlag = True
+        bGLObMasterFlag = False
+        p_svValue = "0"
+      Else
+        '|new
+        If p_szVarName = "var" Then
+          p_svValue = VB.Trim(Str(Val(Mid(p_Command, i))))
+        Else
+          p_svValue = Mid(p_Command, i + 1)
+        End If
+      End If
+    Else
+    End If
+
+    'write var/varstring
+    j = ImaBinarySearchINT(arrGLObVarInRAMArray, LCase(p_szVarName) & LCase(p_VarNo), 2, lGLObVarInRAMArrayCount, 2)
+
+    If (j <> 0) Then
+      arrGLObVarInRAMArray(2, j) = p_svValue
+    Else
+      lGLObVarInRAMArrayCount = lGLObVarInRAMArrayCount + 1
+      ReDim Preserve arrGLObVarInRAMArray(2, lGLObVarInRAMArrayCount)
+
+      ' Row 1 holds the key and row 2 the value; columns run from 1 to lGLObVarInRAMArrayCount.
+      arrGLObVarInRAMArray(1, lGLObVarInRAMArrayCount) = LCase(p_szVarName & p_VarNo)
+      arrGLObVarInRAMArray(2, lGLObVarInRAMArrayCount) = p_svValue
+
+      ' The array is sorted again after each append so that the binary search above stays valid.
+      ImaQuicksortDim2(arrGLObVarInRAMArray, 2, lGLObVarInRAMArrayCount, 2)
+    End If
+
+    '| debug ***
+    If bMOdDebugOn Then
+      If p_szVarName = "varstring" Then
+        cstr_temp = "Write_Str: "
+      Else
+        cstr_temp = "Write_Var: "
+      End If
+      frmDebug.txtDebug.Text = cstr_temp & p_VarNo & "=" & p_svValue & vbTab & "   _____" & svMOdCommandReal & vbCrLf & frmDebug.txtDebug.Text
+    End If
+
+  End Sub
+
+  Sub PutFileVariablesToRAM(ByRef p_FileNo As Integer)
+
+    Dim Line_Renamed1 As String
+    Dim svName As String
+    Dim svValue As String
+    Dim x As Integer
+    Dim i As Integer
+    Dim bflag2 As Boolean
+    Dim svFilenameValue As String
+    Dim lCount As Integer
+    Dim svFilenameBackup As String
+
+    'get filename without extension
+    svFilenameValue = ""
+    For x = Len(svGLObFilename) To 1 Step -1
+      If Mid(svGLObFilename, x, 1) = "." Then
+        ' The prefix keeps the dot. For example, "macro.mac" becomes "macro.", then "macro.var"
+        ' and "macro_backup.var".
+        svFilenameValue = Mid(svGLObFilename, 1, x)
+        Exit For
+      End If
+    Next x
+
+    'backup filename
+    svFilenameBackup = VB.Left(svFilenameValue, Len(svFilenameValue) - 1) & "_backup.var"
+
+    'set filename with extension
+    svFilenameValue = svFilenameValue & "var"
+
+    lGLObVarInRAMArrayCount = 0
+    ReDim arrGLObVarInRAMArray(2, 1)
+    Do While Not EOF(p_FileNo)
+
+      Line_Renamed1 = LineInput(p_FileNo)
+      '|first line must be "version..."
+      If (lGLObVarInRAMArrayCount = 0) And (InStr(UCase(Line_Renamed1), "VERSION") <> 1) Then
+        MsgBox(Translation.Lang(527) & svFilenameValue & vbCr & Translation.Lang(967) & vbCr & svFilenameBackup & vbCr & vbCr & Translation.Lang(427))
+        FileClose(p_FileNo)
+
+        ' Errors during recovery are ignored; the file is rebuilt with only a version line and the
+        ' macro is aborted.
+        On Error Resume Next
+        'backup filename
+        FileCopy(svFilenameValue, svFilenameBackup)
+
+        Application.DoEvents()
+
+        Kill(svFilenameValue)
+
+        Application.DoEvents()
+
+        lCount = FreeFile()
+        FileOpen(lCount, svFilenameValue, OpenMode.Output)
+
+        PrintLine(lCount, "version=v5.4")
+
+        FileClose(lCount)
+        On Error GoTo 0
+
+        lGLObVarInRAMArrayCount = 1
+        arrGLObVarInRAMArray(1, lGLObVarInRAMArrayCount) = "version"
+        arrGLObVarInRAMArray(2, lGLObVarInRAMArrayCount) = "v5.4"
+
+        PlacePointerInMacroWindow(1, 1, 1, 1, False)
+        bMOdAbortFlag = True
+        bGLObMasterFlag = False
+
+        Exit Sub
+      End If
+
+      '|name
+      i = InStr(Line_Renamed1, "=")
+      ' A line without "=" aborts the macro and deletes the variable file.
+      If i = 0 Then
+        bflag2 = SetForegroundWindow(hMOdWinHdlKeyRec)
+        Beep()
+        MsgBox(Translation.Lang(527) & svFilenameValue & vbCr & Translation.Lang(528) & vbCr & Translation.Lang(529) & vbCr & vbCr & Translation.Lang(427))
+        PlacePointerInMacroWindow(1, 1, 1, 1, False)
+        bMOdAbortFlag = True
+        bGLObMasterFlag = False
+        FileClose(p_FileNo)
+        On Error Resume Next
+        Kill(svFilenameValue)
+        On Error GoTo 0
+        Exit Sub
+      End If
+
+      svName = Mid(Line_Renamed1, 1, i - 1)
+      '|value
+      svValue = Mid(Line_Renamed1, i + 1)
+
+      lGLObVarInRAMArrayCount = lGLObVarInRAMArrayCount + 1
+      ReDim Preserve arrGLObVarInRAMArray(2, lGLObVarInRAMArrayCount)
+
+      arrGLObVarInRAMArray(1, lGLObVarInRAMArrayCount) = LCase(svName)
+      arrGLObVarInRAMArray(2, lGLObVarInRAMArrayCount) = svValue
+    Loop
+    FileClose(p_FileNo)
+
+    'if var-file is empty, then create "version" to RAM
+    If lGLObVarInRAMArrayCount = 0 Then
+      lGLObVarInRAMArrayCount = 1
+      arrGLObVarInRAMArray(1, lGLObVarInRAMArrayCount) = "version"
+      arrGLObVarInRAMArray(2, lGLObVarInRAMArrayCount) = "v5.4"
+    End If
+
+    ' The array is sorted once after loading, which WriteVariableInRAM's binary search relies on.
+    ImaQuicksortDim2(arrGLObVarInRAMArray, 2, lGLObVarInRAMArrayCount, 2)
+
+    'var file written to RAM -> Set VarFlag
+    bGLObVarFileWrittenInRAM = True
+
+  End Sub
+
+  Sub PutRAMVariablesToFile()
+
+    Dim i As Integer
+    Dim bflag2 As Boolean
+
+    Dim svFilename As String
+    Dim x As Integer
+    Dim ierror As Integer
+    Dim iRow As Integer
+
+    svFilename = ""
+
+    ' Without a macro filename there is no variable file path, so nothing is written.
+    If Len(svGLObFilename) = 0 Then
+      Exit Sub
+    End If
+
+    'get filename without extension
+    For i = Len(svGLObFilename) To 1 Step -1
+      If Mid(svGLObFilename, i, 1) = "." Then
+        svFilename = Mid(svGLObFilename, 1, i)
+        Exit For
+      End If
+    Next i
+
+    'set filename with extension
+    svFilename = svFilename & "var"
+
+    '|Open file
+    x = FreeFile()
+
+    iRow = 0
+    Do
+      On Error Resume Next
+      ' Output mode truncates the file; up to 5 failed opens are retried before the error message
+      ' is shown.
+      FileOpen(x, svFilename, OpenMode.Output)
+      ierror = Err.Number
+      If ierror <> 0 Then
+        iRow = iRow + 1
+        If iRow <= 5 Then
+          Sleep(300)
+        Else
+          Exit Do
+        End If
+      Else
+        GoTo L0
+      End If
+    Loop
+    FileClose(x)
+    GoTo L1
+
+L0:
+    On Error GoTo 0
+
+    For i = 1 To lGLObVarInRAMArrayCount
+      ' Lines are written in sorted array order, including the "version" entry.
+      PrintLine(x, arrGLObVarInRAMArray(1, i) & "=" & arrGLObVarInRAMArray(2, i))
+    Next i
+
+    FileClose(x)
+    Exit Sub
+
+L1:
+    bflag2 = SetForegroundWindow(hMOdWinHdlKeyRec)
+    Beep()
+    PlacePointerInMacroWindow(1, 1, 1, 1, False)
+
+    MsgBox(MODVarFileName & vbCrLf & Translation.Lang(880) & vbCr & vbCr & Translation.Lang(427))
+    PlacePointerInMacroWindow(1, 1, 1, 1, False)
+    bMOdAbortFlag = True
+    bGLObMasterFlag = False
+
+  End Sub
+
+End Class
