@@ -43,6 +43,7 @@ Friend Module GlobVariable
   Public svGLObUILanguage As String
   Public svGLObCmdEnterPath As String
   Public svGLObPathAppData As String
+  Public svGLObPathDataMacros As String
   Public bGLObfrmMainHasFocus As Boolean
   ''' <summary>
   ''' Holds 10001 entries, indices 0..10000.

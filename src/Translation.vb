@@ -49,5 +49,10 @@ Partial Module Translation
 
 #End Region
 
+    ' Named keys of the translation table
+    Public Const x_StartRecorderForm_22 As Integer = 668
+    Public Const x_EditAllMacroHotKeysDialog_5 As Integer = 721
+    Public Const x_EditAllMacroHotKeys_9 As Integer = 710
+    Public Const x_EditAllMacroHotKeys_10 As Integer = 711
 
 End Module

@@ -165,7 +165,7 @@ Partial Friend Class frmMain
             On Error GoTo L0
             IStartDayTime = TimeValue(strMinute & ":" & strSecond & ":" & strWaitTime)
 
-            lActDay = Day(Today)
+            lActDay = DateAndTime.Day(Today)
             lStartDay = lActDay
 
             ' Val gives 0 for non-numeric text, so a bad day count waits for today only.
@@ -193,7 +193,7 @@ Partial Friend Class frmMain
                 Do
                     ' Day of month is read before the sleep. Any change, including a month change,
                     ' counts as one day passed and lowers dDays.
-                    lActDay = Day(Today)
+                    lActDay = DateAndTime.Day(Today)
                     MySleep(1000, "")
                     If bMOdAbortFlag Then
                         GlobVariable.bGLObMasterFlag = False

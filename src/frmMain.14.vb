@@ -805,9 +805,9 @@ Partial Friend Class frmMain
                     FktLogging.LogWrite(2, p_LineText, False)
                 End If
                 If bMOdOldPattern Then
-                    FindPatternBribenorNew(TestText, sBufer)
+                    FindPatternKraNew(TestText, sBufer)
                 Else
-                    FindPatternBribenorNew(TestText, sBufer)
+                    FindPatternKraNew(TestText, sBufer)
                 End If
                 If bMOdEndeFlag Then
                     bMOdAbortFlag = True

@@ -210,7 +210,7 @@ Partial Friend Class frmMain
         hMemDC = vntTemp.GetHdc
         ' SRCCOPY copies the primary screen once. The search reads only this snapshot, so marks
         ' drawn with SetPixel on the screen DC never affect matching.
-        FktWinAPI.BitBlt(hMemDC.ToInt32, 0, 0, lngMaxWidth, lngMaxHight, hbmScreen.ToInt32, 0, 0, &HCC0020)
+        FktWinAPI.BitBlt(hMemDC, 0, 0, lngMaxWidth, lngMaxHight, hbmScreen, 0, 0, &HCC0020)
 
         'Free DC
         vntBitmap.ReleaseHdc(hbmScreen)
@@ -831,7 +831,7 @@ EndSub:
         hImageContext = vImageContext.GetHdc()
 
         ' III. Copy DesktopWindowDC to BitmapDC
-        FktWinAPI.BitBlt(hImageContext.ToInt32, 0, 0, intScanDx, intScanDy, hBitmap.ToInt32, 0, 0, &HCC0020)
+        FktWinAPI.BitBlt(hImageContext, 0, 0, intScanDx, intScanDy, hBitmap, 0, 0, &HCC0020)
         '   Release the DCs
         vBitmapcontext.ReleaseHdc(hBitmap)
         vImageContext.ReleaseHdc(hImageContext)

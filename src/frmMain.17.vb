@@ -42,7 +42,7 @@ Partial Friend Class frmMain
             ' this path.
             Beep()
             bLOcRetVal = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
-            MsgBox((Lang.Item(908)) & vbCr & vbCr & (Lang.Item(427))) 'Macro kann zurzeit nicht ausgeführt werden
+            MsgBox((Lang(908)) & vbCr & vbCr & (Lang(427))) 'Macro kann zurzeit nicht ausgeführt werden
 
             'Eintrag in die Macrodatei wird verhindert
             Call Me.PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -109,7 +109,7 @@ Err_OCX:
         ' macro is loaded.
         Beep()
         bLOcRetVal = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
-        MsgBox(Chr(39) & sLOcWindowName & Lang.Item(467) & p_Command & vbCr & vbCr & (Lang.Item(427))) 'Das Fenster konnte nicht gefunden werden!
+        MsgBox(Chr(39) & sLOcWindowName & Lang(467) & p_Command & vbCr & vbCr & (Lang(427))) 'Das Fenster konnte nicht gefunden werden!
 
         'Eintrag in die Macrodatei wird verhindert
         Call Me.PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -142,7 +142,7 @@ Err_OCX:
         If (GlobVariable.svGLObFilename = "") Then
             Beep()
             bLOcRetVal = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
-            MsgBox((Lang.Item(908)) & vbCr & vbCr & (Lang.Item(427))) 'Macro kann zurzeit nicht ausgeführt werden
+            MsgBox((Lang(908)) & vbCr & vbCr & (Lang(427))) 'Macro kann zurzeit nicht ausgeführt werden
 
             'Eintrag in die Macrodatei wird verhindert
             Call Me.PlacePointerInMacroWindow(1, 1, 1, 1, False)

@@ -11,7 +11,6 @@ Imports Recorder.BasicFunctions
 Imports Recorder.BasicFunctions.FktCursor
 Imports Recorder.BasicFunctions.FktFind
 Imports SHDocVw
-Imports Eval3.iEvalFunctions
 Imports mshtml
 
 Partial Friend Class frmMain

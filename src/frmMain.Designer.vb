@@ -1,3 +1,4 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmMain
     Inherits System.Windows.Forms.Form
 
@@ -1243,5 +1244,60 @@ Partial Class frmMain
     End Sub
 
 #End Region
+
+
+    <System.Diagnostics.DebuggerNonUserCode()> Public Sub New()
+        MyBase.New()
+        'Dieser Aufruf ist für den Windows Form-Designer erforderlich.
+        InitializeComponent()
+    End Sub
+
+    'Für den Windows Form-Designer erforderlich.
+    Private components As System.ComponentModel.IContainer
+
+    'Das Formular überschreibt den Löschvorgang, um die Komponentenliste zu bereinigen.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    Friend WithEvents MenuStripEx1 As MenuStripEx
+    Friend WithEvents ToolStripSeparator24 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator25 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator26 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator27 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator28 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator29 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator30 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents menuExecute As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuExtras As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuInsertFocus As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuWin As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuEnlargeWin As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuExecuteReplay As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuExecuteStop As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFindPattern As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpHints As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpManual As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpOpenSampleMacro As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpOrderLicence As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuInfo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuInsertCheckFocus As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuInsertCommand As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuInsertDelay As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuInsertRecord As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuInsertRecordAppend As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuInsertWaitFocus As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuInsertWaitFocusEnd As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMouseEntry As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuOptions As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuReduceWin As System.Windows.Forms.ToolStripMenuItem
 
 End Class

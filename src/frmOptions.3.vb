@@ -171,6 +171,7 @@ Partial Friend Class frmOptions
             End If
             On Error GoTo 0
         End If
+        svGLObPathDataMacros = sDirPersistent
 
         ' The per-user ApplicationData folder is tried first.
         sAppData = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData)

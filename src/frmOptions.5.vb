@@ -478,8 +478,8 @@ Partial Friend Class frmOptions
         '-----------------------------------------------------------------------
         ' Copy global variable file
         '-----------------------------------------------------------------------
-        s_Countfile = My.Application.Info.DirectoryPath & "\Global4107Kra.var"
-        s_FileName = svGLObPathAppData & "\Global4107Kra.var"
+        s_Countfile = My.Application.Info.DirectoryPath & "\Global4107Bribenor.var"
+        s_FileName = svGLObPathAppData & "\Global4107Bribenor.var"
         If FileExist(s_Countfile) Then
             If Not FileExist(s_FileName) Then
                 On Error Resume Next
@@ -552,7 +552,7 @@ Partial Friend Class frmOptions
         If FileExist(s_LangFile) = False Then
             Beep()
             MsgBox(Lang(483) & vbCr & "'" & s_LangFile & Lang(484) & vbCr & Lang(485))
-            AppSaveSetting("Language", "Lang", "")
+            AppSaveSetting("Language", "LangFile", "")
             Exit Function
         End If
         'Get language file code

@@ -1,0 +1,43 @@
+Option Strict Off
+Option Explicit On
+
+'-------------------------------------------------------------------------------
+' Form...: frmMain
+' Zweck..: Programmstart und Schließen des Hauptfensters
+'-------------------------------------------------------------------------------
+Partial Friend Class frmMain
+
+    Private Sub frmMain_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+        MyTranslation()
+        frmOptions.RestoreGlobalsFromRegistry()
+        If GlobVariable.bGLObEndProgram Then End
+        ' Again, now that the user interface language of the settings is known
+        MyTranslation()
+        setCaptionsMain()
+
+        hMOdWinHdlKeyRec = CLng(Me.Handle)
+        GlobVariable.nGLObScreenWidth = Screen.PrimaryScreen.Bounds.Width
+        GlobVariable.nGLObScreenHeight = Screen.PrimaryScreen.Bounds.Height
+        InitializeCriticalSection(CS)
+
+        RecentFilesLoad()
+
+        If GlobVariable.bGLObUseMacroHotKeys Then
+            ReadMacroHotKeysToArray()
+            WindowsHooksEnable()
+        End If
+
+        If frmOptions.bMOdRememberWindowPos Then FormRestorePosAndSize()
+
+        SetInitialValues()
+        UpdateForm()
+
+        Ch_ec_kL_ic_en_ce(True)
+    End Sub
+
+    ' The title-bar close asks to save a changed macro like File > Exit
+    Private Sub frmMain_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+        If e.CloseReason = CloseReason.UserClosing AndAlso Not i_TryExit() Then e.Cancel = True
+    End Sub
+
+End Class
