@@ -45,13 +45,13 @@ getlock:
         '             wieder zurücksetzt. Es ist also klar, welche Instanz hier den LOCK durchführt.
         FktCommon.AppSaveSetting("Replay", "VariableLockRandom", CStr(GlobVariable.lGLObVariableLockRandomNumber))
         i = 0
-        ' Polls up to 500 times at 6 to 13 ms each, about 3 to 6.5 s. After that the code goes on
-        ' even if VariableLock is still set.
+        ' Polls up to 500 times at 6 to 13 ms each, about 3 to 6.5 s. A lock still set after that
+        ' stops the macro.
         Do While FktCommon.AppGetSettingBoolean("Replay", "VariableLock", False) And i < 500
             i = i + 1
             MySleep(Int(8 * Rnd() + 6), "")
         Loop
-        If i = 20 Then
+        If i = 500 Then
             Dim bReturn As Boolean
             bReturn = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
             Beep()

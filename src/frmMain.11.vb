@@ -362,7 +362,7 @@ L1:
     ''' <summary>
     ''' Fields are folder | file name | read-only number | up to three attribute fields.
     ''' </summary>
-    Public Sub FileAttribStart(ByVal p_svCmd As String, ByVal p_svCmdOrg As String, ByVal p_bEndeFlag As Boolean)
+    Public Sub FileAttribStart(ByVal p_svCmd As String, ByVal p_svCmdOrg As String, ByRef p_bEndeFlag As Boolean)
 
         Dim svFilePath As String = ""
         Dim svFileName As String = ""
@@ -553,14 +553,15 @@ L1:
             Application.DoEvents()
             If OverWrite = True Then
 
-                ' The last piece of the split is the file name: "C:\a\b.txt" gives "b.txt".
-                If System.IO.File.Exists(NewPath & "\" & OldFiles(i).ToString.Split("\")(OldFiles(i).Split("\").Length - 1)) = True Then
+                ' GetFileName gives the name on any system ("C:\a\b.txt" gives "b.txt"); the listing
+                ' joins the folder and the name with "/" on Linux.
+                If System.IO.File.Exists(NewPath & "\" & IO.Path.GetFileName(OldFiles(i))) = True Then
 
                     On Error Resume Next
-                    System.IO.File.Delete(NewPath & "\" & OldFiles(i).ToString.Split("\")(OldFiles(i).Split("\").Length - 1))
+                    System.IO.File.Delete(NewPath & "\" & IO.Path.GetFileName(OldFiles(i)))
 
                     If Err.Number <> 0 Then
-                        svMOdBribenorCopyDirError = NewPath & "\" & OldFiles(i).ToString.Split("\")(OldFiles(i).Split("\").Length - 1)
+                        svMOdBribenorCopyDirError = NewPath & "\" & IO.Path.GetFileName(OldFiles(i))
                         svMOdBribenorCopyDirError2 = Err.Description
                     End If
                     On Error GoTo 0
@@ -570,7 +571,7 @@ L1:
             On Error Resume Next
             ' With OverWrite False an existing target makes File.Copy raise. Resume Next swallows
             ' it, so the old file stays and the loop moves on.
-            System.IO.File.Copy(OldFiles(i).ToString, NewPath & "\" & OldFiles(i).ToString.Split("\")(OldFiles(i).Split("\").Length - 1), OverWrite)
+            System.IO.File.Copy(OldFiles(i).ToString, NewPath & "\" & IO.Path.GetFileName(OldFiles(i)), OverWrite)
             On Error GoTo 0
         Next
 
@@ -583,7 +584,7 @@ L1:
             ' destination when that is a direct child of the source.
             If OldDirectories(i) <> NewPath Then
 
-                BribenorCopyDir(OldDirectories(i), NewPath & "\" & OldDirectories(i).ToString.Split("\")(OldDirectories(i).Split("\").Length - 1), True)
+                BribenorCopyDir(OldDirectories(i), NewPath & "\" & IO.Path.GetFileName(OldDirectories(i)), OverWrite)
 
             End If
 

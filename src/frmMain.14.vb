@@ -736,6 +736,7 @@ Partial Friend Class frmMain
                 If bMOdIfFlag Then
                     FktLogging.LogWrite(2, p_LineText, False)
                 End If
+                CmdPos = InStr(TestText, "{{getpixel") - 1
                 GetPixelBribenor(TestText, sBufer)
                 If bMOdEndeFlag Then
                     bMOdAbortFlag = True
@@ -767,6 +768,7 @@ Partial Friend Class frmMain
                 If bMOdIfFlag Then
                     FktLogging.LogWrite(2, p_LineText, False)
                 End If
+                CmdPos = InStr(TestText, "{{getgendelay") - 1
                 ' -1 means no internal delay is set, so the value typed in txtGenDelay is used
                 ' instead. The fraction is dropped toward zero: 12.7 gives "12".
                 If nMOdInternalGenDelayTime <> -1 Then
@@ -804,6 +806,7 @@ Partial Friend Class frmMain
                 If bMOdIfFlag Then
                     FktLogging.LogWrite(2, p_LineText, False)
                 End If
+                CmdPos = InStr(TestText, "{{findpattern") - 1
                 If bMOdOldPattern Then
                     FindPatternKraNew(TestText, sBufer)
                 Else
@@ -839,6 +842,7 @@ Partial Friend Class frmMain
                 If bMOdIfFlag Then
                     FktLogging.LogWrite(2, p_LineText, False)
                 End If
+                CmdPos = InStr(TestText, "{{rgb") - 1
                 RGBBribenor(TestText, sBufer)
                 If bMOdEndeFlag Then
                     bMOdAbortFlag = True
@@ -1007,6 +1011,7 @@ Partial Friend Class frmMain
                 If bMOdIfFlag Then
                     FktLogging.LogWrite(2, p_LineText, False)
                 End If
+                CmdPos = InStr(TestText, "{{createserialtime") - 1
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
@@ -1058,6 +1063,7 @@ Partial Friend Class frmMain
                 If bMOdIfFlag Then
                     FktLogging.LogWrite(2, p_LineText, False)
                 End If
+                CmdPos = InStr(TestText, "{{addserialtime") - 1
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
@@ -1114,6 +1120,7 @@ Partial Friend Class frmMain
                 If bMOdIfFlag Then
                     FktLogging.LogWrite(2, p_LineText, False)
                 End If
+                CmdPos = InStr(TestText, "{{serialtodate") - 1
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
@@ -2847,6 +2854,7 @@ CHECKWINOKX5:
                 End If
                 FktCommon.ReplaceText(sTextString, svEmpty, "", True)
                 FktCommon.ReplaceText(Pattern, svEmpty, "", True)
+                FktCommon.ReplaceText(NewStr, svEmpty, "", True)
                 If ExtractStartPos < 1 Then
                     ExtractStartPos = 1
                 End If
@@ -2855,7 +2863,7 @@ CHECKWINOKX5:
                 End If
                 ' Replace returns the text only from start on: "Hello world", "o", "0", start 5,
                 ' count -1 gives "0 w0rld". A count of -1 means all matches, and lower values are
-                ' raised to -1. svEmpty is stripped from text and find but not from new.
+                ' raised to -1. svEmpty is stripped from text, find and new.
                 DestText = Replace(sTextString, Pattern, NewStr, ExtractStartPos, tempValue)
                 NewText = Strings.Left(p_LineText, CmdPos) & DestText
                 StartPos = InStr(p_LineText, "{{")

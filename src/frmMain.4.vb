@@ -68,8 +68,6 @@ Partial Friend Class frmMain
             LogWrite(1, p_svCmd & svMOdCommentForLog, False)
             p_KeyFlag = False
 
-            MOdSeperatorFlag = True
-
             ' The search starts at position 3 to skip the command's own leading "{{". Everything
             ' from the next "{{" on goes through ParseLine and is joined back onto the head. For
             ' example, "{{setloop {{VarX}}" keeps "{{setloop " as the head.
