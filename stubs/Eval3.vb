@@ -31,9 +31,8 @@ Namespace Global.Eval3
         Sub mkrGetCursorPos(ByRef p_Command As String, ByRef PixelX As Integer, ByRef PixelY As Integer)
     End Interface
 
+    ' Only declared by the program (fields A and B of frmMain).
     Public Class EvalVariable
-        Public Name As String
-        Public Value As Object
     End Class
 
     ''' <summary>Evaluates an arithmetic expression; throws FormatException on a syntax error.</summary>
