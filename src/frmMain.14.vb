@@ -2085,6 +2085,7 @@ CHECKWINOKX5:
                 Found = True
             End If
 
+            TestText = LCase(p_LineText)
             If InStr(TestText, "{{calc") <> 0 Then
                 If bMOdIfFlag Then
                     FktLogging.LogWrite(2, p_LineText, False)

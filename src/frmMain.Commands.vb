@@ -151,7 +151,6 @@ Partial Friend Class frmMain
                 Exit Sub
             End If
             MOdImportProgramName = svTemp
-            MOdImportFile = FreeFile()
             svText = "ShowError"
             ReadNextImportFileLine(1, svText)
             MOdImportFlag = (svText = "1")
