@@ -68,7 +68,7 @@ ErrorOpenMacroFileInNotepad:
         Dim bytModifier As Byte
         Dim iNumber, iTempNo, intOffset1, intOffset2 As Integer
         Dim strLineInput As String = ""
-        Dim strMacroKey, strMacroPath As String
+        Dim strMacroKey, strMacroPath, strModifiers As String
         Dim intFile As Integer
 
         ReDim arrGLObHotKeys(3, 1000)
@@ -87,14 +87,15 @@ ErrorOpenMacroFileInNotepad:
                 Input(intFile, strLineInput)
 
                 If Not strLineInput = "" Then
-                    'calculate modifiers
-                    If InStr(strLineInput, "CTRL") <> 0 Then
+                    'calculate modifiers (from the fields before the macro path only)
+                    strModifiers = Left$(strLineInput, InStrRev(strLineInput, Chr(9)))
+                    If InStr(strModifiers, "CTRL") <> 0 Then
                         bytModifier = bytModifier + 2
                     End If
-                    If InStr(strLineInput, "SHIFT") <> 0 Then
+                    If InStr(strModifiers, "SHIFT") <> 0 Then
                         bytModifier = bytModifier + 1
                     End If
-                    If InStr(strLineInput, "ALT") <> 0 Then
+                    If InStr(strModifiers, "ALT") <> 0 Then
                         bytModifier = bytModifier + 4
                     End If
 
