@@ -455,7 +455,7 @@ LabelStartX5:
 
                 System.Windows.Forms.Application.DoEvents() 'PG#EV03
 
-                If bMOdEndeFlag Then
+                If bMOdAbortFlag Then
                     Exit Sub
                 End If
 
@@ -465,7 +465,7 @@ LabelStartX5:
 
         iMOdInitalPattern = CInt(CRC32(v_CaptureString))
 
-        ' Set only after a full capture; an exit on bMOdEndeFlag leaves the flag false, so
+        ' Set only after a full capture; an exit on bMOdAbortFlag leaves the flag false, so
         ' WaitForScreenChange takes its own baseline.
         bMOdPrepareScreenChange = True
 
@@ -542,11 +542,6 @@ LabelStartX5:
                 g.CopyFromScreen(v_iStartMousePos, System.Drawing.Point.Empty, New Size(p_iRecSize, p_iRecSize))
             End Using
 
-            ' The CRC from the previous pass is compared before this pass's capture is hashed, so
-            ' a change is seen one pass late and the bitmap just captured is not used on the
-            ' exiting pass.
-            If v_CalculateCRC <> iMOdInitalPattern Then Exit For
-
             v_CaptureString = ""
 
             For xloop = 0 To p_iRecSize - 1
@@ -572,6 +567,8 @@ LabelStartX5:
                 Exit Sub
             End If
 
+            ' This pass's capture is compared with the baseline.
+            If v_CalculateCRC <> iMOdInitalPattern Then Exit For
 
             If (v_dStartTime < Now) Then
                 p_bAnswer = "0" '#IE22
@@ -591,8 +588,8 @@ LabelStartX5:
 
         Next
 
-        ' Reached both when the CRC changed and when all p_nLoops passes ran out before the
-        ' deadline; only the deadline branch leaves "0".
+        ' All p_nLoops passes ran out without a change: "0" stays.
+        If v_CalculateCRC = iMOdInitalPattern Then GoTo LabelEndX5
         p_bAnswer = "1" '#IE22
 
         MySleep(150, "")

@@ -231,7 +231,7 @@ Partial Friend Class frmMain
 
 
         Dim stemp As String
-        Dim sContent As String = ""
+        Dim sContent As String = "0"
 
 		' "{{findpattern" has 13 characters, so Mid starts right after it. Each Val then reads the
 		' number at the start of the remaining text after the next comma.
@@ -615,11 +615,11 @@ EndCode:
 
                             ' The column goes into lngYfindPattern and the row into
                             ' lngXfindPattern. The _X_ variables below therefore receive the
-                            ' column and the _Y_ variables the row. The reported point is one
-                            ' pixel above and left of the pattern's first cell, because cell (1,1)
-                            ' is compared at lngcol+1, lngRow+1.
-                            lngXfindPattern = lngRow
-                            lngYfindPattern = lngcol
+                            ' column and the _Y_ variables the row. The reported point is the
+                            ' pattern's first cell, compared at lngcol+1, lngRow+1: the corner
+                            ' ReadPatternKraNew recorded.
+                            lngXfindPattern = lngRow + 1
+                            lngYfindPattern = lngcol + 1
                         Else
                             p_Value = 0
                             lngYfindPattern = 0
@@ -874,7 +874,7 @@ EndSub:
 				intPattX = intPattX + 1
                 lngColor = DIGetPixelReadPattern(x, y, intScanDy, intScanDx, bmcBitmap)
 
-				If bMOdAbortFlag = True Then GoTo EndeNoDC
+				If bMOdAbortFlag = True Then FileClose(intFilenummer) : GoTo EndeNoDC
 
                 WriteLine(intFilenummer, lngColor)
 

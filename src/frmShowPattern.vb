@@ -85,11 +85,11 @@ Friend Class frmShowPattern
 							g.FillRectangle(System.Drawing.Brushes.Blue, intPosX + u * 2 + 1, t * 2 + 1 + intPosY - 2, 1, 1)
 						Next 
 					End If
-					' Each cell is a 2 x 2 pixel block at (intPosX + 2s, intPosY + 2t). Adding
-					' &HFF000000 makes the stored RGB opaque, e.g. &HFF00 becomes opaque green.
+					' Each cell is a 2 x 2 pixel block at (intPosX + 2s, intPosY + 2t). The stored
+					' colour is a COLORREF (red in the low byte), e.g. &HFF becomes red.
 					For s = 1 To iMOdPatternSize
 						' draw each individual point of the pattern
-						b = New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(aMOdPatternArray(t, s) + &HFF000000))
+						b = New System.Drawing.SolidBrush(System.Drawing.ColorTranslator.FromOle(aMOdPatternArray(t, s)))
 						
 						' draw one point of the pattern
 						g.FillRectangle(b, intPosX + s * 2, t * 2 + intPosY, 1, 1)
