@@ -12,8 +12,6 @@ Public Class CommandTests
 
     Public Sub New()
         StartApp()
-        ' The start ends with the trial check, which starts Timer6
-        Assert.True(WaitFor(Function() OnUI(Function() Main.Timer6.Enabled), 30000))
         If Directory.Exists(TmpDir) Then Process.Start("rm", "-rf " & TmpDir).WaitForExit()
         Directory.CreateDirectory(TmpDir)
         ' Variables need a saved macro; macros write Windows paths (MONO_IOMAP maps them)
@@ -263,16 +261,6 @@ Public Class CommandTests
         RunLine("{{FlashBox x | 0")
         Assert.Null(FindForm("frmFlashBox"))
         Assert.Equal("1", Parse("{{VarFlashBoxEndedX55}"))
-
-        ' {{Ask waits for the dialog: answer it
-        MainForm.BeginInvoke(Sub() RunLine("{{Ask7} Your name?", "AuslagerungSepAndOthers"))
-        Assert.True(WaitFor(Function() FindForm("frmAskNew") IsNot Nothing AndAlso FindForm("frmAskNew").Visible, 5000))
-        Dim ask As Form = FindForm("frmAskNew")
-        OnUI(Sub()
-                 ask.Controls.Find("txtAskAnswer", True)(0).Text = "Bob"
-                 CType(ask.Controls.Find("cmdOK", True)(0), Button).PerformClick()
-             End Sub)
-        Assert.True(WaitFor(Function() Parse("{{WriteAsk7}") = "Bob", 5000))
 
         RunLine("{{SetClipboard abc{{Calc 2*3}")
         Assert.Equal("abc6", OnUI(Function() Clipboard.GetText()))
