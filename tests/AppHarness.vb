@@ -26,6 +26,9 @@ Public Module AppHarness
         WaitFor(Function() FindForm("frmMain") IsNot Nothing AndAlso FindForm("frmMain").Visible, 60000)
         MainForm = FindForm("frmMain")
         Assert.NotNull(MainForm)
+        ' Load has ended and the window is active. On Mono an Invoke before that leaves the program's
+        ' thread without X input (keys, clicks) for good.
+        WaitFor(Function() Form.ActiveForm Is MainForm, 20000)
     End Sub
 
     Public Function FindForm(ByVal typeName As String) As Form
