@@ -5,9 +5,6 @@ Imports System.Globalization
 
 Partial Friend Class frmMain
 
-    ' {{SendTextSpecial} / {{SendTextNormal}: keystroke text goes out through SendKbdInput or SendKeys
-    Private bMOdSendTextSpecial As Boolean
-
     '------------------------------------------------------------------------------------------------------------
     'AuslagerungCommands
     '------------------------------------------------------------------------------------------------------------
@@ -237,7 +234,7 @@ Partial Friend Class frmMain
             If CommandArgs(p_svCmd, p_KeyFlag, p_bGotoEnde) Then WaitForTime((p_svCmd), bEnde)
 
             'Variables: the handlers read name and value from the command
-        ElseIf InStr(p_svCmdSmall, "{{setvar") = 1 And InStr(p_svCmdSmall, "{{setvarres") <> 1 Then
+        ElseIf InStr(p_svCmdSmall, "{{setvar") = 1 Then
             If CommandArgs(p_svCmd, p_KeyFlag, p_bGotoEnde) Then SetVar(p_svCmd, varReturnValue)
         ElseIf InStr(p_svCmdSmall, "{{setglobvar") = 1 Then
             If CommandArgs(p_svCmd, p_KeyFlag, p_bGotoEnde) Then SetGlobVar(p_svCmd, varReturnValue)

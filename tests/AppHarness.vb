@@ -27,7 +27,9 @@ Public Module AppHarness
         WaitFor(Function() Recorder.GlobVariable.bGLObMKRStartedOrNewMacro AndAlso FindForm("frmMain") IsNot Nothing, 60000)
         MainForm = FindForm("frmMain")
         Assert.NotNull(MainForm)
-        OnUI(Sub() Application.DoEvents())
+        ' Load has ended and the window is active. On Mono an Invoke before that leaves the program's
+        ' thread without X input (keys, clicks) for good.
+        WaitFor(Function() Form.ActiveForm Is MainForm, 20000)
     End Sub
 
     Public Function FindForm(ByVal typeName As String) As Form
