@@ -262,7 +262,11 @@ Public Class RecordingTests
         Assert.True(bLoaded, GlobVariable.svGLObFilename)
         Assert.Equal(svMacro, OnUI(Function() Main.txtFilename.Text))
         Assert.StartsWith("{{' Sample macro", Code())
-        Assert.Equal(FrmMainMode(0), Field("MOdFormMode"))
+        ' The hot key also replays the macro: its message box shows, then the editor mode is back
+        Assert.True(WaitFor(Function() FrmMainMode(0).Equals(Field("MOdFormMode")), 15000))
+        SyncLock Messages
+            Assert.Contains(Messages, Function(m) m.Contains("This is the sample macro."))
+        End SyncLock
     End Sub
 
     <Fact>
