@@ -19,7 +19,4 @@ Partial Friend Class frmMain
     Private Function Vocal_consonant(ByVal p_Char As String, ByVal p_bVocal As Boolean) As Boolean
         Return True
     End Function
-
-    Private Sub SetIEFocus(ByRef p_Command As String, ByRef p_Value As String)
-    End Sub
 End Class
