@@ -26,6 +26,16 @@ Namespace Global.mshtml
 
     Public Class HTMLDocument
         Public readyState As String = "complete"
+        Public ReadOnly all As New List(Of IHTMLElement)
+        Public activeElement As IHTMLElement
+    End Class
+
+    Public Class IHTMLElement
+        Public document As HTMLDocument
+
+        Public Sub focus()
+            document.activeElement = Me
+        End Sub
     End Class
 
 End Namespace
