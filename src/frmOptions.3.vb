@@ -285,7 +285,7 @@ Partial Friend Class frmOptions
         ' The field shows seconds, but the setting holds milliseconds, e.g. 3 becomes "3000", the
         ' same unit as the 3000 default read in RestoreGlobalsFromRegistry.
         Call FktCommon.AppSaveSetting("Startup", "F2Delay", CStr(CDbl(txtF2Delay.Text) * 1000))
-        Call FktCommon.AppSaveSetting("Startup", "F2Timeout", txtWaitForFocusTimeout.Value)
+        Call FktCommon.AppSaveSetting("Startup", "F2Timeout", txtWaitForFocusTimeout.Text)
         Call FktCommon.AppSaveSetting("Startup", "CommandOrder", CStr(chkAlphabetic.CheckState))
 
         Call FktCommon.AppSaveSetting("Editor", "FontName", cbxFont.Items(cbxFont.SelectedIndex))
@@ -300,7 +300,7 @@ Partial Friend Class frmOptions
         Call FktCommon.AppSaveSetting("Startup", "EnableMouseRec", CStr(chkMouseRecording.CheckState))
         Call FktCommon.AppSaveSetting("Startup", "EnableRelativeMouseRec", CStr(chkMouseRelativeRecording.CheckState))
         Call FktCommon.AppSaveSetting("Startup", "EnableRelativeWinFilter", CStr(chkUseRelWinFilter.CheckState))
-        Call FktCommon.AppSaveSetting("Startup", "FocusTol", txtFocusTol.Value)
+        Call FktCommon.AppSaveSetting("Startup", "FocusTol", txtFocusTol.Text)
         Call FktCommon.AppSaveSetting("Startup", "AddDelaysDuringRecording", CStr(chkRecordedDelays.CheckState))
         Call FktCommon.AppSaveSetting("Startup", "ShowIconsDuringRecording", CStr(chkShowIcon.CheckState))
         Call FktCommon.AppSaveSetting("Startup", "UseRecHotKey", CStr(chkUseHotkeyRec.CheckState))

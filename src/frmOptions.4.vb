@@ -371,6 +371,7 @@ Partial Friend Class frmOptions
             .Items.Add("22")
             .Items.Add("24")
         End With
+        FktControls.DropdownSelectViaItemText(cbxFontSize, CStr(nMOdFontsize))
 
         ' --- Init Hotkey-Combo boxes
         cbxInsertFnKey.Items.Clear()
