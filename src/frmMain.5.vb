@@ -549,6 +549,7 @@ L0:
         theToolbar.Items(14).ToolTipText = Translation.Lang(117) 'Testen wiederholen Wiederholung im aufgenommenen Makro
         theToolbar.Items(15).ToolTipText = Translation.Lang(118) 'Mausposition in der Zeile mit der Einfügung übernehm...
         theToolbar.Items(16).ToolTipText = Translation.Lang(119) 'Befehl Rekorder Skripte aufführen
+        UpdateForm() ' the title bar with the new title text
     End Sub
 #End Region
 
