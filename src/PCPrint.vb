@@ -22,8 +22,11 @@ Friend Class PCPrint
         Dim nChars, nLines As Integer
         Dim svRest As String = Mid(Replace(TextToPrint, vbCr & vbLf, vbLf), nMOdPrintPos + 1)
         Dim fmt As New StringFormat(StringFormatFlags.LineLimit)
-        e.Graphics.MeasureString(svRest, PrinterFont, e.MarginBounds.Size, fmt, nChars, nLines)
-        e.Graphics.DrawString(Left(svRest, nChars), PrinterFont, Brushes.Black, e.MarginBounds, fmt)
+        ' In points (the margins come in 1/100 inch): Mono draws display units as points
+        e.Graphics.PageUnit = GraphicsUnit.Point
+        Dim rMargin As New RectangleF(e.MarginBounds.X * 0.72!, e.MarginBounds.Y * 0.72!, e.MarginBounds.Width * 0.72!, e.MarginBounds.Height * 0.72!)
+        e.Graphics.MeasureString(svRest, PrinterFont, rMargin.Size, fmt, nChars, nLines)
+        e.Graphics.DrawString(Left(svRest, nChars), PrinterFont, Brushes.Black, rMargin, fmt)
         nMOdPrintPos += nChars
         e.HasMorePages = nChars > 0 AndAlso nMOdPrintPos < Len(Replace(TextToPrint, vbCr & vbLf, vbLf))
     End Sub
