@@ -23,9 +23,11 @@ Public Module AppHarness
         Dim closer As New Thread(AddressOf AnswerMessageBoxes)
         closer.IsBackground = True
         closer.Start()
-        WaitFor(Function() FindForm("frmMain") IsNot Nothing AndAlso FindForm("frmMain").Visible, 60000)
+        ' SetInitialValues, near the end of frmMain's Load, sets up the new macro
+        WaitFor(Function() Recorder.GlobVariable.bGLObMKRStartedOrNewMacro AndAlso FindForm("frmMain") IsNot Nothing, 60000)
         MainForm = FindForm("frmMain")
         Assert.NotNull(MainForm)
+        OnUI(Sub() Application.DoEvents())
     End Sub
 
     Public Function FindForm(ByVal typeName As String) As Form
