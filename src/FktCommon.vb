@@ -27,9 +27,10 @@ Friend Module FktCommon
         SaveSetting(APP_REG_NAME, p_Section, p_Key, CStr(p_Value))
     End Sub
 
-    ' Replaces p_Find by p_Replace in p_Text, all occurrences or the first one only.
+    ' Replaces p_Find by p_Replace in p_Text, all occurrences or the first one only. An empty text
+    ' stays "" (Replace would give Nothing, which WriteLine writes as an error field under Mono).
     Public Sub ReplaceText(ByRef p_Text As String, ByVal p_Find As String, ByVal p_Replace As String, ByVal p_bAll As Boolean)
-        If p_Text Is Nothing OrElse p_Find = "" Then Exit Sub
+        If p_Text = "" OrElse p_Find = "" Then Exit Sub
         If p_bAll Then
             p_Text = Replace(p_Text, p_Find, p_Replace)
         Else
