@@ -9,7 +9,8 @@ Friend Class frmAbout
         ' than from its earlier value.
         frmMain.TopMost = False
 
-        ' Blocks until cmdClose hides the form.
+        ' Blocks until cmdClose closes the form (Close, not Hide: Mono enables the other forms again only
+        ' when a dialog closes).
         Me.ShowDialog()
 
         If bGLObAlwaysOnTop Then
@@ -20,7 +21,7 @@ Friend Class frmAbout
     End Sub
 
     Private Sub cmdClose_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdClose.Click
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub frmAbout_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
