@@ -253,11 +253,11 @@ Partial Friend Class frmMain
     Private Sub UpdateToolbar(ByRef p_bCanEdit As Boolean, ByRef p_bIsInEditor As Boolean, ByRef p_bRunOnly As Boolean)
         Dim I As Integer
 
-        ' In run-only mode, item 0 keeps its current state because the loop starts at 1. Only
-        ' Open, Replay and, while playing, Stop are switched on afterwards.
+        ' In run-only mode every item is switched off first. Only Open, Replay and, while
+        ' playing, Stop are switched on afterwards.
         If p_bRunOnly Then
             '----------------------------------------
-            For I = 1 To theToolbar.Items.Count - 1
+            For I = 0 To theToolbar.Items.Count - 1
                 theToolbar.Items(I).Enabled = False
             Next I
 

@@ -302,7 +302,7 @@ PROC_ERR:
         ' From here on, errors are no longer caught and go to the caller.
         On Error GoTo 0
 
-        If f_VarString9 = "#TRUE#" Then
+        If f_VarString9 = "#TRUE#" Or f_VarString9 = "1" Then
             f_VarString9 = "1"
         Else
             f_VarString9 = "0"
