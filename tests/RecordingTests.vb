@@ -263,10 +263,12 @@ Public Class RecordingTests
         Assert.Equal(svMacro, OnUI(Function() Main.txtFilename.Text))
         Assert.StartsWith("{{' Sample macro", Code())
         ' The hot key also replays the macro: its message box shows, then the editor mode is back
+        Assert.True(WaitFor(Function()
+                                SyncLock Messages
+                                    Return Messages.Exists(Function(m) m.Contains("This is the sample macro."))
+                                End SyncLock
+                            End Function, 15000))
         Assert.True(WaitFor(Function() FrmMainMode(0).Equals(Field("MOdFormMode")), 15000))
-        SyncLock Messages
-            Assert.Contains(Messages, Function(m) m.Contains("This is the sample macro."))
-        End SyncLock
     End Sub
 
     <Fact>
