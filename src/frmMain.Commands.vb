@@ -271,23 +271,9 @@ Partial Friend Class frmMain
     ' (from the second "{{" on) like the other helpers. False when the macro stops there (then
     ' p_bGotoEnde is set) or a read loop ends.
     Private Function CommandArgs(ByRef p_svCmd As String, ByRef p_KeyFlag As Boolean, ByRef p_bGotoEnde As Boolean) As Boolean
-        Dim nPos As Integer
-        Dim svTail As String
-
         LogWrite(1, p_svCmd & svMOdCommentForLog, False)
         p_KeyFlag = False
-        nPos = InStr(3, p_svCmd, "{{")
-        If nPos <> 0 Then
-            svTail = Trim(Mid(p_svCmd, nPos))
-            ParseLine(svTail)
-            If bMOdAbortFlag Then
-                bGLObMasterFlag = False
-                p_bGotoEnde = True
-                Return False
-            End If
-            If bMOdEndReadLoop Then Return False
-            p_svCmd = Mid(p_svCmd, 1, nPos - 1) & svTail
-        End If
+        If Not ParseArguments(p_svCmd, p_bGotoEnde) Then Return False
         LogWrite(2, p_svCmd, True)
         Return True
     End Function

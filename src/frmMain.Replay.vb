@@ -243,7 +243,7 @@ LABEL_StartFailed:
                 SendKeys.SendWait(p_svCmd)
             End If
         Catch ex As ArgumentException
-            ReplayError(Lang(446) & p_svCmd & vbCr & Lang(465), p_bGotoEnde)
+            CommandError(Lang(446) & p_svCmd & vbCr & Lang(465), p_bGotoEnde)
         End Try
     End Sub
 
@@ -260,7 +260,7 @@ LABEL_StartFailed:
                 svArg = CommandArgument(p_svCmd, If(p_svCmdSmall Like "{{goto*", 7, 8))
                 nLine = FindLabel(svArg)
                 If nLine = 0 Then
-                    ReplayError(Lang(463) & svArg, p_bGotoEnde)
+                    CommandError(Lang(463) & svArg, p_bGotoEnde)
                 Else
                     If p_svCmdSmall Like "{{gosub*" Then MOdGosubLines.Push(MOdCommCount)
                     ' The loop goes on after the label
@@ -268,7 +268,7 @@ LABEL_StartFailed:
                 End If
             Case p_svCmdSmall Like "{{return*"
                 If MOdGosubLines.Count = 0 Then
-                    ReplayError(Lang(964), p_bGotoEnde)
+                    CommandError(Lang(964), p_bGotoEnde)
                 Else
                     MOdCommCount = MOdGosubLines.Pop()
                 End If
@@ -398,16 +398,6 @@ LABEL_StartFailed:
         Return 0
     End Function
 
-    ' Shows an error of the running line, marks the line with "===>> " and ends the macro
-    Private Sub ReplayError(ByVal p_svText As String, ByRef p_bGotoEnde As Boolean)
-        SetForegroundWindow(hMOdWinHdlKeyRec)
-        Beep()
-        MsgBox(p_svText & vbCr & vbCr & Lang(427))
-        PlacePointerInMacroWindow(1, 1, 1, 1, False)
-        bGLObMasterFlag = False
-        p_bGotoEnde = True
-    End Sub
-
     ' {{LoadMacro: loads the macro and runs it; after {{Master} the master goes on with its next
     ' line, else the macro that loaded it ends
     Private Sub LoadMacro(ByVal p_svFile As String, ByRef p_bGotoEnde As Boolean)
@@ -422,7 +412,7 @@ LABEL_StartFailed:
         Dim bEnde As Boolean
 
         If Not FileExist(p_svFile) Then
-            ReplayError(Lang(450) & p_svFile & " " & Lang(451), p_bGotoEnde)
+            CommandError(Lang(450) & p_svFile & " " & Lang(451), p_bGotoEnde)
             Exit Sub
         End If
         If bGLObVarFileWrittenInRAM Then PutRAMVariablesToFile()
@@ -470,7 +460,7 @@ LABEL_StartFailed:
         End If
         aParts = Split(svRest, svSep)
         If svSep = "" Or aParts.Length < 2 Or aParts.Length > 3 Then
-            ReplayError(Lang(428) & vbCr & Lang(438) & p_svCmd, p_bGotoEnde)
+            CommandError(Lang(428) & vbCr & Lang(438) & p_svCmd, p_bGotoEnde)
             Exit Sub
         End If
         bMOdIfFlag = True
@@ -505,7 +495,7 @@ LABEL_StartFailed:
 
         nPos = FindOperator(p_svCond, {"<>", "<=", ">=", "=", "<", ">"}, svOp)
         If nPos = 0 Then
-            ReplayError(Lang(428) & vbCr & Lang(429) & p_svCond, p_bGotoEnde)
+            CommandError(Lang(428) & vbCr & Lang(429) & p_svCond, p_bGotoEnde)
             Return False
         End If
         svLeft = IfValue(Strings.Left(p_svCond, nPos - 1), p_bGotoEnde)
@@ -574,6 +564,6 @@ LABEL_StartFailed:
         If InStr(svCond, "{{importnextline") Then svText = Lang(564) & " " & MOdImportProgramName
         If InStr(svCond, "{{findpattern") Then svText = Lang(890)
         If InStr(svCond, "{{clipboard") Then svText = Lang(430)
-        ReplayError(svText, p_bGotoEnde)
+        CommandError(svText, p_bGotoEnde)
     End Sub
 End Class
