@@ -13,7 +13,6 @@ Partial Friend Class frmMain
     ''' used. {{WaitForScreenChange gives only an answer, so it belongs into an {{If.
     ''' </summary>
     Public Sub AuslagerungPattern(ByRef p_svCmd As String, ByRef p_svCmdSmall As String, ByRef p_KeyFlag As Boolean, ByRef p_bGotoEnde As Boolean)
-        Dim bRetc As Boolean
 
         If InStr(p_svCmdSmall, "{{findpattern") = 1 Then
             LogWrite(1, p_svCmd & svMOdCommentForLog, True)
@@ -33,12 +32,7 @@ Partial Friend Class frmMain
 
         If InStr(p_svCmdSmall, "{{waitforscreenchange") = 1 Then
             LogWrite(1, p_svCmd & svMOdCommentForLog, True)
-            bRetc = SetForegroundWindow(hMOdWinHdlKeyRec)
-            Beep()
-            MsgBox(Lang(594) & vbCr & "'" & p_svCmd & "'" & vbCr & vbCr & Lang(427))
-            PlacePointerInMacroWindow(1, 1, 1, 1, False)
-            GlobVariable.bGLObMasterFlag = False
-            p_bGotoEnde = True
+            CommandError(Lang(594) & vbCr & "'" & p_svCmd & "'", p_bGotoEnde)
             p_KeyFlag = False
         End If
     End Sub
