@@ -441,7 +441,7 @@ LabelStartX5:
         v_CaptureString = ""
         v_capture = New Bitmap(v_recSize, v_recSize)
         Using g As Graphics = Graphics.FromImage(v_capture)
-            g.CopyFromScreen(pMOdPoint, System.Drawing.Point.Empty, New Size(v_recSize, v_recSize))
+            CopyScreenSquare(g, pMOdPoint, v_recSize)
         End Using
 
         v_CaptureString = ""
@@ -511,7 +511,7 @@ LabelStartX5:
             If p_iRecSize < 1 Then p_iRecSize = 1
             Dim v_capture As Bitmap = New Bitmap(p_iRecSize, p_iRecSize)
             Using g As Graphics = Graphics.FromImage(v_capture)
-                g.CopyFromScreen(v_iStartMousePos, System.Drawing.Point.Empty, New Size(p_iRecSize, p_iRecSize))
+                CopyScreenSquare(g, v_iStartMousePos, p_iRecSize)
             End Using
 
             For xloop = 0 To p_iRecSize - 1
@@ -539,7 +539,7 @@ LabelStartX5:
 
             Dim capture As Bitmap = New Bitmap(p_iRecSize, p_iRecSize)
             Using g As Graphics = Graphics.FromImage(capture)
-                g.CopyFromScreen(v_iStartMousePos, System.Drawing.Point.Empty, New Size(p_iRecSize, p_iRecSize))
+                CopyScreenSquare(g, v_iStartMousePos, p_iRecSize)
             End Using
 
             v_CaptureString = ""
@@ -601,7 +601,7 @@ LabelStartX5:
 
         Dim v_capture2 As Bitmap = New Bitmap(p_iRecSize, p_iRecSize)
         Using g2 As Graphics = Graphics.FromImage(v_capture2)
-            g2.CopyFromScreen(v_iStartMousePos, System.Drawing.Point.Empty, New Size(p_iRecSize, p_iRecSize))
+            CopyScreenSquare(g2, v_iStartMousePos, p_iRecSize)
         End Using
 
         v_CaptureString = ""

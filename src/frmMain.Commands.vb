@@ -233,10 +233,17 @@ Partial Friend Class frmMain
         ElseIf InStr(p_svCmdSmall, "{{waitfortime") = 1 Then
             If CommandArgs(p_svCmd, p_KeyFlag, p_bGotoEnde) Then WaitForTime((p_svCmd), bEnde)
 
-            'Variables: the handlers read name and value from the command
-        ElseIf InStr(p_svCmdSmall, "{{setvar") = 1 Then
+            ' {{SetIEFocus gives only an answer, so it belongs into an {{If.
+        ElseIf InStr(p_svCmdSmall, "{{setiefocus") = 1 Then
+            LogWrite(1, p_svCmd & svMOdCommentForLog, True)
+            CommandError(Lang(717) & vbCr & "'" & p_svCmd & "'", p_bGotoEnde)
+            p_KeyFlag = False
+
+            'Variables: the handlers read name and value from the command; one without a name
+            ' ({{SetVar}) goes on to ParseLine, whose check stops the macro
+        ElseIf InStr(p_svCmdSmall, "{{setvar") = 1 And InStr(p_svCmdSmall, "{{setvar}") <> 1 Then
             If CommandArgs(p_svCmd, p_KeyFlag, p_bGotoEnde) Then SetVar(p_svCmd, varReturnValue)
-        ElseIf InStr(p_svCmdSmall, "{{setglobvar") = 1 Then
+        ElseIf InStr(p_svCmdSmall, "{{setglobvar") = 1 And InStr(p_svCmdSmall, "{{setglobvar}") <> 1 Then
             If CommandArgs(p_svCmd, p_KeyFlag, p_bGotoEnde) Then SetGlobVar(p_svCmd, varReturnValue)
         ElseIf InStr(p_svCmdSmall, "{{setstring") = 1 Then
             If CommandArgs(p_svCmd, p_KeyFlag, p_bGotoEnde) Then SetVarString(p_svCmd, varReturnValue)

@@ -48,6 +48,8 @@ Partial Friend Class frmMain
         End If
         pPoint = New System.Drawing.Point(CInt(Val(svArgs)), CInt(Val(Mid(svArgs, InStr(svArgs, ",") + 1))))
         If pPoint.X = -1 Or pPoint.Y = -1 Then pPoint = System.Windows.Forms.Cursor.Position
+        ' Off the screen there is no pixel: -1, as GetPixel's CLR_INVALID.
+        If Not SystemInformation.VirtualScreen.Contains(pPoint) Then p_Value = "-1" : Exit Sub
 
         Using bmPixel As New Bitmap(1, 1)
             Using g As Graphics = Graphics.FromImage(bmPixel)
@@ -66,6 +68,13 @@ Partial Friend Class frmMain
             Exit Sub
         End If
         p_Value = CStr(RGB(CInt(Val(aParts(0))), CInt(Val(aParts(1))), CInt(Val(aParts(2)))))
+    End Sub
+
+    ' Copies the square of the screen at p_Point into g. Only the part on the screen is copied, the
+    ' rest stays as it is (Mono ends the program on a copy past the screen's edge).
+    Private Sub CopyScreenSquare(ByVal g As Graphics, ByVal p_Point As System.Drawing.Point, ByVal p_iSize As Integer)
+        Dim r As Rectangle = Rectangle.Intersect(New Rectangle(p_Point, New Size(p_iSize, p_iSize)), SystemInformation.VirtualScreen)
+        If r.Width > 0 And r.Height > 0 Then g.CopyFromScreen(r.X, r.Y, r.X - p_Point.X, r.Y - p_Point.Y, r.Size)
     End Sub
 
     ' A missing comma stops the macro as ParseLine does for its own commands.

@@ -306,6 +306,13 @@ Public Class CommandTests
         Assert.True(Marked("{{DivVarA 0"))
     End Sub
 
+    <Fact>
+    Public Sub LoneSetIEFocusLineStopsTheMacro()
+        Assert.True(RunLine("{{SetIEFocus}"))
+        Assert.True(Message(Translation.Lang(717)))
+        Assert.True(Marked("{{SetIEFocus}"))
+    End Sub
+
     ' A variable file locked by another recorder for more than 500 polls stops the macro
     <Fact>
     Public Sub LockedGlobalVariableFileStopsTheMacro()

@@ -113,4 +113,16 @@ Public Class PatternTests
         Assert.StartsWith(Recorder.Translation.Lang(594), Messages.Last())
     End Sub
 
+    <Fact>
+    Public Sub ReadsPastTheScreensEdgeKeepToTheScreen()
+        EditorWith("", 0)
+        Assert.Equal("-1", Parsed("{{GetPixel 2000,2000}"))
+        ' the 15x15 square at the corner runs off the screen
+        Dim rScreen = Screen.PrimaryScreen.Bounds
+        Xdo("mousemove " & rScreen.Right - 5 & " " & rScreen.Bottom - 4)
+        Assert.Equal("0", Parsed("{{WaitForScreenChange 1,15,2}"))
+        Assert.False(UI(Function() Replay("{{PrepareScreenChange}")))
+        Assert.Equal("0", Parsed("{{WaitForScreenChange 1,15,1}"))
+    End Sub
+
 End Class

@@ -136,6 +136,15 @@ Public Class ReplayTests
     End Sub
 
     <Fact>
+    Public Sub SetVarWithoutANameStopsTheMacro()
+        SaveMacro("setvar", "a" & vbLf & "{{SetVar} 5" & vbLf & "b", 1)
+        Run(Main.mnuExecuteReplay)
+        Assert.Contains("===>> {{SetVar} 5", OnUI(Function() Main.txtMacroCode.Text))
+        Assert.Equal(Recorder.Translation.Lang(680), Messages.Single())
+        Assert.True(WaitFor(Function() Typed = "a", 3000), Typed)
+    End Sub
+
+    <Fact>
     Public Sub MasterRunsItsLoadedMacrosInTurn()
         Dim one = SaveMacro("one", "one", 2)
         Dim two = SaveMacro("two", "{{SetVarTwo} 2" & vbLf & "two", 1)
