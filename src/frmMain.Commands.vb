@@ -134,7 +134,7 @@ Partial Friend Class frmMain
             ReplaceText(svText, "#emptyX5#", "", True)
             If InStr(p_svCmdSmall, "{{writelinetofile") = 1 Then svText = svText & vbCrLf
             Try
-                IO.File.AppendAllText(svTemp, svText, System.Text.Encoding.Default)
+                IO.File.AppendAllText(svTemp, svText)
             Catch ex As Exception
                 CommandError("'" & svTemp & Lang(474) & p_svCmd, p_bGotoEnde)
             End Try

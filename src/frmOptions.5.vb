@@ -600,7 +600,7 @@ Partial Friend Class frmOptions
         'The Eval3 function is also used to interpret these numbers to key and button presses, by including
         'the shift, alt and ctrl characters at the numbers 18, 19 and 20.
         'In windows, the ALT key is called the MENU key
-        'Code page ISO 8859-1 (ANSI), latin1, windows-1252
+        'Code page UTF-8, as FileOpen reads it under Mono
         On Error GoTo open_error
         FileOpen(sngFile, p_Filename, OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1)
         On Error GoTo 0

@@ -218,6 +218,14 @@ Public Class CommandTests
         Assert.True(Marked("{{FileAttrib " & W("none")))
     End Sub
 
+    ' A new file of {{WriteLineToFile has no byte-order mark before its text
+    <Fact>
+    Public Sub WrittenLineIsImportedAsWritten()
+        RunLine("{{WriteLineToFile " & W("anna.txt") & " | anna")
+        RunLine("{{ImportFile " & W("anna.txt"))
+        Assert.Equal("anna", Parse("{{DoImport}"))
+    End Sub
+
     <Fact>
     Public Sub KeyCommandsPressKeysAndSetModes()
         Dim pressed As New List(Of Keys)

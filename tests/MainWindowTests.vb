@@ -121,6 +121,19 @@ Public Class MainWindowTests
         NewMacro()
     End Sub
 
+    ' Quotes are stored and shown as the quotation mark of the keyboard file (å)
+    <Fact>
+    Public Sub QuotedTextIsStoredWithTheQuotationMarkAndReopened()
+        NewMacro()
+        OnUI(Sub() M.txtMacroCode.Text = "say ""hi""")
+        OnUI(Sub() M.SAVE_TEMPORARY.PerformClick())
+        NewMacro()
+        OnUI(Sub() M.mnuLoadTemp.PerformClick())
+        Assert.Equal("say åhiå", OnUI(Function() M.txtMacroCode.Text))
+        Assert.StartsWith("""say åhiå""", File.ReadAllText(GlobVariable.svGLObFilename))
+        NewMacro()
+    End Sub
+
     <Fact>
     Public Sub ChangedMacroAsksBeforeExitAndNew()
         NewMacro()

@@ -134,6 +134,26 @@ Public Class RecordingTests
         Assert.True(WaitFor(Function() Clicks = 2, 5000))
     End Sub
 
+    <Fact>
+    Public Sub GermanKeyboardFileRecordsUmlauts()
+        ShowTarget()
+        FktCommon.AppSaveSetting("Language", "LangFile", "German.lng")
+        OnUI(Sub()
+                 Options.RestoreGlobalsFromRegistry()
+                 Main.txtMacroCode.Text = ""
+                 Main.INSERT_RECORD.PerformClick()
+             End Sub)
+        ' the keys of the virtual key codes that ü ä ö have on a German keyboard (186, 222, 192)
+        X("key semicolon apostrophe grave")
+        Dim bOk = WaitFor(Function() Code().EndsWith("üäö"), 5000)
+        FktCommon.AppSaveSetting("Language", "LangFile", "English.lng")
+        OnUI(Sub()
+                 Main.INSERT_RECORD.PerformClick()
+                 Options.RestoreGlobalsFromRegistry()
+             End Sub)
+        Assert.True(bOk, Code())
+    End Sub
+
     Private Shared Function FrmMainMode(ByVal n As Integer) As Object
         Return [Enum].ToObject(GetType(frmMain.FormModeT), n)
     End Function
