@@ -145,8 +145,9 @@ Public Class frmAskNew
 
   Private Sub frmAskNew_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
     ' position and size
-    Me.Width = AppGetSettingLong("Startup", "WidthAskFormV7", 0)
-    Me.Height = AppGetSettingLong("Startup", "HeightAskFormV7", 0)
+    ' Where nothing is stored yet the designed size stays (Mono cannot set a size of 0).
+    Me.Width = AppGetSettingLong("Startup", "WidthAskFormV7", Me.Width)
+    Me.Height = AppGetSettingLong("Startup", "HeightAskFormV7", Me.Height)
     Me.Top = AppGetSettingLong("Startup", "TopAskFormV7", 100)
     Me.Left = AppGetSettingLong("Startup", "LeftAskFormV7", 100)
 

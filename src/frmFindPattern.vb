@@ -19,7 +19,8 @@ Friend Class frmFindPattern
 	
 	Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
 		
-		Me.Hide()
+		' Close, not Hide: Mono enables the main window again only when a dialog closes.
+		Me.Close()
         If bGLObAlwaysOnTop Then
             frmMain.TopMost = True
         Else

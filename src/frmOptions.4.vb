@@ -195,7 +195,8 @@ Partial Friend Class frmOptions
         ' what was stored.
         SaveControlsInRegistry()
         RestoreGlobalsFromRegistry()
-        Me.Hide()
+        ' Close, not Hide: Mono enables the main window again only when a dialog closes.
+        Me.Close()
 
     End Sub
 

@@ -306,6 +306,33 @@ Public Class CommandTests
         Assert.True(Marked("{{DivVarA 0"))
     End Sub
 
+    ' On a new install (no size stored yet) each {{Ask shows its dialog and keeps its answer
+    <Fact>
+    Public Sub AskShowsItsDialogEachTimeAndKeepsTheAnswers()
+        For Each key In {"WidthAskFormV7", "HeightAskFormV7"}
+            If GetSetting("MouseAndKeyRecorder", "Startup", key) <> "" Then DeleteSetting("MouseAndKeyRecorder", "Startup", key)
+        Next
+        Dim answers = {"one", "two"}
+        For i = 0 To 1
+            Dim line = "{{Ask" & i + 1 & "} Answer?"
+            Dim ask = Threading.Tasks.Task.Run(Function() RunLine(line, "AuslagerungSepAndOthers"))
+            Assert.True(WaitFor(Function() FindForm("frmAskNew") IsNot Nothing AndAlso FindForm("frmAskNew").Visible, 10000), String.Join("|", Messages))
+            Dim f = CType(FindForm("frmAskNew"), frmAskNew)
+            Dim answer = answers(i)
+            OnUI(Sub()
+                     f.txtAskAnswer.Text = answer
+                     f.cmdOK.PerformClick()
+                 End Sub)
+            Assert.False(ask.Result)
+        Next
+        Assert.True(OnUI(Function() Main.Enabled))
+        Dim svAnswer As String = Nothing
+        For i = 0 To 1
+            RunLine("{{WriteAsk" & i + 1 & "}", "AuslagerungSepAndOthers", svAnswer)
+            Assert.Equal(answers(i), svAnswer)
+        Next
+    End Sub
+
     ' A variable file locked by another recorder for more than 500 polls stops the macro
     <Fact>
     Public Sub LockedGlobalVariableFileStopsTheMacro()

@@ -98,6 +98,17 @@ Public Class OptionsTests
         Assert.Equal(10.0F, OnUI(Function() Main.txtMacroCode.Font.Size))
     End Sub
 
+    <Fact>
+    Public Sub OKTwiceKeepsTheSettingAndLeavesTheMainWindowUsable()
+        For Each size In {"12", "10"}
+            Dim opt = OpenOptions()
+            OnUI(Sub() opt.cbxFontSize.SelectedIndex = opt.cbxFontSize.FindStringExact(size))
+            CloseWith(opt, opt.cmdOK)
+            Assert.True(WaitFor(Function() OnUI(Function() Main.Enabled), 5000))
+            Assert.Equal(size, GetSetting(APP, "Editor", "Font"))
+        Next
+    End Sub
+
     Private Shared Function Settings() As String
         Dim s As New List(Of String)
         For Each section In {"Editor", "Startup", "Replay", "Hotkeys", "Language"}

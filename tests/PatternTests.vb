@@ -32,7 +32,8 @@ Public Class PatternTests
 
         Recorder.GlobVariable.svGLObFilename = svDir & "/pattern.krc"
         Thread.Sleep(1000) ' the window painted
-        Dim rTab = UI(Function() Main.theTab.RectangleToScreen(Main.theTab.GetTabRect(1)))
+        ' (a tab not selected: the selected one shows a focus frame while the tabs have the focus)
+        Dim rTab = UI(Function() Main.theTab.RectangleToScreen(Main.theTab.GetTabRect(2)))
         MainForm.BeginInvoke(Sub() Main.mnuFindPattern.PerformClick())
         Assert.True(WaitFor(Function() FindForm("frmFindPattern") IsNot Nothing AndAlso FindForm("frmFindPattern").Visible, 5000))
         Dim dialog = FindForm("frmFindPattern")
@@ -45,6 +46,7 @@ Public Class PatternTests
         UI(Sub() CType(dialog.Controls("cmdOK"), Button).PerformClick())
         Dim svLine = "{{FindPattern 1," & rTab.X + 4 & "," & rTab.Y + 4 & ",200,100,0}"
         Assert.True(WaitFor(Function() EditorText() = svLine & vbLf, 10000))
+        Assert.True(WaitFor(Function() UI(Function() Main.Enabled), 5000))
         Dim aColours = File.ReadAllLines(svDir & "/pattern_FP_1.fpd")
         Assert.Equal(1 + 15 * 15, aColours.Length)
 
