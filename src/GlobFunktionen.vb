@@ -42,6 +42,15 @@ ErrorOpenFileInMSWrite:
         MsgBox(Translation.Lang(390) & p_Filename)
 
     End Sub
+    ' Opens a web link with the system's URL opener. Under Mono 6 Process.Start of a URL throws
+    ' (it no longer hands URLs on), so xdg-open is started with it then.
+    Public Sub OpenURL(ByVal p_URL As String)
+        Try
+            System.Diagnostics.Process.Start(p_URL)
+        Catch
+            System.Diagnostics.Process.Start("xdg-open", p_URL)
+        End Try
+    End Sub
     Public Sub OpenFileInNotepad(ByRef p_Filename As String)
 
         Dim svShell As String

@@ -35,7 +35,7 @@ Friend Class frmAbout
 
     Private Sub lblURL_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblURL.LinkClicked
         ' Label text doubles as the link target; rewording it changes what opens.
-        System.Diagnostics.Process.Start(lblURL.Text)
+        OpenURL(lblURL.Text)
     End Sub
 
 End Class

@@ -22,7 +22,7 @@ Friend Class frmLicenseOrdering
     End Sub
 	Private Sub lblHyperLinkMKR_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblHyperLinkMKR.LinkClicked
         ' Opens the label text, which is also what gets copied.
-        System.Diagnostics.Process.Start(lblHyperLinkMKR.Text)
+        OpenURL(lblHyperLinkMKR.Text)
 
     End Sub
 End Class

@@ -243,6 +243,26 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub WebLinksReachTheUrlOpenerAndTheProgramGoesOn()
+        NewMacro()
+        Dim opener = StandIn("xdg-open")
+        For Each item In {M.mnuHelpOrderLicence, M.mnuInfo}
+            M.BeginInvoke(New Action(AddressOf item.PerformClick))
+            Dim dialogName = If(item Is M.mnuInfo, "frmAbout", "frmLicenseOrdering")
+            Assert.True(WaitFor(Function() FindForm(dialogName) IsNot Nothing AndAlso FindForm(dialogName).Visible, 5000))
+            Dim dialog = FindForm(dialogName)
+            Dim link = CType(dialog.Controls.Find(If(item Is M.mnuInfo, "lblURL", "lblHyperLinkMKR"), True)(0), LinkLabel)
+            Threading.Thread.Sleep(500)
+            Dim p = OnUI(Function() link.PointToScreen(New Drawing.Point(5, link.Height \ 2)))
+            Xdotool("mousemove " & p.X & " " & p.Y & " click 1")
+            Assert.True(WaitFor(Function() File.ReadAllText(opener & ".log").Contains(link.Text), 5000))
+            OnUI(Sub() dialog.Close())
+            Assert.True(WaitFor(Function() Not dialog.Visible AndAlso OnUI(Function() M.Enabled), 5000))
+        Next
+        NewMacro()
+    End Sub
+
+    <Fact>
     Public Sub TabsKeepMenusInStepAndRunOnlyRefusesNewAndTheEditor()
         NewMacro()
         OnUI(Sub() M.theTab.SelectedIndex = 1)
