@@ -45,7 +45,7 @@ Friend Module SendKbdInput
         Next
     End Sub
 
-    Private Function KeyOfChar(ByVal ch As Char, ByRef vk As Short, ByRef shift As Boolean) As Boolean
+    Friend Function KeyOfChar(ByVal ch As Char, ByRef vk As Short, ByRef shift As Boolean) As Boolean
         shift = False
         Select Case ch
             Case "a"c To "z"c
