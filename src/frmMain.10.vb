@@ -131,7 +131,7 @@ Fehler1:
             i = k + 1
         Next X
         k = InStr(i, MOdText, vbLf) ' Find next newline.
-        If k = 0 Then k = i
+        If k = 0 Then k = Len(MOdText) + 1
         sSaveLine = Mid(MOdText, i, k - i)
         TextinTxtbox = TextinTxtbox & "===>> " & sSaveLine & vbCrLf
 
@@ -160,8 +160,10 @@ Fehler1:
             If bMOdAbortFlag Then Exit Sub
             i = k + 1
         Loop
+        TextinTxtbox = TextinTxtbox & Mid(MOdText, i)
 
         txtMacroCode.Text = TextinTxtbox
+        txtMacroCode.ClearUndo()
 
         GlobVariable.intGLObMarkerPosition = MOdCommCount - 1
 

@@ -549,6 +549,7 @@ Partial Friend Class frmMain
         MOdText = ""
         'Macrocode (Header)------------------
         txtMacroCode.Text = CodeGetHeader()
+        txtMacroCode.ClearUndo()
 
         ' The caret is placed after the header so that typing continues below it.
         txtMacroCode.SelectionStart = Len(txtMacroCode.Text)
@@ -797,8 +798,9 @@ Partial Friend Class frmMain
             lLoc_OldSelLength = (txtMacroCode.SelectionStart + txtMacroCode.SelectionLength + 1)
             lLoc_ControlText = lLoc_ControlText & Mid(txtMacroCode.Text, lLoc_OldSelLength)
             txtMacroCode.Text = lLoc_ControlText
+            txtMacroCode.ClearUndo()
             '################################################
-            txtMacroCode.SelectionStart = lLoc_OldSelStart
+            txtMacroCode.Select(lLoc_OldSelStart, 0)
             '################################################
 
             '----------

@@ -106,7 +106,7 @@ Partial Friend Class frmMain
 
 Store:
         ' Insert Cr Lf into last line of editor
-        If VB.Right(txtMacroCode.Text, 1) = vbCr Then txtMacroCode.Text = txtMacroCode.Text & vbLf
+        If VB.Right(txtMacroCode.Text, 1) = vbCr Then txtMacroCode.Text = txtMacroCode.Text & vbLf : txtMacroCode.ClearUndo()
 
         If f_MacrosWithQuotation Then
             ' Replace previous patch, so that macro code is look just as it should look in the macro file.
@@ -114,6 +114,7 @@ Store:
             ' WriteLine puts each string in double quotes, so quotation marks inside the macro
             ' code are swapped for svGLObQuotationMark before writing.
             txtMacroCode.Text = Replace(txtMacroCode.Text, """", svGLObQuotationMark)
+            txtMacroCode.ClearUndo()
         End If
 
         ' Set description and start app/switch window settings
@@ -154,7 +155,7 @@ Store:
 
         SetStatusTextInfo(Lang(505))
         f_ReturnValue = True
-        If f_MacrosWithQuotation Then txtMacroCode.SelectionStart = f_Savepoint
+        If f_MacrosWithQuotation Then txtMacroCode.Select(f_Savepoint, 0)
         ' Temporary files are kept out of the recent files list.
         If Not p_bTemporary Then RecentFilesAdd(p_Filename)
 
@@ -280,10 +281,10 @@ PROC_ERR:
             End If
         End If
 
-        ' All line-end variants are reduced to a single CR. CR LF is parked first so one break
+        ' All line-end variants are reduced to a single LF. CR LF is parked first so one break
         ' stays one break. The paired patterns come before the single-character ones, so this
-        ' order decides how many breaks remain. For example "a" CR LF "b" LF "c" becomes "a" CR
-        ' "b" CR "c".
+        ' order decides how many breaks remain. For example "a" CR LF "b" LF "c" becomes "a" LF
+        ' "b" LF "c".
         ReplaceText(f_DummyString, vbCrLf, "#Tmp15mark7o#", True)
         ReplaceText(f_DummyString, vbCr & vbCrLf, "#Tmp15mark7o#", True)
         ReplaceText(f_DummyString, vbCr & vbCr, "#Tmp15mark7o#", True)
@@ -292,7 +293,7 @@ PROC_ERR:
         ReplaceText(f_DummyString, vbCrLf & vbLf, "#Tmp15mark7o#", True)
         ReplaceText(f_DummyString, vbLf, "#Tmp15mark7o#", True)
         ReplaceText(f_DummyString, vbCr, "#Tmp15mark7o#", True)
-        ReplaceText(f_DummyString, "#Tmp15mark7o#", vbCr, True)
+        ReplaceText(f_DummyString, "#Tmp15mark7o#", vbLf, True)
 
         ' The delay must be a non-empty number. Otherwise the file is reported as invalid and the
         ' editor fields are left as they were.
@@ -344,6 +345,7 @@ PROC_ERR:
 
         txtLoop.Text = f_VarString11
         txtMacroCode.Text = f_DummyString
+        txtMacroCode.ClearUndo()
         MOdText = f_DummyString
         txtStartDay.Text = f_VarString3
         txtStartHour.Text = f_VarString4

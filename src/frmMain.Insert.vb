@@ -12,14 +12,14 @@ Partial Friend Class frmMain
     ''' (bMOdERecModeAppend). p_bLineFlag: text stands before that place on its line
     ''' (CodeCalculateOldVars reads it from the caret); afterwards True when p_Text left its line
     ''' open. p_bOwnLine: p_Text is a line of its own (a command): it begins a new line after text
-    ''' and ends its line unless a line break follows. p_bFocus: the insert comes from the editor,
-    ''' not from recording in another window, so the editor gets the focus back.
+    ''' and ends its line (from the editor: unless a line break follows). p_bFocus: the insert comes
+    ''' from the editor, not from recording in another window, so the editor gets the focus back.
     ''' </summary>
     Private Sub CodeInsert(ByVal p_Text As String, ByRef p_bLineFlag As Boolean, ByVal p_bOwnLine As Boolean, ByVal p_bFocus As Boolean)
         Dim nPos As Integer = CodeInsertPos()
 
         If p_bOwnLine And p_bLineFlag Then p_Text = vbLf & p_Text
-        If p_bOwnLine And Not Mid(txtMacroCode.Text, nPos + 1, 1) Like "[" & vbCrLf & "]" Then p_Text &= vbLf
+        If p_bOwnLine And Not (p_bFocus And Mid(txtMacroCode.Text, nPos + 1, 1) Like "[" & vbCrLf & "]") Then p_Text &= vbLf
         txtMacroCode.Select(nPos, 0)
         txtMacroCode.SelectedText = p_Text
         p_bLineFlag = Not p_bOwnLine
@@ -82,6 +82,7 @@ Partial Friend Class frmMain
         Dim bEnde, bRetc As Boolean
         Dim svTol As String = "," & frmOptions.nMOdFocusTolerance
 
+        bMOdAbortFlag = False
         MySleep(frmOptions.nMOdF2Delay, p_StatusText)
         CheckFocus(svMeasure, bEnde)
         bRetc = SetForegroundWindow(hMOdWinHdlKeyRec)

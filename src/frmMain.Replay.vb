@@ -85,6 +85,7 @@ Partial Friend Class frmMain
         If InStr(txtMacroCode.Text, "===>> ") <> 0 Then
             bWasDirty = bGLObDirty
             txtMacroCode.Text = Replace(txtMacroCode.Text, "===>> ", "")
+            txtMacroCode.ClearUndo()
             If Not bWasDirty Then SetFormUnDirty()
         End If
 
@@ -122,7 +123,7 @@ Partial Friend Class frmMain
         Dim svLine As String
         Dim svImport As String
 
-        ' One line break for all (the editor keeps the CR of OpenFile on Mono)
+        ' One line break for all
         MOdText = Replace(Replace(txtMacroCode.Text, vbCrLf, vbLf), vbCr, vbLf)
         MOdLines = Split(MOdText, vbLf)
         MOdCommCount = 0

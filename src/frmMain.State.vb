@@ -65,9 +65,9 @@ Partial Friend Class frmMain
         UpdateForm()
     End Sub
 
-    ' The text of a new macro
+    ' The text of a new macro: a comment line with the date and time
     Private Function CodeGetHeader() As String
-        Return ""
+        Return "{{' " & Lang(403) & " " & Now & vbLf
     End Function
 
     Private Function GetFilenameForDisplay(ByVal p_Filename As String) As String
@@ -87,7 +87,7 @@ Partial Friend Class frmMain
     Private Function RecentFilesList() As List(Of String)
         Dim lstFiles As New List(Of String)
         For Each mnuItem As ToolStripMenuItem In RecentFilesItems()
-            If mnuItem.Visible AndAlso mnuItem.Text <> "" Then lstFiles.Add(Mid(mnuItem.Text, 4))
+            If mnuItem.Available AndAlso mnuItem.Text <> "" Then lstFiles.Add(Mid(mnuItem.Text, 4))
         Next
         Return lstFiles
     End Function

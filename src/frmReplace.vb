@@ -43,6 +43,7 @@ Friend Class frmReplace
 			
 			' put the string together again
 			frmMain.txtMacroCode.Text = Mid(frmMain.txtMacroCode.Text, 1, frmMain.txtMacroCode.SelectionStart) & svTemp
+			frmMain.txtMacroCode.ClearUndo()
 			
 			' search again for the next occurance
 			frmMain.DoSearch()
@@ -61,6 +62,7 @@ Friend Class frmReplace
 		
 		' just do Replace
 		frmMain.txtMacroCode.Text = Replace(frmMain.txtMacroCode.Text, txtSearchFor.Text, txtReplaceWith.Text, 1, -1, CompareMethod.Text)
+		frmMain.txtMacroCode.ClearUndo()
 		
 		' set form dirty flag
 		frmMain.SetFormDirty()

@@ -158,6 +158,20 @@ Public Class InsertTests
         Assert.Equal("1,1,0", answers)
     End Sub
 
+    <Fact>
+    Public Sub FocusInsertAfterAStoppedMacroWaitsItsDelay()
+        EditorWith("", 0)
+        Dim options = UI(Function() Recorder.My.MyProject.Forms.frmOptions)
+        Dim nDelay = options.nMOdF2Delay
+        options.nMOdF2Delay = 1000
+        MainField("bMOdAbortFlag") = True ' as a stop leaves it
+        Dim sw = Stopwatch.StartNew()
+        UI(Sub() Main.mnuInsertCheckFocus.PerformClick())
+        options.nMOdF2Delay = nDelay
+        MainField("bMOdAbortFlag") = False
+        Assert.InRange(sw.ElapsedMilliseconds, 900, 5000)
+    End Sub
+
     Private Function Answer(ByVal p_Cmd As String) As String
         Main.ParseLine(p_Cmd)
         Return p_Cmd

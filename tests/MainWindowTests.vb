@@ -103,9 +103,43 @@ Public Class MainWindowTests
         Assert.Equal("&1 " & macroPath, OnUI(Function() M._mnuFileRecentFiles_0.Text))
         OnUI(Sub() M._mnuFileRecentFiles_0.PerformClick())
         Assert.Equal({"My macro", "True", "2", "07", "45", "3", "250", "{{' first line" & vbLf & "abc{ENTER}"},
-                     OnUI(Function() New String() {M.txtDescription.Text, CStr(M.chkStart.Checked), M.txtStartDay.Text, M.txtStartHour.Text, M.txtStartMin.Text, M.txtLoop.Text, M.txtGenDelay.Text, M.txtMacroCode.Text.Replace(vbCr, vbLf)}))
+                     OnUI(Function() New String() {M.txtDescription.Text, CStr(M.chkStart.Checked), M.txtStartDay.Text, M.txtStartHour.Text, M.txtStartMin.Text, M.txtLoop.Text, M.txtGenDelay.Text, M.txtMacroCode.Text}))
         Assert.Equal(macroPath, GlobVariable.svGLObFilename)
         NewMacro()
+    End Sub
+
+    <Fact>
+    Public Sub OpenedMacroShowsItsLinesAndIsSavedAgainWithCrLf()
+        NewMacro()
+        Dim macroPath = WriteMacro("lines.krc", "one" & vbCrLf & "two" & vbCrLf & "three")
+        M.BeginInvoke(New Action(AddressOf M.mnuFileOpen.PerformClick))
+        AnswerFileDialog(macroPath)
+        Assert.Equal({"one", "two", "three"}, OnUI(Function() M.txtMacroCode.Lines))
+        OnUI(Sub() M.mnuFileSave.PerformClick())
+        Assert.StartsWith("""one" & vbCrLf & "two" & vbCrLf & "three"",", File.ReadAllText(macroPath))
+        NewMacro()
+    End Sub
+
+    <Fact>
+    Public Sub TwoSavedMacrosAreBothInTheRecentFiles()
+        NewMacro()
+        Dim paths = {WriteMacro("recent1.krc", "{{' 1"), WriteMacro("recent2.krc", "{{' 2")}
+        For Each macroPath In paths
+            OnUI(Sub()
+                     GlobVariable.svGLObFilename = macroPath
+                     M.txtMacroCode.Text = "{{' " & macroPath
+                     M.mnuFileSave.PerformClick()
+                 End Sub)
+        Next
+        Assert.Equal({"&1 " & paths(1), "&2 " & paths(0)}, OnUI(Function() New String() {M._mnuFileRecentFiles_0.Text, M._mnuFileRecentFiles_1.Text}))
+        NewMacro()
+    End Sub
+
+    <Fact>
+    Public Sub NewMacroBeginsWithTheHeaderLineAndTheCaretBelowIt()
+        NewMacro()
+        Assert.Matches("^\{\{' " & OnUI(Function() Lang(403)) & " .*\d\d:\d\d.*\n$", OnUI(Function() M.txtMacroCode.Text))
+        Assert.Equal(OnUI(Function() M.txtMacroCode.TextLength & ",0"), OnUI(Function() M.txtMacroCode.SelectionStart & "," & M.txtMacroCode.SelectionLength))
     End Sub
 
     <Fact>
@@ -168,6 +202,43 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub UndoAfterReplaceAllTakesBackOnlyTheTyping()
+        NewMacro()
+        OnUI(Sub() M.theTab.SelectedIndex = 1)
+        TypeIntoEditor("one two three")
+        OnUI(Sub() M.mnuEditFind.PerformClick())
+        Dim r = CType(FindForm("frmReplace"), frmReplace)
+        OnUI(Sub()
+                 r.txtSearchFor.Text = "two"
+                 r.txtReplaceWith.Text = "2"
+                 r.cmdReplaceAll.PerformClick()
+                 r.cmdCancel.PerformClick()
+             End Sub)
+        TypeIntoEditor(" end")
+        OnUI(Sub() M.mnuEditUndo.PerformClick())
+        Assert.EndsWith(vbLf & "one 2 three", OnUI(Function() M.txtMacroCode.Text))
+        NewMacro()
+    End Sub
+
+    ' Types at the end of the editor's text with the keyboard, as a user does
+    Private Shared Sub TypeIntoEditor(ByVal text As String)
+        Dim svBefore = OnUI(Function() M.txtMacroCode.Text)
+        Assert.True(WaitFor(Function()
+                                OnUI(Sub()
+                                         M.Activate()
+                                         M.txtMacroCode.Focus()
+                                         M.txtMacroCode.Select(M.txtMacroCode.TextLength, 0)
+                                     End Sub)
+                                Return Xdotool("getactivewindow getwindowname").StartsWith(OnUI(Function() M.Text))
+                            End Function, 5000))
+        Dim svLines = text.Split(CChar(vbLf))
+        For i = 0 To svLines.Length - 1
+            Xdotool(If(i > 0, "key Return ", "") & "type --delay 50 """ & svLines(i).Replace("""", "\""") & """")
+        Next
+        Assert.True(WaitFor(Function() OnUI(Function() M.txtMacroCode.Text) = svBefore & text, 3000), OnUI(Function() M.txtMacroCode.Text))
+    End Sub
+
+    <Fact>
     Public Sub EditMenuUndoCutCopyPasteAndSelectAll()
         NewMacro()
         OnUI(Sub()
@@ -194,6 +265,31 @@ Public Class MainWindowTests
                  M.mnuEditUndo.PerformClick()
              End Sub)
         Assert.Equal("one", OnUI(Function() M.txtMacroCode.Text))
+        NewMacro()
+    End Sub
+
+    <Fact>
+    Public Sub CutAndSaveLeaveTheCaretWithNoSelection()
+        NewMacro()
+        Dim selection = Function() OnUI(Function() M.txtMacroCode.SelectionStart & "," & M.txtMacroCode.SelectionLength)
+        OnUI(Sub()
+                 M.theTab.SelectedIndex = 1
+                 M.txtMacroCode.Text = "one two three" & vbLf & "four five six" & vbLf & "seven"
+                 M.txtMacroCode.Select(4, 4)
+                 M.mnuEditCut.PerformClick()
+             End Sub)
+        Assert.Equal("4,0", selection())
+        ' all selected, the caret put after "say" with a click, then File > Save
+        OnUI(Sub()
+                 M.txtMacroCode.Text = "say ""hi"" there" & vbLf & "line2" & vbLf & "line3"
+                 GlobVariable.svGLObFilename = WriteMacro("quote.krc", "")
+                 M.mnuEditSelectAll.PerformClick()
+             End Sub)
+        Dim p = OnUI(Function() M.txtMacroCode.PointToScreen(M.txtMacroCode.GetPositionFromCharIndex(3)))
+        Xdotool("mousemove " & p.X & " " & p.Y + 4 & " click 1")
+        Assert.True(WaitFor(Function() selection() = "3,0", 3000), selection())
+        OnUI(Sub() M.mnuFileSave.PerformClick())
+        Assert.Equal("3,0", selection())
         NewMacro()
     End Sub
 

@@ -134,6 +134,23 @@ Public Class RecordingTests
         Assert.True(WaitFor(Function() Clicks = 2, 5000))
     End Sub
 
+    <Fact>
+    Public Sub RecordingOnAnEmptyLineBetweenTwoWritesEachRecordedLineOnItsOwn()
+        ShowTarget()
+        OnUI(Sub()
+                 Main.txtMacroCode.Text = "abc" & vbLf & vbLf & "def"
+                 Main.txtMacroCode.Select(4, 0)
+                 Main.INSERT_RECORD.PerformClick()
+             End Sub)
+        Dim p = OnButton(0)
+        X("mousemove " & p.X & " " & p.Y & " click 1")
+        X("type Hi")
+        Dim svLine = "{{MouseLeftClick " & (p.X - 700) & "," & (p.Y - OnUI(Function() Target.Top)) & ",R}"
+        Dim bOk = WaitFor(Function() Code() = "abc" & vbLf & "{{Switch RecTarget" & vbLf & svLine & vbLf & "Hi" & vbLf & "def", 5000)
+        OnUI(Sub() Main.INSERT_RECORD.PerformClick())
+        Assert.True(bOk, Code())
+    End Sub
+
     Private Shared Function FrmMainMode(ByVal n As Integer) As Object
         Return [Enum].ToObject(GetType(frmMain.FormModeT), n)
     End Function

@@ -136,6 +136,15 @@ Public Class ReplayTests
     End Sub
 
     <Fact>
+    Public Sub ErrorMarkKeepsTheLinesAfterIt()
+        For Each code In {"before error" & vbLf & "{{Goto Nowhere" & vbLf & "after error", "before error" & vbLf & "{{Goto Nowhere"}
+            SaveMacro("mark", code, 1)
+            Run(Main.mnuExecuteReplay)
+            Assert.EndsWith(code.Replace("{{Goto", "===>> {{Goto"), OnUI(Function() Main.txtMacroCode.Text.Replace(vbCrLf, vbLf).TrimEnd(CChar(vbLf))))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub MasterRunsItsLoadedMacrosInTurn()
         Dim one = SaveMacro("one", "one", 2)
         Dim two = SaveMacro("two", "{{SetVarTwo} 2" & vbLf & "two", 1)
