@@ -231,11 +231,8 @@ Public Class MainWindowTests
                                      End Sub)
                                 Return Xdotool("getactivewindow getwindowname").StartsWith(OnUI(Function() M.Text))
                             End Function, 5000))
-        Dim svLines = text.Split(CChar(vbLf))
-        For i = 0 To svLines.Length - 1
-            Xdotool(If(i > 0, "key Return ", "") & "type --delay 50 """ & svLines(i).Replace("""", "\""") & """")
-        Next
-        Assert.True(WaitFor(Function() OnUI(Function() M.txtMacroCode.Text) = svBefore & text, 3000), OnUI(Function() M.txtMacroCode.Text))
+        Xdotool("type --delay 50 """ & text & """")
+        Assert.True(WaitFor(Function() OnUI(Function() M.txtMacroCode.Text) = svBefore & text, 3000))
     End Sub
 
     <Fact>
