@@ -146,9 +146,9 @@ Public Class ReplayTests
 
     <Fact>
     Public Sub KeystrokesKeepShiftAndOrderAndABadKeyNameEndsTheMacro()
-        SaveMacro("keys", "x>y?z:!@_|w~" & vbLf & "abc{LEFT}{LEFT}X{END}{ENTER}" & vbLf & "+(hello) world{HOME}>" & vbLf & "{NOSUCHKEY}" & vbLf & "after", 1)
+        SaveMacro("keys", "x>y?z:ü!@_|w~" & vbLf & "abc{LEFT}{LEFT}X{END}{ENTER}" & vbLf & "+(hello) world{HOME}>" & vbLf & "{NOSUCHKEY}" & vbLf & "after", 1)
         Run(Main.mnuExecuteReplay)
-        Assert.True(WaitFor(Function() Replace(Typed, vbCr, "") = "x>y?z:!@_|w" & vbLf & "aXbc" & vbLf & ">HELLO world", 3000), Typed)
+        Assert.True(WaitFor(Function() Replace(Typed, vbCr, "") = "x>y?z:ü!@_|w" & vbLf & "aXbc" & vbLf & ">HELLO world", 3000), Typed)
         Assert.Contains("===>> {NOSUCHKEY}", OnUI(Function() Main.txtMacroCode.Text))
         Assert.StartsWith("Command: {NOSUCHKEY}", Messages(0))
     End Sub
