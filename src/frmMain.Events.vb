@@ -148,6 +148,12 @@ Partial Friend Class frmMain
         UpdateForm()
     End Sub
 
+    ' A click gives the editor the keys, as on Windows. Mono focuses a clicked control only while its window
+    ' holds the focus, which it lost when an error box of a replay closed over the then disabled editor.
+    Private Sub txtMacroCode_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles txtMacroCode.MouseDown
+        txtMacroCode.Focus()
+    End Sub
+
     Private Sub txtMacroCode_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtMacroCode.TextChanged, txtStartDay.ValueChanged, txtStartHour.TextChanged, txtStartMin.TextChanged
         If Not Me.Created Then
             Exit Sub

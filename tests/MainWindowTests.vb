@@ -248,6 +248,22 @@ Public Class MainWindowTests
         Assert.True(WaitFor(Function() OnUI(Function() M.txtMacroCode.Text) = svBefore & text, 3000))
     End Sub
 
+    ' The editor has the keys when the macro starts; after its error box a click gives them back
+    <Fact>
+    Public Sub AClickIntoTheEditorAfterAReplayErrorGivesItTheKeys()
+        NewMacro()
+        OnUI(Sub()
+                 M.theTab.SelectedIndex = 1
+                 M.txtMacroCode.Text = "{{Goto Nowhere" & vbLf
+             End Sub)
+        TypeIntoEditor("a")
+        OnUI(Sub() M.mnuExecuteReplay.PerformClick())
+        Dim p = OnUI(Function() M.txtMacroCode.PointToScreen(New Drawing.Point(50, 50)))
+        Xdotool("mousemove " & p.X & " " & p.Y & " click 1 type --delay 50 xyz")
+        Assert.True(WaitFor(Function() OnUI(Function() M.txtMacroCode.Text).Contains("xyz"), 3000))
+        NewMacro()
+    End Sub
+
     <Fact>
     Public Sub EditMenuUndoCutCopyPasteAndSelectAll()
         NewMacro()
