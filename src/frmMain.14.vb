@@ -1530,11 +1530,6 @@ Partial Friend Class frmMain
                 End If
                 CmdPos = InStr(TestText, "{{macropath") - 1
                 DestText = FktFile.FileGetPath(svGLObFilename)
-                ' The backslash is appended only when a path exists, so an unsaved macro gives an
-                ' empty string rather than a lone "\".
-                If DestText <> "" Then
-                    DestText &= "\"
-                End If
                 NewText = Strings.Left(p_LineText, CmdPos) & DestText
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")

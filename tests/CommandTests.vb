@@ -373,6 +373,12 @@ Public Class CommandTests
         Assert.False(CBool(Field("MOdSeperatorFlag")))
     End Sub
 
+    ' {{MacroPath} gives the macro's folder with one backslash at its end, as its help text shows
+    <Fact>
+    Public Sub MacroPathEndsInOneBackslash()
+        Assert.Equal(W("cmd.krc").Replace("cmd.krc", ""), Parse("{{MacroPath}"))
+    End Sub
+
     ' The answers of issue 3's functions come from the real pointer, window and input
     <Fact>
     Public Sub CursorAndIdleAnswersComeFromTheScreen()
