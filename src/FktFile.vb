@@ -14,12 +14,13 @@ Friend Module FktFile
     End Function
 
     Public Function FileGetName(ByVal p_Path As String) As String
-        Return Mid(p_Path, InStrRev(p_Path, "\") + 1)
+        Return Mid(p_Path, InStrRev(Replace(p_Path, "/", "\"), "\") + 1)
     End Function
 
-    ' The folder of a path with its trailing backslash ("" for a bare file name).
+    ' The folder of a path with its trailing backslash ("" for a bare file name); Mono's file
+    ' dialogs give paths with slashes.
     Public Function FileGetPath(ByVal p_Path As String) As String
-        Return Left(p_Path, InStrRev(p_Path, "\"))
+        Return Left(p_Path, InStrRev(Replace(p_Path, "/", "\"), "\"))
     End Function
 
     Public Function FileGetNameWithoutExtension(ByVal p_Path As String) As String

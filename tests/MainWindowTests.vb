@@ -120,6 +120,16 @@ Public Class MainWindowTests
         NewMacro()
     End Sub
 
+    ' The title names the macro opened through the file dialog (its path has slashes under Mono)
+    <Fact>
+    Public Sub TitleShowsTheNameOfAMacroOpenedThroughTheDialog()
+        NewMacro()
+        M.BeginInvoke(New Action(AddressOf M.mnuFileOpen.PerformClick))
+        AnswerFileDialog(WriteMacro("title.krc", "{{' t"))
+        Assert.EndsWith("  [title.krc]", OnUI(Function() M.Text))
+        NewMacro()
+    End Sub
+
     <Fact>
     Public Sub TwoSavedMacrosAreBothInTheRecentFiles()
         NewMacro()
@@ -437,7 +447,7 @@ Public Class MainWindowTests
         ' The line as the scheduler runs it (mono in place of binfmt) starts the program with the macro
         Dim p = Process.Start(New ProcessStartInfo("sh", "-c 'exec mono " & commandLine & "'") With {.UseShellExecute = False})
         Try
-            Assert.True(WaitFor(Function() Xdotool("search --name ""\[" & macroPath & "\]""") <> "", 30000))
+            Assert.True(WaitFor(Function() Xdotool("search --name ""\[task.krc\]""") <> "", 30000))
         Finally
             p.Kill()
         End Try
