@@ -105,6 +105,8 @@ Partial Friend Class frmMain
             ' The text before the split is put back in front unchanged. It can still hold a
             ' command only at its first two positions, and the loop below handles that command.
             p_LineText = TempText & svMOdLineTextGlobal
+            ' An error in the tail has been shown once; this level does not show it again.
+            If bMOdAbortFlag Then GoTo ESCERRX5
         End If
 
         ' These are cleared after the recursive call returns, so end flags set while expanding the

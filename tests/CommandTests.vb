@@ -114,6 +114,15 @@ Public Class CommandTests
         Assert.True(Marked("{{Calc 5*(2}"))
     End Sub
 
+    ' An error after other commands of its line is shown once, not once more for each of them
+    <Fact>
+    Public Sub ErrorAfterOtherCommandsIsShownOnce()
+        Parse("{{Chr 65}{{Chr 66}{{Mid Recorder | 3 | 50}")
+        SyncLock Messages
+            Assert.Equal(1, Messages.FindAll(Function(m) m.StartsWith("Error in Command Part")).Count)
+        End SyncLock
+    End Sub
+
     <Fact>
     Public Sub WindowCommandsSwitchCheckAndResize()
         Dim other As Form = ShowForm("CmdTestWindow")
