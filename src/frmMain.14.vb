@@ -2266,13 +2266,14 @@ CHECKWINOKX5:
                 End If
                 CmdPos = InStr(TestText, "{{isnumeric") - 1
                 WorkText = p_LineText
-                ' The offset 12 skips "{{isnumeric" (11 letters) and one separator. Only the last
-                ' character of the line is dropped, so the test also sees the closing brace and
-                ' any text after it unless the command ends the line.
+                ' The offset 12 skips "{{isnumeric" (11 letters) and one separator. The value ends
+                ' at the command's own "}", also where more text follows it.
                 WorkText = Mid(WorkText, CmdPos + 12)
                 On Error Resume Next
                 WorkText = Strings.Left(WorkText, Len(WorkText) - 1)
                 On Error GoTo 0
+                BreakPos = InStr(WorkText, "}")
+                If BreakPos <> 0 Then WorkText = Strings.Left(WorkText, BreakPos - 1)
                 ' IsNumeric also accepts surrounding blanks and the current culture's number
                 ' formats.
                 If IsNumeric(WorkText) Then
@@ -2280,7 +2281,7 @@ CHECKWINOKX5:
                 Else
                     DestText = CStr(0)
                 End If
-                NewText = Strings.Left(p_LineText, CmdPos) & Str(DestText)
+                NewText = Strings.Left(p_LineText, CmdPos) & Trim(Str(DestText))
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then

@@ -123,6 +123,12 @@ Public Class CommandTests
         End SyncLock
     End Sub
 
+    ' {{IsNumeric tests its own value, also with text after it
+    <Fact>
+    Public Sub IsNumericTestsItsValueWithTextAfterIt()
+        Assert.Equal("1 and 0.", Parse("{{IsNumeric 23e3} and {{IsNumeric 23f3}."))
+    End Sub
+
     <Fact>
     Public Sub WindowCommandsSwitchCheckAndResize()
         Dim other As Form = ShowForm("CmdTestWindow")
