@@ -114,6 +114,21 @@ Public Class CommandTests
         Assert.True(Marked("{{Calc 5*(2}"))
     End Sub
 
+    ' An error after other commands of its line is shown once, not once more for each of them
+    <Fact>
+    Public Sub ErrorAfterOtherCommandsIsShownOnce()
+        Parse("{{Chr 65}{{Chr 66}{{Mid Recorder | 3 | 50}")
+        SyncLock Messages
+            Assert.Equal(1, Messages.FindAll(Function(m) m.StartsWith("Error in Command Part")).Count)
+        End SyncLock
+    End Sub
+
+    ' {{IsNumeric tests its own value, also with text after it
+    <Fact>
+    Public Sub IsNumericTestsItsValueWithTextAfterIt()
+        Assert.Equal("1 and 0.", Parse("{{IsNumeric 23e3} and {{IsNumeric 23f3}."))
+    End Sub
+
     <Fact>
     Public Sub WindowCommandsSwitchCheckAndResize()
         Dim other As Form = ShowForm("CmdTestWindow")
