@@ -40,6 +40,8 @@ Partial Friend Class frmMain
     ''' </summary>
     Private Sub DoRecord(ByVal p_bAppend As Boolean)
         If MOdFormMode = FormModeT.FM_RECORDING Then
+            ' recorded keys end their line where text of the macro follows them on it
+            If bMOdLineFlag And hMOdRecWindow <> Me.Handle And Mid(txtMacroCode.Text, CodeInsertPos() + 1, 1) Like "[!" & vbCrLf & "]" Then CodeInsert(vbLf, bMOdLineFlag, False, False)
             bGLObWinHookAllKeys = False
             bGLObWinHookMouse = False
             If Not bGLObAllHooksEnabled Then HooksRemove()

@@ -171,6 +171,21 @@ Public Class RecordingTests
         Assert.True(bOk, Code())
     End Sub
 
+    <Fact>
+    Public Sub RecordingBeforeTheTextOfALineEndsTheRecordedKeysOnALineOfTheirOwn()
+        ShowTarget()
+        OnUI(Sub()
+                 Main.txtMacroCode.Text = "{{Beep}"
+                 Main.txtMacroCode.Select(0, 0)
+                 Main.INSERT_RECORD.PerformClick()
+             End Sub)
+        X("type Hi")
+        Dim bOk = WaitFor(Function() Code() = "{{Switch RecTarget" & vbLf & "Hi{{Beep}", 5000)
+        OnUI(Sub() Main.INSERT_RECORD.PerformClick())
+        Assert.True(bOk, Code())
+        Assert.Equal("{{Switch RecTarget" & vbLf & "Hi" & vbLf & "{{Beep}", Code())
+    End Sub
+
     Private Shared Function FrmMainMode(ByVal n As Integer) As Object
         Return [Enum].ToObject(GetType(frmMain.FormModeT), n)
     End Function
