@@ -70,10 +70,11 @@ Partial Friend Class frmMain
         UpdateForm()
     End Sub
 
-    ' Hot keys on: stop and pause keys, F9/F11/F12, record and insert-delay hot keys, macro hot keys,
-    ' {{WaitForKey}, {{WaitForMouse} and {{StartGlobHotkey work only with them (Lang(987))
+    ' Hot keys on: stop and pause keys, F9/F11/F12, record and insert-delay hot keys, macro hot keys
+    ' (their list read here), {{WaitForKey}, {{WaitForMouse} and {{StartGlobHotkey work only with them (Lang(987))
     Public Sub WindowsHooksEnable()
         bGLObAllHooksEnabled = True
+        ReadMacroHotKeysToArray()
         MOdKeyboardHook.InstallHook()
         MOdMouseHook.InstallHook()
     End Sub

@@ -23,7 +23,6 @@ Partial Friend Class frmMain
         RecentFilesLoad()
 
         If GlobVariable.bGLObUseMacroHotKeys Then
-            ReadMacroHotKeysToArray()
             WindowsHooksEnable()
         End If
 

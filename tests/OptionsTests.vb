@@ -218,6 +218,25 @@ Public Class OptionsTests
         CloseWith(opt, opt.cmdCancel)
     End Sub
 
+    <Fact>
+    Public Sub SwitchingTheHotKeysOnReadsTheMacroHotKeys()
+        Dim macro = GlobVariable.svGLObPathAppData & "\Example.krc"
+        Dim file = GlobVariable.svGLObPathAppData.Replace("\", "/") & "/MacroHotKeys.txt"
+        Dim kept = IO.File.ReadAllText(file)
+        Dim before = InTable(macro)
+        IO.File.AppendAllText(file, """CTRL" & vbTab & "-" & vbTab & "ALT" & vbTab & "F5" & vbTab & macro & """" & vbCrLf)
+        Dim opt = OpenOptions()
+        OnUI(Sub()
+                 opt.chkUseMacroHotKeys.CheckState = CheckState.Unchecked
+                 opt.chkUseMacroHotKeys.CheckState = CheckState.Checked
+             End Sub)
+        Dim after = InTable(macro)
+        CloseWith(opt, opt.cmdCancel)
+        IO.File.WriteAllText(file, kept)
+        OnUI(Sub() ReadMacroHotKeysToArray())
+        Assert.Equal(before + 1, after)
+    End Sub
+
     Private Shared Function InFile(ByVal line As String) As Integer
         Return IO.File.ReadAllLines(GlobVariable.svGLObPathAppData.Replace("\", "/") & "/MacroHotKeys.txt").Count(Function(l) l = line)
     End Function
