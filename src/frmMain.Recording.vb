@@ -40,6 +40,8 @@ Partial Friend Class frmMain
     ''' </summary>
     Private Sub DoRecord(ByVal p_bAppend As Boolean)
         If MOdFormMode = FormModeT.FM_RECORDING Then
+            ' recorded keys end their line where text of the macro follows them on it
+            If bMOdLineFlag And hMOdRecWindow <> Me.Handle And Mid(txtMacroCode.Text, CodeInsertPos() + 1, 1) Like "[!" & vbCrLf & "]" Then CodeInsert(vbLf, bMOdLineFlag, False, False)
             bGLObWinHookAllKeys = False
             bGLObWinHookMouse = False
             If Not bGLObAllHooksEnabled Then HooksRemove()
@@ -68,10 +70,11 @@ Partial Friend Class frmMain
         UpdateForm()
     End Sub
 
-    ' Hot keys on: stop and pause keys, F9/F11/F12, record and insert-delay hot keys, macro hot keys,
-    ' {{WaitForKey}, {{WaitForMouse} and {{StartGlobHotkey work only with them (Lang(987))
+    ' Hot keys on: stop and pause keys, F9/F11/F12, record and insert-delay hot keys, macro hot keys
+    ' (their list read here), {{WaitForKey}, {{WaitForMouse} and {{StartGlobHotkey work only with them (Lang(987))
     Public Sub WindowsHooksEnable()
         bGLObAllHooksEnabled = True
+        ReadMacroHotKeysToArray()
         MOdKeyboardHook.InstallHook()
         MOdMouseHook.InstallHook()
     End Sub
