@@ -124,6 +124,7 @@ Public Class frmAskNew
     frmMain.SetVar("{{SetVarAskRadioBoxX55_6 " + Trim(Str(0)), tmp)
 
     frmMain.SetVarString("{{SetStringAskComboBoxX55_0 #emptyX5#", tmp)
+    frmMain.SetVar("{{SetVarAskComboBoxX55_0 0", tmp)
 
   End Sub
 

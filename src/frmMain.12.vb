@@ -114,7 +114,8 @@ Partial Friend Class frmMain
             p_bEndeFlag = True
         Else
             ' Only action 1 shows the box. Any other number closes it and sets the ended flag to 1
-            ' at once.
+            ' at once. An empty or non-numeric action shows the box, as an omitted one does.
+            If Not IsNumeric(sAction) Then sAction = "1"
             lAction = CInt(sAction)
             If lAction = 1 Then
                 SetVar("{{SetVarFlashBoxAnswerX55 1", sDummy)

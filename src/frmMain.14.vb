@@ -981,9 +981,6 @@ Partial Friend Class frmMain
                     FktLogging.LogWrite(2, p_LineText, False)
                 End If
                 CmdPos = InStr(TestText, "{{serialtime") - 1
-                If bMOdIfFlag Then
-                    FktLogging.LogWrite(2, p_LineText, False)
-                End If
                 ' Counts seconds from the base date in the literal up to Now. Now is local time,
                 ' and no zone shift is applied. Str puts a blank before the number, and the value
                 ' is inserted with that blank.
@@ -1027,10 +1024,9 @@ Partial Friend Class frmMain
                     GoTo ESCERRX5
                 End If
                 PreserveText = p_LineText
-                ' The offset 19 skips "{{createserialtime" (18 letters) and one separator, so the
-                ' command has to open the line. Syntax is "{{createserialtime
-                ' year,month,day,hour,minute,second}".
-                TestText = TestText.Substring(19)
+                ' The offset 19 skips "{{createserialtime" (18 letters) and one separator. Syntax is
+                ' "{{createserialtime year,month,day,hour,minute,second}".
+                TestText = TestText.Substring(CmdPos + 19)
                 Parts = TestText.Split(","c)
                 PartCount = Parts.Length
                 ' Fewer than six comma-separated fields stops playback.
@@ -1045,10 +1041,23 @@ Partial Friend Class frmMain
                     GoTo ESCERRX5
                 End If
                 ' The last field still carries the closing brace. Val stops at it, so "30}"
-                ' becomes " 30", which CInt accepts. The fields must form a valid date and time,
-                ' or the DateTime constructor throws.
+                ' becomes " 30", which CInt accepts. Fields that form no valid date and time stop
+                ' playback as a syntax error.
                 Parts(5) = Str(Val(Parts(5)))
+                dtCreate = Nothing
+                On Error Resume Next
                 dtCreate = New DateTime(CInt(Parts(0)), CInt(Parts(1)), CInt(Parts(2)), CInt(Parts(3)), CInt(Parts(4)), CInt(Parts(5)))
+                On Error GoTo 0
+                If dtCreate = Nothing Then
+                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    Beep()
+                    MsgBox(Lang(452) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                    PlacePointerInMacroWindow(1, 1, 1, 1, False)
+                    EndPos = 2000
+                    bMOdAbortFlag = True
+                    bGLObMasterFlag = False
+                    GoTo ESCERRX5
+                End If
                 DateString = Str(DateDiff(DateInterval.Second, #1/1/1970#, dtCreate))
                 NewText = Strings.Left(p_LineText, CmdPos) & DateString
                 StartPos = InStr(p_LineText, "{{")
@@ -1082,7 +1091,7 @@ Partial Friend Class frmMain
                 ' The offset 16 skips "{{addserialtime" (15 letters) and one separator. Six
                 ' offsets follow and are added to Now in the order years, months, days, hours,
                 ' minutes, seconds. Negative values move back in time.
-                TestText = TestText.Substring(16)
+                TestText = TestText.Substring(CmdPos + 16)
                 Parts = TestText.Split(","c)
                 PartCount = Parts.Length
                 If PartCount < 6 Then
@@ -1138,7 +1147,7 @@ Partial Friend Class frmMain
                 PreserveText = p_LineText
                 ' The offset 15 skips "{{serialtodate" (14 letters) and one separator. Syntax is
                 ' "{{serialtodate seconds,unit}".
-                TestText = TestText.Substring(15)
+                TestText = TestText.Substring(CmdPos + 15)
                 Parts = TestText.Split(","c)
                 PartCount = Parts.Length
                 If PartCount < 2 Then
@@ -1859,6 +1868,7 @@ CHECKWINOKX5:
                 WorkText = p_LineText
                 ' The offset 14 skips "{{hdfreespace" (13 letters) and one separator.
                 WorkText = Mid(WorkText, CmdPos + 14)
+                DestText = ""
                 On Error Resume Next
                 WorkText = Strings.Left(WorkText, Len(WorkText) - 1)
                 ' DriveInfo takes a drive letter or root such as "C" or "C:\". Errors from an
@@ -1869,16 +1879,14 @@ CHECKWINOKX5:
                 DestText = CStr(MyHDFileInfo.TotalFreeSpace / 1000000.0)
                 On Error GoTo 0
                 If DestText = "" Then
-                    If EndPos = 0 Then
-                        AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
-                        Beep()
-                        Ergebnis = MsgBox(Lang(1021) & vbCr & vbCr & Lang(427))
-                        PlacePointerInMacroWindow(1, 1, 1, 1, False)
-                        EndPos = 2000
-                        bMOdAbortFlag = True
-                        bGLObMasterFlag = False
-                        GoTo ESCERRX5
-                    End If
+                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    Beep()
+                    Ergebnis = MsgBox(Lang(1021) & vbCr & vbCr & Lang(427))
+                    PlacePointerInMacroWindow(1, 1, 1, 1, False)
+                    EndPos = 2000
+                    bMOdAbortFlag = True
+                    bGLObMasterFlag = False
+                    GoTo ESCERRX5
                 End If
                 NewText = Strings.Left(p_LineText, CmdPos) & Str(DestText)
                 StartPos = InStr(p_LineText, "{{")
@@ -1908,6 +1916,7 @@ CHECKWINOKX5:
                 CmdPos = InStr(TestText, "{{hdusedspace") - 1
                 WorkText = p_LineText
                 WorkText = Mid(WorkText, CmdPos + 14)
+                DestText = ""
                 On Error Resume Next
                 WorkText = Strings.Left(WorkText, Len(WorkText) - 1)
                 MylDHDFileInfo = New IO.DriveInfo(Trim(WorkText))
@@ -1916,16 +1925,14 @@ CHECKWINOKX5:
                 DestText = CStr(MylDHDFileInfo.TotalSize / 1000000.0 - MylDHDFileInfo.TotalFreeSpace / 1000000.0)
                 On Error GoTo 0
                 If DestText = "" Then
-                    If EndPos = 0 Then
-                        AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
-                        Beep()
-                        Ergebnis = MsgBox(Lang(1021) & vbCr & vbCr & Lang(427))
-                        PlacePointerInMacroWindow(1, 1, 1, 1, False)
-                        EndPos = 2000
-                        bMOdAbortFlag = True
-                        bGLObMasterFlag = False
-                        GoTo ESCERRX5
-                    End If
+                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    Beep()
+                    Ergebnis = MsgBox(Lang(1021) & vbCr & vbCr & Lang(427))
+                    PlacePointerInMacroWindow(1, 1, 1, 1, False)
+                    EndPos = 2000
+                    bMOdAbortFlag = True
+                    bGLObMasterFlag = False
+                    GoTo ESCERRX5
                 End If
                 NewText = Strings.Left(p_LineText, CmdPos) & Str(DestText)
                 StartPos = InStr(p_LineText, "{{")

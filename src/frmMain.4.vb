@@ -253,7 +253,7 @@ Partial Friend Class frmMain
                 ReplaceText(svTemp20, "#emptyX5#", "", True)
 
                 ' TopMost is dropped while the dialog is up. It is restored after the loop and on
-                ' the abort path inside the loop.
+                ' the abort paths before and inside the loop.
                 If bGLObAlwaysOnTop = True Then
                     Me.TopMost = False
                 End If
@@ -263,6 +263,9 @@ Partial Friend Class frmMain
                 ' SetVarAskX55 has just been reset to 0. It becomes 1 only when an empty answer is
                 ' accepted under bAlwaysFlag.
                 If bMOdAbortFlag = True Then
+                    If bGLObAlwaysOnTop = True Then
+                        Me.TopMost = True
+                    End If
                     GoTo bVariableHasValueLabel
                 End If
                 With frmAskNew

@@ -212,6 +212,7 @@ Partial Friend Class frmMain
             PlacePointerInMacroWindow(1, 1, 1, 1, False)
             bMOdAbortFlag = True   'abort macro
             GlobVariable.bGLObMasterFlag = False  'prevent macro from being saved 
+            Exit Sub
         Else
             p_P1 = Val(Mid(p_Command, lNeg))
         End If
@@ -279,6 +280,7 @@ Partial Friend Class frmMain
             PlacePointerInMacroWindow(1, 1, 1, 1, False)
             bMOdAbortFlag = True    'abort macro
             GlobVariable.bGLObMasterFlag = False  'prevent macro from being saved 
+            Exit Sub
         Else
             p_P1 = Val(Mid(p_Command, lNeg))
         End If
@@ -578,6 +580,9 @@ Partial Friend Class frmMain
                 PlacePointerInMacroWindow(1, 1, 1, 1, False)
                 bMOdAbortFlag = True    'abort macro
                 GlobVariable.bGLObMasterFlag = False  'prevent macro from being saved 
+                ' Nothing is written; reading closes the file and releases the variable lock.
+                ReadVariable(iFileNr, Nr, sVarLine, iVarType)
+                Exit Sub
             End If
 
         End If

@@ -60,6 +60,7 @@ Partial Friend Class frmMain
             PlacePointerInMacroWindow(1, 1, 1, 1, False)
 			bMOdAbortFlag = True
 			bGLObMasterFlag = False
+			Exit Sub
 		Else 
 			' Mid keeps the space, and Val skips leading blanks and stops at the first non-numeric
 			' character, so " 2.5x" gives 2.5.
@@ -120,6 +121,7 @@ Partial Friend Class frmMain
             PlacePointerInMacroWindow(1, 1, 1, 1, False)
 			bMOdAbortFlag = True
 			bGLObMasterFlag = False
+			Exit Sub
 		Else 
 			nOperand = Val(Mid(p_Command, r))
 		End If
@@ -136,8 +138,7 @@ Partial Friend Class frmMain
 
             PlacePointerInMacroWindow(1, 1, 1, 1, False)
 			' Dividing a Double by zero gives Infinity or NaN rather than an error, so 1 is used
-			' here and the value is written back unchanged. With no operand in the command,
-			' nOperand is still 0, so this message follows the one above.
+			' here and the value is written back unchanged.
 			nOperand = 1
 			bMOdAbortFlag = True
 			bGLObMasterFlag = False

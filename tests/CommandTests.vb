@@ -281,6 +281,9 @@ Public Class CommandTests
         RunLine("{{FlashBox Hello there | 1")
         Dim box As Form = FindForm("frmFlashBox")
         Assert.Equal("Hello there", OnUI(Function() box.Controls.Find("lblRecorderInfo", True)(0).Text))
+        ' An empty action shows the box, as an omitted one does
+        RunLine("{{FlashBox Hi again |")
+        Assert.Equal("Hi again", OnUI(Function() FindForm("frmFlashBox").Controls.Find("lblRecorderInfo", True)(0).Text))
         RunLine("{{FlashBox x | 0")
         Assert.Null(FindForm("frmFlashBox"))
         Assert.Equal("1", Parse("{{VarFlashBoxEndedX55}"))
@@ -323,6 +326,13 @@ Public Class CommandTests
         RunLine("{{DecGlobVarG 3")
         RunLine("{{SetGlobStringT x{{GlobVarG}")
         Assert.Equal("x-2", Parse("{{GlobStringT}"))
+        ' A failed command leaves the stored value as it was
+        Assert.True(RunLine("{{MulGlobVarG"))
+        Field("bMOdAbortFlag") = False
+        GlobVariable.svGLObAskText = "abc"
+        Assert.True(RunLine("{{SetGlobVarG writeask"))
+        Field("bMOdAbortFlag") = False
+        Assert.Equal("-2", Parse("{{GlobVarG}"))
 
         Assert.True(RunLine("{{DivVarA 0"))
         Assert.True(Message("Division by zero is not allowed."))
@@ -361,6 +371,18 @@ Public Class CommandTests
             RunLine("{{WriteAsk" & i + 1 & "}", "AuslagerungSepAndOthers", svAnswer)
             Assert.Equal(answers(i), svAnswer)
         Next
+        ' Cancel on a later showing clears the combo box choice of an earlier one
+        RunLine("{{SetStringAskComboBoxX55_1 red")
+        RunLine("{{SetStringAskComboBoxX55_2 blue")
+        For Each line In {"{{Ask1} COMBOBOX|2", "{{Ask1} Answer?||1"}
+            Dim ask = Threading.Tasks.Task.Run(Function() RunLine(line, "AuslagerungSepAndOthers"))
+            Assert.True(WaitFor(Function() FindForm("frmAskNew") IsNot Nothing AndAlso FindForm("frmAskNew").Visible, 10000))
+            Dim f = CType(FindForm("frmAskNew"), frmAskNew)
+            OnUI(Sub() If line.Contains("COMBOBOX") Then f.cmdOK.PerformClick() Else f.cmdCancel.PerformClick())
+            Assert.False(ask.Result)
+            If line.Contains("COMBOBOX") Then Assert.Equal("2", Parse("{{VarAskComboBoxX55_0}"))
+        Next
+        Assert.Equal("0", Parse("{{VarAskComboBoxX55_0}"))
     End Sub
 
     ' A variable file locked by another recorder for more than 500 polls stops the macro
@@ -378,6 +400,11 @@ Public Class CommandTests
         Assert.Equal("x" & svDelay & "y", Parse("x{{GetGenDelay}y"))
         Assert.Equal("x 1323367200", Parse("x{{CreateSerialTime 2011,12,08,18,00,00}"))
         Assert.Equal("ac", Parse("{{Replace abc|b|#emptyX5#|1|-1}"))
+        ' A drive that does not exist stops the macro, also where a variable held the command
+        OnUI(Sub() Main.SetVarString("{{SetStringD {{HDFreeSpace nosuchdrive}", Nothing))
+        Parse("{{StringD}")
+        Assert.True(Message(Translation.Lang(1021)))
+        Field("bMOdAbortFlag") = False
         Dim svRandom As String = Parse("{{RandomString 10,a2,z}")
         Assert.Matches("^([aeiou][^aeiou])+$|^([^aeiou][aeiou])+$", svRandom.ToLower())
 
