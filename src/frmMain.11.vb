@@ -211,7 +211,7 @@ Partial Friend Class frmMain
                         Application.DoEvents()
                     End If
 
-                Loop Until Hour(Now) >= Hour(IStartDayTime) And Minute(Now) >= Minute(IStartDayTime) And Second(Now) >= Second(IStartDayTime) And dDays <= 0
+                Loop Until TimeOfDay >= IStartDayTime And dDays <= 0
 
             End If
         End If
@@ -404,12 +404,12 @@ L1:
                     ' Any nonzero number sets read-only. Non-numeric text counts as 0.
                     bReadonly = Val(saRecord(lCounter)) <> 0
                 Case 3, 4, 5
-                    ' The attribute letter is the second character, e.g. "+R" or "-H". The whole
-                    ' trimmed field is passed on, and a later field with the same letter replaces
-                    ' an earlier one.
-                    If saRecord(lCounter).Trim.ToUpper.Substring(1, 1) = "R" Then svAttribR = saRecord(lCounter).Trim
-                    If saRecord(lCounter).Trim.ToUpper.Substring(1, 1) = "H" Then svAttribH = saRecord(lCounter).Trim
-                    If saRecord(lCounter).Trim.ToUpper.Substring(1, 1) = "A" Then svAttribA = saRecord(lCounter).Trim
+                    ' The attribute letter is the second character, e.g. "+R" or "-H"; a shorter
+                    ' field sets nothing. The whole trimmed field is passed on, and a later field
+                    ' with the same letter replaces an earlier one.
+                    If Mid(saRecord(lCounter).Trim.ToUpper, 2, 1) = "R" Then svAttribR = saRecord(lCounter).Trim
+                    If Mid(saRecord(lCounter).Trim.ToUpper, 2, 1) = "H" Then svAttribH = saRecord(lCounter).Trim
+                    If Mid(saRecord(lCounter).Trim.ToUpper, 2, 1) = "A" Then svAttribA = saRecord(lCounter).Trim
             End Select
 
         Next
@@ -570,8 +570,13 @@ L1:
 
             On Error Resume Next
             ' With OverWrite False an existing target makes File.Copy raise. Resume Next swallows
-            ' it, so the old file stays and the loop moves on.
+            ' it, so the old file stays and the loop moves on. Any other failure is recorded.
             System.IO.File.Copy(OldFiles(i).ToString, NewPath & "\" & IO.Path.GetFileName(OldFiles(i)), OverWrite)
+
+            If Err.Number <> 0 And (OverWrite Or Not System.IO.File.Exists(NewPath & "\" & IO.Path.GetFileName(OldFiles(i)))) Then
+                svMOdBribenorCopyDirError = NewPath & "\" & IO.Path.GetFileName(OldFiles(i))
+                svMOdBribenorCopyDirError2 = Err.Description
+            End If
             On Error GoTo 0
         Next
 

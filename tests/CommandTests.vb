@@ -217,6 +217,14 @@ Public Class CommandTests
 
         RunLine("{{FileAttrib " & W("src") & " | *.txt | {{True} | +R")
         Assert.True(File.GetAttributes(L("src/sub/b.txt")).HasFlag(FileAttributes.ReadOnly))
+        ' An empty field after a trailing separator sets nothing
+        Assert.False(RunLine("{{FileAttrib " & W("src") & " | a.txt | 0 | -R |"))
+        Assert.False(File.GetAttributes(L("src/a.txt")).HasFlag(FileAttributes.ReadOnly))
+        ' A file that cannot be copied (locked) stops the macro
+        Using New FileStream(L("src/a.txt"), FileMode.Open, FileAccess.Read, FileShare.None)
+            Assert.True(RunLine("{{CopyDir " & W("src") & " | " & W("copy2")))
+        End Using
+        Assert.True(Message("a.txt can not be copied."))
 
         RunLine("{{ScanDirectories " & W("src") & " | *.txt | 1 | " & W("list.txt"), "AuslagerungSepAndOthers")
         Assert.Equal(2, File.ReadAllLines(L("list.txt")).Length)
