@@ -217,6 +217,7 @@ ErrHandler:
                     Dim gfx As Graphics = lstKeyAssignments.CreateGraphics()
                     Dim sz As SizeF = gfx.MeasureString(lstKeyAssignments.Items(lstKeyAssignments.Items.Count - 1).ToString(), lstKeyAssignments.Font)
                     Dim len As Integer = CInt(sz.Width)
+                    gfx.Dispose()
 
                 End If
 

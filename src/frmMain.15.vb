@@ -456,12 +456,14 @@ LabelStartX5:
                 System.Windows.Forms.Application.DoEvents() 'PG#EV03
 
                 If bMOdAbortFlag Then
+                    v_capture.Dispose()
                     Exit Sub
                 End If
 
 
             Next
         Next
+        v_capture.Dispose()
 
         iMOdInitalPattern = CInt(CRC32(v_CaptureString))
 
@@ -523,6 +525,7 @@ LabelStartX5:
                     If bMOdAbortFlag Then Exit For
                 Next
             Next
+            v_capture.Dispose()
 
             iMOdInitalPattern = CInt(CRC32(v_CaptureString))
 
@@ -559,6 +562,7 @@ LabelStartX5:
                 Next
 
             Next
+            capture.Dispose()
             v_CalculateCRC = CInt(CRC32(v_CaptureString))
 
             If bMOdAbortFlag Then
@@ -614,6 +618,7 @@ LabelStartX5:
                 If bMOdAbortFlag Then Exit For
             Next
         Next
+        v_capture2.Dispose()
 
         v_CalculateCRC = CInt(CRC32(v_CaptureString))
 

@@ -136,7 +136,7 @@ Partial Friend Class frmMain
 		Dim txt As String
 		Dim intSizePattern As Integer
 		Dim lngCnt As Integer
-		Dim hMothershipDC As Integer
+		Dim hMothershipDC As IntPtr
 		Dim intSelection As Integer
 		Dim rIngeloesung As Integer
 		Dim bSilence As Boolean
@@ -199,9 +199,9 @@ Partial Friend Class frmMain
         ' May ?? 2009
 
 		window_cDC = FktWinAPI.GetDC(0)
-		hbmScreen = FktWinAPI.CreateDC("DISPLAY", Nothing, Nothing, hDDC)
+		hMothershipDC = FktWinAPI.CreateDC("DISPLAY", Nothing, Nothing, hDDC)
 
-        vntBitmap = System.Drawing.Graphics.FromHdc(hbmScreen)
+        vntBitmap = System.Drawing.Graphics.FromHdc(hMothershipDC)
 
         'copy into bitmap
         Dim vbitmapResult As New System.Drawing.Bitmap(lngMaxWidth, lngMaxHight, vntBitmap)
@@ -710,9 +710,11 @@ EndSub:
         FktWinAPI.ReleaseDC(0, hbmScreen.ToInt32)
 		FktWinAPI.ReleaseDC(0, hMemDC.ToInt32)
 		FktWinAPI.ReleaseDC(0, window_cDC)
+		FktWinAPI.DeleteDC(hMothershipDC)
 
         'close rasterpix
         bmcScreen.UnlockBitmap()
+        vbitmapResult.Dispose()
 
 		System.GC.Collect()
 
@@ -754,7 +756,7 @@ EndSub:
     Public Sub ReadPatternKraNew(ByRef p_PatternNo As Short, ByVal p_PatternSize As Short, ByRef iX As Short, ByRef iY As Short, ByRef bDelta As Boolean, ByRef bTwoStep As Boolean, ByRef iDeltaX As Short, ByRef iDeltaY As Short)
 		Dim lngCurPos As FktWinAPI.PointType
 		Dim I As Integer
-        Dim mshipDC As Integer
+        Dim mshipDC As IntPtr
         Dim ThumbworldDestDC As IntPtr
         Dim ThumbworldDestVcl As Object
 		Dim intResult As Integer
@@ -819,8 +821,8 @@ EndSub:
 		intScanDy = intScanDy - (intScanDy Mod 4)
 
         '  I. Create the screen dc
-        hBitmap = FktWinAPI.CreateDC("DISPLAY", Nothing, Nothing, hImageContext)
-        vBitmapcontext = System.Drawing.Graphics.FromHdc(hBitmap)
+        mshipDC = FktWinAPI.CreateDC("DISPLAY", Nothing, Nothing, hImageContext)
+        vBitmapcontext = System.Drawing.Graphics.FromHdc(mshipDC)
 
         ' II. Make a new bitmap with neccesary size
         bitmapResult = New System.Drawing.Bitmap(intScanDx, intScanDy, vBitmapcontext)
@@ -874,7 +876,7 @@ EndSub:
 				intPattX = intPattX + 1
                 lngColor = DIGetPixelReadPattern(x, y, intScanDy, intScanDx, bmcBitmap)
 
-				If bMOdAbortFlag = True Then FileClose(intFilenummer) : GoTo EndeNoDC
+				If bMOdAbortFlag = True Then FileClose(intFilenummer) : Kill(strFindpattern) : GoTo EndeNoDC
 
                 WriteLine(intFilenummer, lngColor)
 
@@ -924,6 +926,9 @@ EndSub:
 EndeNoDC:
 
         bmcBitmap.UnlockBitmap()
+        vBitmapcontext.Dispose()
+        vImageContext.Dispose()
+        bitmapResult.Dispose()
         FktWinAPI.ReleaseDC(0, hDC)
         FktWinAPI.DeleteObject(I)
         FktWinAPI.DeleteDC(mshipDC)

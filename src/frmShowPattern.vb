@@ -89,6 +89,7 @@ Friend Class frmShowPattern
 					' colour is a COLORREF (red in the low byte), e.g. &HFF becomes red.
 					For s = 1 To iMOdPatternSize
 						' draw each individual point of the pattern
+						b.Dispose()
 						b = New System.Drawing.SolidBrush(System.Drawing.ColorTranslator.FromOle(aMOdPatternArray(t, s)))
 						
 						' draw one point of the pattern
@@ -176,9 +177,17 @@ Friend Class frmShowPattern
 		Me.Top = 50
 		
 		' show it
+		g.Dispose()
+		b.Dispose()
+		If picShowPattern.Image IsNot Nothing Then picShowPattern.Image.Dispose()
 		picShowPattern.Image = bitmap_pattern
 		Me.Show()
 		
+	End Sub
+	
+	' The screen DC taken when the form was made is given back when it is destroyed.
+	Private Sub frmShowPattern_Disposed(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Disposed
+		FktWinAPI.ReleaseDC(0, hdc)
 	End Sub
 	
 	''' <summary>

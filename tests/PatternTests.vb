@@ -68,6 +68,18 @@ Public Class PatternTests
         ' Mode 2 counts the matches; where there is none it answers 0.
         Assert.Equal("0", Parsed("{{FindPattern 1,20,20,10,10,2}"))
         Assert.Equal("0", Parsed("{{VarFindPattern_Numbers}"))
+
+        ' A square running off the screen is refused and leaves no pattern file behind.
+        Dim rScreen = Screen.PrimaryScreen.Bounds
+        MainForm.BeginInvoke(Sub() Main.mnuFindPattern.PerformClick())
+        Assert.True(WaitFor(Function() FindForm("frmFindPattern") IsNot Nothing AndAlso FindForm("frmFindPattern").Visible, 5000))
+        dialog = FindForm("frmFindPattern")
+        UI(Sub() dialog.Controls("txtSec").Text = "1")
+        Xdo("mousemove " & rScreen.Right - 5 & " " & rScreen.Bottom - 4)
+        UI(Sub() CType(dialog.Controls("cmdOK"), Button).PerformClick())
+        Assert.True(WaitFor(Function() Messages.Last() = Recorder.Translation.Lang(984), 10000))
+        Assert.True(WaitFor(Function() Not File.Exists(svDir & "/pattern_FP_2.fpd"), 5000))
+        UI(Sub() MainField("bMOdAbortFlag") = False)
         Recorder.GlobVariable.svGLObFilename = ""
         Directory.Delete(svDir, True)
     End Sub
