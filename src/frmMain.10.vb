@@ -146,10 +146,6 @@ Fehler1:
             FktLogging.LogWrite(2, Lang(530) & Str(p_nTopReal) & "," & Str(p_nLeftReal) & "," & Str(p_nWidthReal) & "," & Str(p_nHeightReal), True)
         End If
 
-        ' i is the 1-based start of the marked line and SelectionStart is 0-based, so i + 5 equals
-        ' (i - 1) + 6. That puts the caret just after the six-character "===>> " prefix, provided
-        ' the box counts each line break as one character.
-        zz = i + 5
         i = k + 1
         Do
             k = InStr(i, MOdText, vbLf) ' Find next newline.
@@ -167,6 +163,10 @@ Fehler1:
 
         GlobVariable.intGLObMarkerPosition = MOdCommCount - 1
 
+        ' SelectionStart is 0-based, so the 1-based start of "===>> " plus 5 puts the caret just
+        ' after the six-character prefix. It is found in the box's own text, which counts the line
+        ' breaks as the box does (Mono's box keeps each CR LF written above as two characters).
+        zz = InStr(txtMacroCode.Text, "===>> ") + 5
         txtMacroCode.SelectionStart = zz
 
         GlobVariable.nGLObOldTab = 1

@@ -96,6 +96,8 @@ Partial Friend Class frmMain
     ' has been written.
     szTempfilename = MODVarFileName & "4107Kra"
     x = FreeFile
+    ' A side file that cannot be opened ends at L4 like a failed rename, so L5 is still reached.
+    On Error GoTo L4
     FileOpen(x, szTempfilename, OpenMode.Output)
 
     On Error GoTo L2
@@ -121,8 +123,9 @@ Partial Friend Class frmMain
       End If
 
       i = InStr(Line_Renamed1, "=")
-      ' A line without "=" gives i = 0 and a length of -1, which raises an error and jumps to L2;
-      ' L2 then deletes both the variable file and the temporary file.
+      ' A line without "=" (such as an empty first line) is a name of its own, as ReadVariable
+      ' takes it, and is copied as it is.
+      If i = 0 Then i = Len(Line_Renamed1) + 1
       cstr_temp = Mid(Line_Renamed1, 1, i - 1)
 
       If bflag_string Then

@@ -316,6 +316,10 @@ Public Class CommandTests
         RunLine("{{SetStringS hello {{VarA}")
         Assert.Equal("hello 3", Parse("{{StringS}"))
 
+        ' A global variable file with an empty first line keeps its variables
+        IO.File.WriteAllText(GlobVariable.svGLObPathAppData.Replace("\", "/") & "/Global4107Bribenor.var", vbLf & "varh=7" & vbLf)
+        Assert.False(RunLine("{{IncGlobVarH 1"))
+        Assert.Equal("8", Parse("{{GlobVarH}"))
         RunLine("{{SetGlobVarG 2")
         RunLine("{{IncGlobVarG 1")
         RunLine("{{MulGlobVarG 3")
