@@ -161,8 +161,13 @@ Store:
 
         Return f_ReturnValue
 
-' Any error after the handler is set returns False.
+' Any error after the handler is set returns False. An opened file is closed so that a later save
+' can open it again; after a failed write the first close fails as well and the second releases it.
 PROC_ERR:
+        On Error GoTo -1
+        On Error Resume Next
+        If f_No <> 0 Then FileClose(f_No) : FileClose(f_No)
+        On Error GoTo 0
         ' Error Handler in case of any error
         Beep()
         MsgBox(Lang(507), MsgBoxStyle.Exclamation)

@@ -304,9 +304,8 @@ Partial Friend Class frmOptions
     End Sub
     Private Sub frmOptions_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Activated
         On Error Resume Next
-        ' Each activation clears the dirty state, including any set while the controls were
-        ' filled. Errors here, such as focusing a control that cannot take focus, are ignored.
-        SetFormClean()
+        ' Errors here, such as focusing a control that cannot take focus, are ignored. The dirty
+        ' state is left as it is, so changes made before switching away stay pending.
         cmdOK.Focus()
         On Error GoTo 0
     End Sub
@@ -449,6 +448,8 @@ Partial Friend Class frmOptions
                 Exit For
             End If
         Next Idx
+        ' Filling the controls above may have marked the form dirty.
+        SetFormClean()
     End Sub
 
 

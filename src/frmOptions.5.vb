@@ -515,11 +515,11 @@ Partial Friend Class frmOptions
         snFile = CShort(FreeFile())
         FileOpen(snFile, p_Filename, OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1)
         i = 0
-        Do While Not EOF(snFile) ' Loop until end of file.
+        Do While Not EOF(snFile) And i < UBound(arrGLObFilterArray) ' Loop until end of file or a full array.
             t = LineInput(snFile)
             ' Blank and whitespace-only lines are skipped; entries are stored from index 1, so the
-            ' count equals the last index used. A file with more non-blank lines than the array
-            ' holds raises an error.
+            ' count equals the last index used. Non-blank lines beyond the array's last index are
+            ' not read.
             If Trim(t) <> "" Then
                 i = i + 1
                 arrGLObFilterArray(i) = t
@@ -603,7 +603,8 @@ Partial Friend Class frmOptions
         'Code page UTF-8, as FileOpen reads it under Mono
         On Error GoTo open_error
         FileOpen(sngFile, p_Filename, OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1)
-        On Error GoTo 0
+        ' A line that cannot be stored is reported at line_error and skipped.
+        On Error GoTo line_error
         ' Cleared before reading so the check after the loop can tell whether the file set a
         ' quotation mark.
         svGLObQuotationMark = ""
@@ -628,16 +629,19 @@ Partial Friend Class frmOptions
                 shiftaltassign = True
             Else
                 'Seperate the line into three parts
+                part3 = Nothing
                 LngSeperateLine(str, part1, part2, part3)
-                ' Assignment lines that come before any section header are split but not stored.
-                If keyassign Then
+                ' Assignment lines that come before any section header are split but not stored. An
+                ' empty line, or one without '=' or ',', leaves part3 Nothing and is not stored
+                ' either.
+                If keyassign And part3 IsNot Nothing Then
                     ' The first part is used as the array row, so it must be a whole number within
-                    ' the array bounds; anything else raises an error here, outside the open-error
-                    ' handler.
+                    ' the array bounds; anything else raises an error here, which line_error
+                    ' reports before the next line is read.
                     arrGLObKeyArray(CInt(part1), 1) = part2
                     arrGLObKeyArray(CInt(part1), 2) = part3
                     arrGLObKeyArray(CInt(part1), 0) = "KeyAssignments"
-                ElseIf shiftaltassign Then
+                ElseIf shiftaltassign And part3 IsNot Nothing Then
                     ' Shift and Alt entries are numbered in file order starting at 1, so row 0 is
                     ' never filled by this loop.
                     lngGLObShiftAltCounter = lngGLObShiftAltCounter + 1
@@ -650,7 +654,9 @@ Partial Friend Class frmOptions
                     Debug.Assert(True, "")
                 End If
             End If
+next_line:
         Loop
+        On Error GoTo 0
         ' A file without a quotation mark entry still loads, after a warning, with a placeholder
         ' value.
         If svGLObQuotationMark = "" Then
@@ -660,6 +666,10 @@ Partial Friend Class frmOptions
         End If
         FileClose((sngFile))
         Exit Sub
+' Reached when a line cannot be stored, such as a row number that is not a whole number within
+' the array bounds; the line is shown as the other malformed lines are, and reading goes on.
+line_error: MsgBox(Lang(493) & vbCr & str)
+        Resume next_line
 ' Reached only when the file cannot be opened; the stored file name is cleared and the program is
 ' flagged to end.
 open_error: MsgBox(Lang(387) & p_Filename & Lang(388))
