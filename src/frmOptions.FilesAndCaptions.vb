@@ -419,45 +419,45 @@ Partial Friend Class frmOptions
         'Copy the original example file from the installation for the user to play with
         'Warning: On Error Resume Next will also catch file copy problems, 
         'but don't react on these errors.
-        Dim s_Countfile As String
+        Dim s_SourceFile As String
         Dim s_FileName As String
         ' The example file is copied every time this runs, replacing the user's copy, and copy
         ' errors are ignored.
-        s_Countfile = My.Application.Info.DirectoryPath & "\Example.krc"
+        s_SourceFile = My.Application.Info.DirectoryPath & "\Example.krc"
         s_FileName = svGLObPathAppData & "\Example.krc"
 		On Error Resume Next
-        FileCopy(s_Countfile, s_FileName)
+        FileCopy(s_SourceFile, s_FileName)
 		On Error GoTo 0
 
         '-----------------------------------------------------------------------
         'Create relative window filter file if it does not exist
         '-----------------------------------------------------------------------
         'Copy default relative window filter file with all window supress option
-        s_Countfile = My.Application.Info.DirectoryPath & "\RelWinFilter.txt"
+        s_SourceFile = My.Application.Info.DirectoryPath & "\RelWinFilter.txt"
         ' This and the later files are copied only when no user copy exists, so edits in the data
         ' folder are kept.
         s_FileName = svGLObPathAppData & "\RelWinFilter.txt"
-        If FileExist(s_Countfile) Then
+        If FileExist(s_SourceFile) Then
             If Not FileExist(s_FileName) Then
                 On Error Resume Next
-                FileCopy(s_Countfile, s_FileName)
+                FileCopy(s_SourceFile, s_FileName)
                 On Error GoTo 0
             End If
         End If
 
         'If there is no RelWinFilter file then look for the second file and use it instead
         'This file has no filter at all
-        s_Countfile = My.Application.Info.DirectoryPath & "\RelWinFilterOrg.txt"
+        s_SourceFile = My.Application.Info.DirectoryPath & "\RelWinFilterOrg.txt"
         ' The fallback file is copied only if the first copy did not create the target, so it
         ' never replaces the filtered file. The warning appears whenever the fallback is missing,
         ' even when the first copy succeeded.
-        If FileExist(s_Countfile) = False Then
+        If FileExist(s_SourceFile) = False Then
             Beep()
             MsgBox(Lang(676) & vbCr & My.Application.Info.DirectoryPath & "\RelWinFilterOrg.txt" & Lang(677))
         Else
             If Not FileExist(s_FileName) Then
                 On Error Resume Next
-                FileCopy(s_Countfile, s_FileName)
+                FileCopy(s_SourceFile, s_FileName)
                 On Error GoTo 0
             End If
         End If
@@ -465,12 +465,12 @@ Partial Friend Class frmOptions
         '-----------------------------------------------------------------------
         ' Copy macro hotkey definition file
         '-----------------------------------------------------------------------
-        s_Countfile = My.Application.Info.DirectoryPath & "\MacroHotKeys.txt"
+        s_SourceFile = My.Application.Info.DirectoryPath & "\MacroHotKeys.txt"
         s_FileName = svGLObPathAppData & "\MacroHotKeys.txt"
-        If FileExist(s_Countfile) Then
+        If FileExist(s_SourceFile) Then
             If Not FileExist(s_FileName) Then
                 On Error Resume Next
-                FileCopy(s_Countfile, s_FileName)
+                FileCopy(s_SourceFile, s_FileName)
                 On Error GoTo 0
             End If
         End If
@@ -478,12 +478,12 @@ Partial Friend Class frmOptions
         '-----------------------------------------------------------------------
         ' Copy global variable file
         '-----------------------------------------------------------------------
-        s_Countfile = My.Application.Info.DirectoryPath & "\Global4107Bribenor.var"
+        s_SourceFile = My.Application.Info.DirectoryPath & "\Global4107Bribenor.var"
         s_FileName = svGLObPathAppData & "\Global4107Bribenor.var"
-        If FileExist(s_Countfile) Then
+        If FileExist(s_SourceFile) Then
             If Not FileExist(s_FileName) Then
                 On Error Resume Next
-                FileCopy(s_Countfile, s_FileName)
+                FileCopy(s_SourceFile, s_FileName)
                 On Error GoTo 0
             End If
         End If
@@ -567,8 +567,8 @@ Partial Friend Class frmOptions
     Private Sub i_ReadLanguageFile(ByRef p_Filename As String)
         'Read language file code
         '-----------------------
-        Dim sngFile As Short
-        Dim RecMacNum As Short
+        Dim snFile As Short
+        Dim nRow As Short
         Dim part1 As String
         Dim part2 As String
         Dim part3 As String
@@ -579,19 +579,19 @@ Partial Friend Class frmOptions
         'The language array should be empty. If not, the language was not
         'unloaded and more recent assignments will overwrite the older ones
         'From the file.
-        For RecMacNum = 0 To UBound(arrGLObKeyArray)
+        For nRow = 0 To UBound(arrGLObKeyArray)
             ' Clears earlier entries so a reload does not keep assignments from a previous file.
             ' UBound gives the bound of the first dimension, so every row is visited.
-            arrGLObKeyArray(RecMacNum, 0) = ""
-            arrGLObKeyArray(RecMacNum, 1) = ""
-        Next RecMacNum
-        For RecMacNum = 0 To UBound(arrGLObCharArray)
-            arrGLObCharArray(RecMacNum, 0) = ""
-            arrGLObCharArray(RecMacNum, 1) = ""
-            arrGLObCharArray(RecMacNum, 2) = ""
-        Next RecMacNum
+            arrGLObKeyArray(nRow, 0) = ""
+            arrGLObKeyArray(nRow, 1) = ""
+        Next nRow
+        For nRow = 0 To UBound(arrGLObCharArray)
+            arrGLObCharArray(nRow, 0) = ""
+            arrGLObCharArray(nRow, 1) = ""
+            arrGLObCharArray(nRow, 2) = ""
+        Next nRow
 
-        sngFile = CShort(FreeFile())
+        snFile = CShort(FreeFile())
         str = ""
         part1 = ""
         part2 = ""
@@ -602,15 +602,15 @@ Partial Friend Class frmOptions
         'In windows, the ALT key is called the MENU key
         'Code page UTF-8, as FileOpen reads it under Mono
         On Error GoTo open_error
-        FileOpen(sngFile, p_Filename, OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1)
+        FileOpen(snFile, p_Filename, OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1)
         ' A line that cannot be stored is reported at line_error and skipped.
         On Error GoTo line_error
         ' Cleared before reading so the check after the loop can tell whether the file set a
         ' quotation mark.
         svGLObQuotationMark = ""
         lngGLObShiftAltCounter = 0
-        Do While Not EOF(sngFile) 'Loop until end of file.
-            str = LineInput(sngFile)
+        Do While Not EOF(snFile) 'Loop until end of file.
+            str = LineInput(snFile)
             ' These tests run in this order and match substrings anywhere in the line, so a data
             ' line containing one of these words is taken as a setting or section line instead of
             ' an assignment.
@@ -664,7 +664,7 @@ next_line:
             MsgBox(Lang(483) & vbCr & p_Filename & vbCr & Lang(486))
             svGLObQuotationMark = "å" 'Dummy value
         End If
-        FileClose((sngFile))
+        FileClose((snFile))
         Exit Sub
 ' Reached when a line cannot be stored, such as a row number that is not a whole number within
 ' the array bounds; the line is shown as the other malformed lines are, and reading goes on.
