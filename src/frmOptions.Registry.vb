@@ -46,13 +46,13 @@ Partial Friend Class frmOptions
 
         svMOdFontName = svPath
 
-        Dim nFlag100 As Integer
+        Dim nRunOnlyMode As Integer
         ' 100 sets run-only and 200 sets run-only plus protected. Any other value leaves both
         ' flags as they were, because this method never sets them back to False.
-        nFlag100 = FktCommon.AppGetSettingLong("Editor", "TopWindow", 0)
+        nRunOnlyMode = FktCommon.AppGetSettingLong("Editor", "TopWindow", 0)
         ' zur Sicherheit: die Option darf nur einmal vorkommen.
-        If nFlag100 = 100 Then bMOdRunOnly = True
-        If nFlag100 = 200 Then
+        If nRunOnlyMode = 100 Then bMOdRunOnly = True
+        If nRunOnlyMode = 200 Then
             bMOdRunOnly = True
             bMOdRunOnlyProtected = True
         End If
@@ -130,7 +130,7 @@ Partial Friend Class frmOptions
 
         NLSfile = FktCommon.AppGetSettingString("Language", "LangFile", "")
         ' An empty LangFile setting means no keyboard language has been chosen.
-        bMOdKeyboardLanguageChosen = CBool(NLSfile <> "")
+        bMOdKeyboardLanguageChosen = NLSfile <> ""
 
         ' item of the option menu
         sUILanguage = FktCommon.AppGetSettingString("Language", "UILanguage", "")
