@@ -88,7 +88,7 @@ Partial Friend Class frmOptions
         txtDelay.Text = CStr(nMOdInsertDelay)
         ' The delay is stored in milliseconds but shown in whole seconds, with the fraction
         ' dropped: 2500 becomes 2 and 999 becomes 0.
-        txtF2Delay.Text = CStr(Int(CDbl(CStr(nMOdF2Delay)) / 1000))
+        txtF2Delay.Text = CStr(Int(nMOdF2Delay / 1000))
         txtWaitForFocusTimeout.Text = CStr(nMOdF2Timeout)
 
         '# Hotkeys
@@ -486,31 +486,31 @@ Partial Friend Class frmOptions
             Case Translation.Lang(397)
                 ConvertFnTxtToCode = 254
             Case "F1"
-                ConvertFnTxtToCode = 112
+                ConvertFnTxtToCode = Keys.F1
             Case "F2"
-                ConvertFnTxtToCode = 113
+                ConvertFnTxtToCode = Keys.F2
             Case "F3"
-                ConvertFnTxtToCode = 114
+                ConvertFnTxtToCode = Keys.F3
             Case "F4"
-                ConvertFnTxtToCode = 115
+                ConvertFnTxtToCode = Keys.F4
             Case "F5"
-                ConvertFnTxtToCode = 116
+                ConvertFnTxtToCode = Keys.F5
             Case "F6"
-                ConvertFnTxtToCode = 117
+                ConvertFnTxtToCode = Keys.F6
             Case "F7"
-                ConvertFnTxtToCode = 118
+                ConvertFnTxtToCode = Keys.F7
             Case "F8"
-                ConvertFnTxtToCode = 119
+                ConvertFnTxtToCode = Keys.F8
             Case "F9"
-                ConvertFnTxtToCode = 120
+                ConvertFnTxtToCode = Keys.F9
             Case "F10"
-                ConvertFnTxtToCode = 121
+                ConvertFnTxtToCode = Keys.F10
             Case "F11"
-                ConvertFnTxtToCode = 122
+                ConvertFnTxtToCode = Keys.F11
             Case "F12"
-                ConvertFnTxtToCode = 123
+                ConvertFnTxtToCode = Keys.F12
             Case Else
-                ConvertFnTxtToCode = 123
+                ConvertFnTxtToCode = Keys.F12
         End Select
 
     End Function
