@@ -9,7 +9,6 @@ Friend Class frmEditMacroHotKeys
     ''' Set by Add and Delete. It enables Apply and decides whether OK or Apply writes the file.
     ''' </summary>
     Dim bMOdFormDirty As Boolean
-    Dim lngMOdTextLenTwips As Integer
     Dim bMOdDoPutTextToControls As Boolean = True
 
     Private Sub cmdAdd_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdAdd.Click
@@ -102,7 +101,6 @@ Friend Class frmEditMacroHotKeys
 
         cbxChar.Items.IndexOf(0)
 
-        lngMOdTextLenTwips = 0
         Call KeyAssignmentsLoad()
 
         bMOdFormDirty = False
@@ -214,10 +212,6 @@ ErrHandler:
                 'insert only not empty lines
                 If Not buffer = "" Then
                     lstKeyAssignments.Items.Add(buffer)
-                    Dim gfx As Graphics = lstKeyAssignments.CreateGraphics()
-                    Dim sz As SizeF = gfx.MeasureString(lstKeyAssignments.Items(lstKeyAssignments.Items.Count - 1).ToString(), lstKeyAssignments.Font)
-                    Dim len As Integer = CInt(sz.Width)
-                    gfx.Dispose()
 
                 End If
 
