@@ -16,8 +16,6 @@ Friend Class frmShowPattern
 	''' Top is always 50.
 	''' </summary>
 	Public Sub ShowPatterns(ByRef p_iPatternNo As Short, ByRef p_bRight As Boolean, ByRef p_bLeft As Boolean, ByVal p_intPos As Short)
-		Dim Red As Color
-		Red = Color.Blue
 		
 		Dim r As Short
 		
