@@ -48,8 +48,6 @@ Public Class frmAskNew
 
     frmMain.SetVar("{{SetVarAskCheckBoxX55_0 " + Trim(Str(cb)), tmp)
 
-    tmp = 0
-
     radioIndex = 0
     If radAsk1.Checked Then
       frmMain.SetVar("{{SetVarAskRadioBoxX55_1 " + Trim(Str(1)), tmp)
