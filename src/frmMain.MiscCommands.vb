@@ -254,7 +254,7 @@ Fehler1:
     Public Sub SwitchOrStart(ByRef p_Command As String, ByRef p_bEnde As Boolean)
         Dim bReturn As Boolean
         Dim Appname As String
-        Dim nLen As Integer
+        Dim nProcessId As Integer
         Dim FileName As String
         Dim bUnabletoSwitch As Boolean
         Dim n As Integer
@@ -300,7 +300,7 @@ Fehler1:
         On Error GoTo Label1
         ' The whole text after "|" is passed to Shell. If it cannot be started, the macro ends
         ' with a message.
-        nLen = Shell(FileName, AppWinStyle.NormalFocus)
+        nProcessId = Shell(FileName, AppWinStyle.NormalFocus)
         On Error GoTo 0
         Exit Sub
 Fehler1:
@@ -320,15 +320,13 @@ Label1:
     End Sub
 
     Public Sub CompareFiles(ByRef p_Command As String, ByRef p_bEndeFlag As Boolean)
-        Dim bEnde As Boolean
+        Dim bReturn As Boolean
         Dim Handle As Integer
         Dim maxlen As Integer
         Dim n As Integer
         Dim Handle2 As Integer
-        Dim ComLen2Name As String
-        Dim ComLen1Name As String
-        Dim sTmpCmd As String
-        sTmpCmd = p_Command
+        Dim sFile2Head As String
+        Dim sFile1Head As String
 
         ' Drops the first 14 characters, the "{{CompareFiles" keyword, leaving
         ' "<file1>|<file2>|<count>".
@@ -338,7 +336,7 @@ Label1:
         p_bEndeFlag = False
         n = InStr(1, p_Command, "|")
         If n = 0 Then
-            bEnde = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
+            bReturn = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
             Beep()
             MsgBox("{{CompareFiles:  " & p_Command & vbCr & Lang(531) & " '|'" & vbCr & vbCr & Lang(427))
             PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -352,7 +350,7 @@ Label1:
         'p_Command übrigbleibend muss enthalten:  '<filename2>|zahl
         n = InStr(1, p_Command, "|")
         If n = 0 Then
-            bEnde = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
+            bReturn = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
             Beep()
             MsgBox("{{CompareFiles:  " & p_Command & vbCr & Lang(533) & "  '|'" & vbCr & vbCr & Lang(427))
             PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -366,7 +364,7 @@ Label1:
         'p_Command übrigbleibend muss enthalten:  'zahl
         maxlen = Val(p_Command)
         If maxlen = 0 Then
-            bEnde = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
+            bReturn = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
             Beep()
             MsgBox("{{CompareFiles:  " & p_Command & vbCr & Lang(534) & vbCr & vbCr & Lang(427))
             PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -377,8 +375,8 @@ Label1:
 
         ' In Binary mode FileGet reads as many characters as the target string already holds.
         ' Pre-filling the buffers therefore sets how much of each file is compared.
-        ComLen1Name = New String(" "c, maxlen)
-        ComLen2Name = New String(" "c, maxlen)
+        sFile1Head = New String(" "c, maxlen)
+        sFile2Head = New String(" "c, maxlen)
 
         ' Quotation marks are removed from the names before the existence checks.
         FktCommon.ReplaceText(svMOdCompareFileName1, """", "", True)
@@ -387,7 +385,7 @@ Label1:
         FktCommon.ReplaceText(svMOdCompareFileName2, GlobVariable.svGLObQuotationMark, "", True)
 
         If Not FktFile.FileExist(svMOdCompareFileName1) Then
-            bEnde = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
+            bReturn = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
             Beep()
             MsgBox(Lang(374) & vbCr & svMOdCompareFileName1 & vbCr & Lang(535) & vbCr & vbCr & Lang(427))
             PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -397,7 +395,7 @@ Label1:
         End If
 
         If Not FktFile.FileExist(svMOdCompareFileName2) Then
-            bEnde = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
+            bReturn = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
             Beep()
             MsgBox(Lang(374) & vbCr & svMOdCompareFileName2 & vbCr & Lang(535) & vbCr & vbCr & Lang(427))
             PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -408,15 +406,15 @@ Label1:
 
         Handle = FreeFile()
         FileOpen(Handle, svMOdCompareFileName1, OpenMode.Binary, OpenAccess.Read)
-        FileGet(Handle, ComLen1Name)
+        FileGet(Handle, sFile1Head)
         FileClose(Handle)
 
         Handle2 = FreeFile()
         FileOpen(Handle2, svMOdCompareFileName2, OpenMode.Binary, OpenAccess.Read)
-        FileGet(Handle2, ComLen2Name)
+        FileGet(Handle2, sFile2Head)
         FileClose(Handle2)
 
-        If ComLen1Name <> ComLen2Name Then
+        If sFile1Head <> sFile2Head Then
             ' The result replaces the caller's command text: "1" if the compared starts match, "0"
             ' if not.
             p_Command = "0"
@@ -435,7 +433,7 @@ Label1:
         Dim Sleepzeit As Long 'NEU
         Dim i As Long ' NEU
         Dim zws As String
-        Dim SleepMultiplyer(4) As Long
+        Dim SleepMaxValue(4) As Long
         Dim Sleepstring(4) As String
         Dim timeMult As Long
         Dim SleepStartWert As Long
@@ -494,19 +492,19 @@ Label1:
             Select Case timeMult
                 Case 1
                     zws = "sec."
-                    SleepMultiplyer(1) = 60 * 60 * 24 * 365 * 10
+                    SleepMaxValue(1) = 60 * 60 * 24 * 365 * 10
                     n = 1
                 Case 2
                     zws = "min."
-                    SleepMultiplyer(1) = 60 * 24 * 365 * 10
+                    SleepMaxValue(1) = 60 * 24 * 365 * 10
                     n = 60
                 Case 3
                     zws = Lang(553)
-                    SleepMultiplyer(1) = 24 * 365 * 10
+                    SleepMaxValue(1) = 24 * 365 * 10
                     n = 60 * 60
                 Case 4
                     zws = Lang(554)
-                    SleepMultiplyer(1) = 365 * 10
+                    SleepMaxValue(1) = 365 * 10
                     n = 60 * 60 * 24
             End Select
 
@@ -523,7 +521,7 @@ Label1:
                 p_bEndeFlag = True
                 Exit Sub
             End If
-            If Val(Sleepstring(i)) > SleepMultiplyer(1) Or Val(Sleepstring(i)) < 0 Then
+            If Val(Sleepstring(i)) > SleepMaxValue(1) Or Val(Sleepstring(i)) < 0 Then
                 bReturn = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
                 Beep()
                 MsgBox(Lang(536) & vbCr & Sleepstring(i) & " " & zws & vbCr & Lang(538) & vbCr & vbCr & Lang(427))
@@ -540,7 +538,7 @@ Label1:
         Next
 
         'Immer ohne Delay übergeben, da der Original-Delay noch genauer mißt und dann sofort einen Switch anlaufen kann.
-        p_Command = "{{delay " & Str((Sleepzeit * CLng(1000))) & "}"
+        p_Command = "{{delay " & Str(Sleepzeit * 1000) & "}"
 
         Exit Sub
 
