@@ -33,14 +33,13 @@ Partial Friend Class frmMain
         Dim bOk As Boolean
         Dim lWaitForTimeCounter As Integer
 
-        Dim strWaitTime As String = ""
+        Dim strSecond As String = ""
         Dim strCommand(4) As String
         Dim lPos As Integer
-        Dim lNrOfColon As Integer
         Dim lNrOfDagaFields As Integer
+        Dim strDays As String
         Dim strHour As String
         Dim strMinute As String
-        Dim strSecond As String
 
 
         ' Drops the 14-character prefix "{{WaitForTime:".
@@ -87,40 +86,40 @@ Partial Friend Class frmMain
         End If
 
         ' Missing fields default to "0".
-        strSecond = 0
         strMinute = 0
         strHour = 0
+        strDays = 0
 
 
         ' Fields are filled from the right, so the last one is always the seconds. "2:10:15:00"
         ' waits for two day changes and then for 10:15:00, while "10:15:00" waits for that time
         ' today.
         If lNrOfDagaFields = 1 Then
-            strWaitTime = strCommand(1)
-        End If
-        If lNrOfDagaFields = 2 Then
-            strWaitTime = strCommand(2)
             strSecond = strCommand(1)
         End If
-        If lNrOfDagaFields = 3 Then
-            strWaitTime = strCommand(3)
+        If lNrOfDagaFields = 2 Then
             strSecond = strCommand(2)
             strMinute = strCommand(1)
         End If
-        If lNrOfDagaFields = 4 Then
-            strWaitTime = strCommand(4)
+        If lNrOfDagaFields = 3 Then
             strSecond = strCommand(3)
             strMinute = strCommand(2)
             strHour = strCommand(1)
         End If
+        If lNrOfDagaFields = 4 Then
+            strSecond = strCommand(4)
+            strMinute = strCommand(3)
+            strHour = strCommand(2)
+            strDays = strCommand(1)
+        End If
 
-        ' The X mode is only reachable with four fields, because with fewer strHour stays "0".
-        If strHour.ToUpper = "X" Then
+        ' The X mode is only reachable with four fields, because with fewer strDays stays "0".
+        If strDays.ToUpper = "X" Then
 
             On Error GoTo L0
-            ' strMinute, strSecond and strWaitTime hold hour, minute and second in that order. A
+            ' strHour, strMinute and strSecond hold hour, minute and second in that order. A
             ' string TimeValue cannot parse jumps to L0.
-            IStartDayTime = TimeValue(strMinute & ":" & strSecond & ":" & strWaitTime)
+            IStartDayTime = TimeValue(strHour & ":" & strMinute & ":" & strSecond)
             On Error GoTo 0
 
             lWaitForTimeCounter = 0
@@ -163,13 +162,13 @@ Partial Friend Class frmMain
         Else
 
             On Error GoTo L0
-            IStartDayTime = TimeValue(strMinute & ":" & strSecond & ":" & strWaitTime)
+            IStartDayTime = TimeValue(strHour & ":" & strMinute & ":" & strSecond)
 
             lActDay = DateAndTime.Day(Today)
             lStartDay = lActDay
 
             ' Val gives 0 for non-numeric text, so a bad day count waits for today only.
-            dDays = Val(strHour)
+            dDays = Val(strDays)
 
             lWaitForTimeCounter = 0
             On Error GoTo 0
@@ -250,7 +249,7 @@ L0:
         Dim lPos As Integer
         Dim strDestination As String
         Dim strOverWriteField As String = ""
-        Dim svSourcePath As String
+        Dim svDestinationPath As String
         Dim bOk As Boolean
 
         ' Drops the 11-character prefix "{{CopyFile:".
@@ -301,13 +300,13 @@ L0:
             End If
         End If
 
-        svSourcePath = ""
+        svDestinationPath = ""
         ' Errors from FileGetPath are suppressed. An empty result stops the macro in either mode.
         On Error Resume Next
-        svSourcePath = FileGetPath(strDestination)
+        svDestinationPath = FileGetPath(strDestination)
         On Error GoTo 0
 
-        If svSourcePath = "" Then
+        If svDestinationPath = "" Then
             bOk = SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
 
             Beep()
@@ -320,7 +319,7 @@ L0:
 
         If strOverWriteField = "0" Then
             ' The trailing backslash is normalised to exactly one before the folder test.
-            If System.IO.Directory.Exists(RemoveLastBackslash(svSourcePath) & "\") = False Then
+            If System.IO.Directory.Exists(RemoveLastBackslash(svDestinationPath) & "\") = False Then
                 bOk = SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
 
                 Beep()
@@ -571,7 +570,7 @@ L1:
             On Error Resume Next
             ' With OverWrite False an existing target makes File.Copy raise. Resume Next swallows
             ' it, so the old file stays and the loop moves on. Any other failure is recorded.
-            System.IO.File.Copy(OldFiles(i).ToString, NewPath & "\" & IO.Path.GetFileName(OldFiles(i)), OverWrite)
+            System.IO.File.Copy(OldFiles(i), NewPath & "\" & IO.Path.GetFileName(OldFiles(i)), OverWrite)
 
             If Err.Number <> 0 And (OverWrite Or Not System.IO.File.Exists(NewPath & "\" & IO.Path.GetFileName(OldFiles(i)))) Then
                 svMOdBribenorCopyDirError = NewPath & "\" & IO.Path.GetFileName(OldFiles(i))
