@@ -232,15 +232,14 @@ TagErrorFlag:
 
     '{{CheckFocus 12,34,100,10,50,5}
     Public Sub CheckFocus(ByRef p_Command As String, ByRef p_bEndeFlag As Boolean)
-        Dim bFlag As Boolean
         Dim bRetc As Boolean
         Dim bAttached As Boolean
         Dim lI As Integer
         Dim lChildHandle As Integer
         Dim lParentHandle As Integer
         Dim lNewWinHdlKeyPressed As Integer
-        Dim lThreadId_1 As Integer
-        Dim lThreadId_2 As Integer
+        Dim lProcessId_1 As Integer
+        Dim lProcessId_2 As Integer
         Dim lNewWinHdlKeyRecThreadId As Integer
         Dim lNewWinHdlKeyPressedThreadId As Integer
 
@@ -253,7 +252,6 @@ TagErrorFlag:
         Dim nWidthSpan As Integer
         Dim nHeightSpan As Integer
 
-        bFlag = False
         p_bEndeFlag = False
 
         ' Val reads only the leading number, so the closing brace is ignored. For
@@ -295,8 +293,8 @@ TagErrorFlag:
         End If
 
         lNewWinHdlKeyPressed = CInt(GetForegroundWindow())
-        lNewWinHdlKeyRecThreadId = GetWindowThreadProcessId(hMOdWinHdlKeyRec, lThreadId_1)
-        lNewWinHdlKeyPressedThreadId = GetWindowThreadProcessId(lNewWinHdlKeyPressed, lThreadId_2)
+        lNewWinHdlKeyRecThreadId = GetWindowThreadProcessId(hMOdWinHdlKeyRec, lProcessId_1)
+        lNewWinHdlKeyPressedThreadId = GetWindowThreadProcessId(lNewWinHdlKeyPressed, lProcessId_2)
 
         ' GetFocus only sees the focused control of input queues attached to the calling thread,
         ' so the foreground window's thread is attached to the thread of hMOdWinHdlKeyRec for the
@@ -305,11 +303,11 @@ TagErrorFlag:
         'Child
         lChildHandle = GetFocus()
         bRetc = GetWindowRect(lChildHandle, rMOdWindowsChildRect)
-        bRetc = CInt(GetClientRect(lChildHandle, rMOdClientChildRect))
+        bRetc = GetClientRect(lChildHandle, rMOdClientChildRect)
         'parent
         lParentHandle = GetParent(lChildHandle)
         bRetc = GetWindowRect(lParentHandle, rMOdWindowsParentRect)
-        bRetc = CInt(GetClientRect(lParentHandle, rMOdClientParentRect))
+        bRetc = GetClientRect(lParentHandle, rMOdClientParentRect)
 
         ' Position is the child's outer rectangle relative to the parent's outer rectangle, so the
         ' parent's border and caption are included. For example, child top 230 and parent top 200
@@ -333,11 +331,9 @@ TagErrorFlag:
 
         ' The result goes back to the caller through p_Command as "1" or "0".
         If nMOdTopReal >= nTop - nTopSpan And nMOdTopReal <= nTop + nTopSpan And nMOdLeftReal >= nLeft - nLeftSpan And nMOdLeftReal <= nLeft + nLeftSpan And nMOdWidthReal >= nWidth - nWidthSpan And nMOdWidthReal <= nWidth + nWidthSpan And nMOdHeightReal >= nHeight - nHeightSpan And nMOdHeightReal <= nHeight + nHeightSpan Then
-            bFlag = True
             p_Command = "1"
         Else
             p_Command = "0"
-            bFlag = False
         End If
     End Sub
 
@@ -348,14 +344,14 @@ TagErrorFlag:
         Dim lChildHandle As Integer
         Dim lParentHandle As Integer
         Dim lNewWinHdlKeyPressed As Integer
-        Dim lThreadId_1 As Integer
-        Dim lThreadId_2 As Integer
+        Dim lProcessId_1 As Integer
+        Dim lProcessId_2 As Integer
         Dim lNewWinHdlKeyRecThreadId As Integer
         Dim lNewWinHdlKeyPressedThreadId As Integer
 
         Dim lWait As Integer
         Dim lCounter As Integer
-        Dim dPrevious As Date
+        Dim dDeadline As Date
 
         Dim nTop As Integer
         Dim nLeft As Integer
@@ -405,21 +401,21 @@ TagErrorFlag:
             End If
         End If
 
-        dPrevious = DateAdd(DateInterval.Second, lWait, Now)
+        dDeadline = DateAdd(DateInterval.Second, lWait, Now)
         While True
             lNewWinHdlKeyPressed = CInt(GetForegroundWindow())
-            lNewWinHdlKeyRecThreadId = GetWindowThreadProcessId(hMOdWinHdlKeyRec, lThreadId_1)
-            lNewWinHdlKeyPressedThreadId = GetWindowThreadProcessId(lNewWinHdlKeyPressed, lThreadId_2)
+            lNewWinHdlKeyRecThreadId = GetWindowThreadProcessId(hMOdWinHdlKeyRec, lProcessId_1)
+            lNewWinHdlKeyPressedThreadId = GetWindowThreadProcessId(lNewWinHdlKeyPressed, lProcessId_2)
 
             bAttached = AttachThreadInput(lNewWinHdlKeyPressedThreadId, lNewWinHdlKeyRecThreadId, True)
             'Child
             lChildHandle = GetFocus()
             bRetc = GetWindowRect(lChildHandle, rMOdWindowsChildRect)
-            bRetc = CInt(GetClientRect(lChildHandle, rMOdClientChildRect))
+            bRetc = GetClientRect(lChildHandle, rMOdClientChildRect)
             'parent
             lParentHandle = GetParent(lChildHandle)
             bRetc = GetWindowRect(lParentHandle, rMOdWindowsParentRect)
-            bRetc = CInt(GetClientRect(lParentHandle, rMOdClientParentRect))
+            bRetc = GetClientRect(lParentHandle, rMOdClientParentRect)
 
             nMOdTopReal = rMOdWindowsChildRect.Top - rMOdWindowsParentRect.Top
             nMOdLeftReal = rMOdWindowsChildRect.Left_Renamed - rMOdWindowsParentRect.Left_Renamed
@@ -446,7 +442,7 @@ TagErrorFlag:
             End If
             ' The deadline is checked after a full measurement, so a timeout of 0 still tests
             ' once.
-            If dPrevious < Now Then
+            If dDeadline < Now Then
                 p_Command = "0"
                 Exit While
             End If
@@ -455,7 +451,7 @@ TagErrorFlag:
             System.Windows.Forms.Application.DoEvents()
             MySleep(450, "")
             ' Remaining seconds are clamped to 0 for the status text once the deadline has passed.
-            lCounter = CInt(DateDiff(DateInterval.Second, Now, dPrevious))
+            lCounter = CInt(DateDiff(DateInterval.Second, Now, dDeadline))
             If lCounter < 0 Then lCounter = 0
             SetStatusTextInfo(Lang(544) & Str(lCounter) & " s")
         End While
