@@ -28,9 +28,9 @@ Partial Friend Class frmMain
 		Dim nToleranceHeight As Integer
 
 		Dim nActWinThreadProsesID, nActWinThreadId As Integer
-		Dim nLoopThreadProsesID, nLoopWinThreadId As Integer
+		Dim nKeyRecThreadProsesID, nKeyRecWinThreadId As Integer
 		Dim bAttachConfirmation As Boolean
-		Dim nLoopWinHdl As Integer
+		Dim nParentWinHdl As Integer
 		Dim nActWinHdl As Integer
 		Dim nFocusWinHdl As Integer
 		Dim nTick As Integer
@@ -60,7 +60,7 @@ Partial Friend Class frmMain
 		' Missing tolerances stay 0, which requires an exact match. For example, "10,20,30,40,5"
 		' waits up to 5 s while the control sits exactly at top 10, left 20, width 30, height 40.
 		If nPosStart = 0 Then
-			GoTo Exit_Renamed
+			GoTo EndOfArgs
 		End If
 
 		p_Command = Mid(p_Command, nPosStart + 1)
@@ -68,7 +68,7 @@ Partial Friend Class frmMain
 		nPosStart = InStr(1, p_Command, ",")
 
 		If nPosStart = 0 Then
-			GoTo Exit_Renamed
+			GoTo EndOfArgs
 		End If
 
 		p_Command = Mid(p_Command, nPosStart + 1)
@@ -76,7 +76,7 @@ Partial Friend Class frmMain
 		nPosStart = InStr(1, p_Command, ",")
 
 		If nPosStart = 0 Then
-			GoTo Exit_Renamed
+			GoTo EndOfArgs
 		End If
 
 		p_Command = Mid(p_Command, nPosStart + 1)
@@ -84,13 +84,13 @@ Partial Friend Class frmMain
 		nPosStart = InStr(1, p_Command, ",")
 
 		If nPosStart = 0 Then
-			GoTo Exit_Renamed
+			GoTo EndOfArgs
 		End If
 
 		p_Command = Mid(p_Command, nPosStart + 1)
 		nToleranceHeight = CInt(Val(p_Command))
 
-Exit_Renamed:
+EndOfArgs:
 
 		' The deadline is computed once, so the delay counts from here and not from each poll.
 		vTimeReturn = DateAdd(Microsoft.VisualBasic.DateInterval.Second, nDelayTimer, Now)
@@ -99,20 +99,20 @@ Exit_Renamed:
 			nActWinHdl = GetForegroundWindow
 
 			'Attach the thread inputs
-			nLoopWinThreadId = FktWinAPI.GetWindowThreadProcessId(hMOdWinHdlKeyRec, nLoopThreadProsesID)
+			nKeyRecWinThreadId = FktWinAPI.GetWindowThreadProcessId(hMOdWinHdlKeyRec, nKeyRecThreadProsesID)
 			nActWinThreadId = FktWinAPI.GetWindowThreadProcessId(nActWinHdl, nActWinThreadProsesID)
 			' Attaching to the foreground thread's input lets GetFocus return the focused control
 			' of another process's window.
-			bAttachConfirmation = AttachThreadInput(nActWinThreadId, nLoopWinThreadId, True)
+			bAttachConfirmation = AttachThreadInput(nActWinThreadId, nKeyRecWinThreadId, True)
 
 			nFocusWinHdl = GetFocus()
 			'Get the sizes for the calculations
 			bRetCode = GetWindowRect(nFocusWinHdl, rMOdWindowsChildRect)
 			bRetCode = (GetClientRect(nFocusWinHdl, rMOdClientChildRect) <> 0) 'child sizes
 
-			nLoopWinHdl = GetParent(nFocusWinHdl)
-			bRetCode = GetWindowRect(nLoopWinHdl, rMOdWindowsParentRect) 'parent sizes, necessary for the calculation
-			bRetCode = (GetClientRect(nLoopWinHdl, rMOdClientParentRect) <> 0)
+			nParentWinHdl = GetParent(nFocusWinHdl)
+			bRetCode = GetWindowRect(nParentWinHdl, rMOdWindowsParentRect) 'parent sizes, necessary for the calculation
+			bRetCode = (GetClientRect(nParentWinHdl, rMOdClientParentRect) <> 0)
 
 			'Calculations of hwnd field
 			nMOdTopReal = rMOdWindowsChildRect.Top - rMOdWindowsParentRect.Top
@@ -122,7 +122,7 @@ Exit_Renamed:
 
 			'Detach the Thread inputs if necessary
 			If bAttachConfirmation <> 0 Then
-				bRetCode = AttachThreadInput(nActWinThreadId, nLoopWinThreadId, False)
+				bRetCode = AttachThreadInput(nActWinThreadId, nKeyRecWinThreadId, False)
 			End If
 
 			'Compare values
