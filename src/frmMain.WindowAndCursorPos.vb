@@ -29,7 +29,7 @@ Partial Friend Class frmMain
         'Declarations
         Dim WindowPosition As FktWinAPI.RECT
         Dim bLOcRetVal As Boolean
-        Dim lhWndGlObThisWindow As Integer
+        Dim lhWndForeground As Integer
         Dim lLOcRetVal As Integer
         Dim sLOcWindowName As String
         Dim sLoc_EnvList As String = ""
@@ -75,10 +75,10 @@ Partial Friend Class frmMain
         MySleep(100, "")
 
         'Ermitteln Koordinaten
-        lhWndGlObThisWindow = FktWinAPI.GetForegroundWindow() 'Handle vom Vordergrundfenster
+        lhWndForeground = FktWinAPI.GetForegroundWindow() 'Handle vom Vordergrundfenster
         ' GetWindowRect gives screen coordinates of the outer frame. Right and Bottom are end
         ' points, not sizes: a window at 100,50 that is 800x600 yields 100,50,900,650.
-        lLOcRetVal = FktWinAPI.GetWindowRect(lhWndGlObThisWindow, WindowPosition) 'Abmessungen ermitteln
+        lLOcRetVal = FktWinAPI.GetWindowRect(lhWndForeground, WindowPosition) 'Abmessungen ermitteln
 
         'Rückgabewerte
         PixelX = WindowPosition.Left_Renamed
@@ -132,8 +132,6 @@ Err_OCX:
         Dim bLOcRetVal As Boolean
         Dim lLOcMyCursorPos As FktWinAPI.PointType
 
-        Dim lPixelX As Integer
-        Dim lPixelY As Integer
         Dim sSetCommand As String
 
         Dim sLoc_EnvList As String = ""
@@ -159,9 +157,6 @@ Err_OCX:
         FktWinAPI.GetCursorPos(lLOcMyCursorPos)
         PixelX = lLOcMyCursorPos.x
         PixelY = lLOcMyCursorPos.y
-
-        lPixelX = MousePosition.X
-        lPixelY = MousePosition.Y
 
         'Info an Macroausführungsschicht übergeben
         sSetCommand = "{{SetVarGetCursorCoord_X " & CStr(PixelX)
