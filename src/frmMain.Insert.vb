@@ -39,7 +39,7 @@ Partial Friend Class frmMain
 
     ' One command line from the Insert menu, in the bracket DoComAddCommand_Part2 uses
     Private Sub InsertCodeLine(ByVal p_Text As String)
-        Dim b As FormModeT = MOdFormMode
+        Dim SavedFormMode As FormModeT = MOdFormMode
 
         CodeCalculateOldVars()
         MOdFormMode = FormModeT.FM_RECORDING_AUTO
@@ -47,7 +47,7 @@ Partial Friend Class frmMain
         SetFormDirty()
         CodeInsert(p_Text, bMOdLineFlag, True, True)
         bMOdLineFlag = False
-        MOdFormMode = b
+        MOdFormMode = SavedFormMode
         UpdateForm()
     End Sub
 
