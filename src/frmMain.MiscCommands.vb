@@ -115,7 +115,7 @@ Fehler1:
         Dim sSaveLine As String
         Dim TextinTxtbox As String
         Dim X As Integer
-        Dim zz As Integer
+        Dim nCaretPos As Integer
         TextinTxtbox = ""
         bWasDirty = GlobVariable.bGLObDirty
         bMOdAbortFlag = False
@@ -166,8 +166,8 @@ Fehler1:
         ' SelectionStart is 0-based, so the 1-based start of "===>> " plus 5 puts the caret just
         ' after the six-character prefix. It is found in the box's own text, which counts the line
         ' breaks as the box does (Mono's box keeps each CR LF written above as two characters).
-        zz = InStr(txtMacroCode.Text, "===>> ") + 5
-        txtMacroCode.SelectionStart = zz
+        nCaretPos = InStr(txtMacroCode.Text, "===>> ") + 5
+        txtMacroCode.SelectionStart = nCaretPos
 
         GlobVariable.nGLObOldTab = 1
         txtMacroCode.Focus()
@@ -245,7 +245,7 @@ Fehler1:
             End If
 
             Timer2.Enabled = False
-        End If ' iSleepTime <> 0
+        End If ' p_SleepTime <> 0
     End Sub
 
     'Funktion für "SwitchOrStart
