@@ -35,7 +35,6 @@ Partial Friend Class frmMain
         Dim iFoundPos, iPos As Integer
         Dim svHelpCmdBefore, svHelpCmdAfter, sVariableName As String
         Dim iVarNewValueAfter As Integer
-        Dim ReturnCode As Boolean
 
         'Down-Cousor
         If InStr(p_svCmdSmall, "{{downloop") <> 0 Then
@@ -351,7 +350,7 @@ Partial Friend Class frmMain
 LABEL_ErrVar:
 
         Beep()
-        ReturnCode = SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
+        SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
         ' The message shows the whole command text rather than the extracted value.
         MsgBox(lang(473) & p_svCmd & vbCr & vbCr & lang(427))
         PlacePointerInMacroWindow(1, 1, 1, 1, False)

@@ -17,9 +17,6 @@ Partial Friend Class frmMain
         Dim lSpace As Integer
         Dim i As Short
 
-        Dim a As Boolean
-        Dim Erg As MsgBoxResult
-
         If InStr(svCmdSmall, "{{setindex") = 1 Then
             ' logging
             i = 1
@@ -80,7 +77,7 @@ Partial Friend Class frmMain
                     svMOdIndexValue9 = svMOdIndexValue
                 Case Else
                     'Errorhandling
-                    a = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
+                    FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
 
                     MsgBox(Translation.Lang(439) & vbCr & svCmd & vbCr & vbCr & Translation.Lang(440) & vbCr & vbCr & Translation.Lang(427))
@@ -106,7 +103,7 @@ Partial Friend Class frmMain
             If lSpace Then buf2 = Trim(Mid(svCmd, lSpace))
             If buf2 <> "" Then
                 'Errorhandling
-                a = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
+                FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
                 Beep()
                 MsgBox(Translation.Lang(441) & vbCr & "'" & svCmd & "'" & vbCr & Translation.Lang(442) & vbCr & vbCr & Translation.Lang(427))
 
@@ -145,7 +142,7 @@ Partial Friend Class frmMain
                     svMOdIndexValue = svMOdIndexValue9
                 Case Else
                     'Errorhandling
-                    a = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
+                    FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     MsgBox(Translation.Lang(439) & vbCr & svCmd & vbCr & vbCr & Translation.Lang(443) & vbCr & vbCr & Translation.Lang(427))
 
@@ -157,9 +154,9 @@ Partial Friend Class frmMain
             'Wenn der Index nicht gesetzt wurde abbrechen
             If IsNothing(svMOdIndexValue) Then
                 'Errorhandling
-                a = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
+                FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
                 Beep()
-                Erg = MsgBox(SetValue & Translation.Lang(444) & vbCr & vbCr & Translation.Lang(427), vbOKOnly, Translation.Lang(445) & " {{Index..")
+                MsgBox(SetValue & Translation.Lang(444) & vbCr & vbCr & Translation.Lang(427), vbOKOnly, Translation.Lang(445) & " {{Index..")
 
                 PlacePointerInMacroWindow(1, 1, 1, 1, False)
                 'End of errorhandling

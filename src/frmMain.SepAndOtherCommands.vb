@@ -15,7 +15,6 @@ Partial Friend Class frmMain
     ''' is set True only through the two labels at the end.
     ''' </summary>
     Public Sub AuslagerungSepAndOthers(ByRef p_svCmd As String, ByRef p_svCmdSmall As String, ByRef p_KeyFlag As Boolean, ByRef p_bGotoEnde As Boolean)
-        Dim bKlaFlg As Boolean
         Dim bTemp As Boolean
         Dim aTemp() As String
         Dim bAlwaysFlag As Boolean
@@ -93,7 +92,7 @@ Partial Friend Class frmMain
             ' An empty argument is an error and leaves through bIfEndKlaBlockLabel, which sets
             ' p_bGotoEnde.
             If GlobVariable.svGLObMathStrSeparator = "" Then
-                bKlaFlg = SetForegroundWindow(hMOdWinHdlKeyRec)
+                SetForegroundWindow(hMOdWinHdlKeyRec)
                 Beep()
                 MsgBox(Lang(452) + vbCr + "'" + p_svCmd + "'" + vbCr + vbCr + Lang(427))
                 PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -130,7 +129,7 @@ Partial Friend Class frmMain
             'Zeichen für Sprachenumstellungerkennung
             MOdImportSeparator = Microsoft.VisualBasic.Left(MOdImportSeparator, 1)
             If MOdImportSeparator = "" Then
-                bKlaFlg = SetForegroundWindow(hMOdWinHdlKeyRec)
+                SetForegroundWindow(hMOdWinHdlKeyRec)
                 Beep()
                 MsgBox(Lang(452) + vbCr + "'" + p_svCmd + "'" + vbCr + vbCr + Lang(427))
                 PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -187,7 +186,7 @@ Partial Friend Class frmMain
                 bTemp = False
             End If
             LogWrite(1, p_svCmd & svMOdCommentForLog, False)
-            bKlaFlg = SetForegroundWindow(hMOdWinHdlKeyRec)
+            SetForegroundWindow(hMOdWinHdlKeyRec)
 
             p_KeyFlag = False
 
@@ -559,7 +558,7 @@ Partial Friend Class frmMain
                         ' With bAlwaysFlag set, an empty answer is accepted without asking, and
                         ' SetVarAskX55 is set to 1.
                         If bAlwaysFlag = False Then            'bring Box nur wenn Optionen nicht gesperrt
-                            bKlaFlg = SetForegroundWindow(hMOdWinHdlKeyRec)
+                            SetForegroundWindow(hMOdWinHdlKeyRec)
                             Beep()
                             intResult = MsgBox(Lang(458), vbYesNo)                                        '"Bitte Antwort vorgeben. Ohne Antworten geht es nicht weiter...Wollen Sie das Macro abbrechen?"
 
@@ -707,7 +706,7 @@ bVariableHasValueLabel:
             ' intRichtung is still non-zero only if all four commas were found. Fewer commas
             ' abort.
             If intRichtung = 0 Then 'Falsche Anzahl von Kommata
-                bKlaFlg = SetForegroundWindow(hMOdWinHdlKeyRec)
+                SetForegroundWindow(hMOdWinHdlKeyRec)
                 Beep()
                 MsgBox(Lang(453) + vbCr + "'" + p_svCmd + "'" + vbCr + vbCr + Lang(427))
                 PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -959,7 +958,7 @@ bVariableHasValueLabel:
             ' "{{oldpattern" is 12 characters, so position 14 skips one separating character. An
             ' empty value aborts. Only the value 1 turns the old viewer on.
             If Mid(p_svCmd, 14) = "" Then
-                bKlaFlg = SetForegroundWindow(hMOdWinHdlKeyRec)
+                SetForegroundWindow(hMOdWinHdlKeyRec)
                 Beep()
                 MsgBox(Lang(452) + vbCr + "'" + p_svCmd + "'" + vbCr + vbCr + Lang(427))
                 PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1054,7 +1053,7 @@ bVariableHasValueLabel:
 
             End If
             If intRichtung = 0 Then 'Falsche Anzahl von Pipes
-                bKlaFlg = SetForegroundWindow(hMOdWinHdlKeyRec)
+                SetForegroundWindow(hMOdWinHdlKeyRec)
                 Beep()
                 MsgBox(Lang(700) + vbCr + "'" + p_svCmd + "'" + vbCr + vbCr + Lang(427))
 
@@ -1153,7 +1152,7 @@ bScanDirParamsOkLabel:
 
             End If
             If intRichtung = 0 Then 'Falsche Anzahl von Pipes
-                bKlaFlg = SetForegroundWindow(hMOdWinHdlKeyRec)
+                SetForegroundWindow(hMOdWinHdlKeyRec)
                 Beep()
                 MsgBox(Lang(453) + vbCr + "'" + p_svCmd + "'" + vbCr + vbCr + Lang(427))
 
@@ -1166,7 +1165,7 @@ bScanDirParamsOkLabel:
             ' In modes 0 and 1, identical open and close texts would make the two braces
             ' impossible to tell apart, so this is rejected. Mode 2 ignores both texts.
             If (svTemp17 = "0" Or svTemp17 = "1") And (svTemp16 = svTemp14) Then
-                bKlaFlg = SetForegroundWindow(hMOdWinHdlKeyRec)
+                SetForegroundWindow(hMOdWinHdlKeyRec)
                 Beep()
                 MsgBox(Lang(974) + vbCr + vbCr + Lang(427))
                 PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1224,7 +1223,7 @@ bIfEndKlaBlockLabel:
 bScanDirectEventErrorLabel:
         'Meldung bei Fehler Error Funktion für anlegen und wegschreiben des scanverzeichnis logs
         Beep()
-        bKlaFlg = SetForegroundWindow(hMOdWinHdlKeyRec)
+        SetForegroundWindow(hMOdWinHdlKeyRec)
         MsgBox("'" + svTemp17 + Lang(474) + p_svCmd + vbCr + vbCr + Lang(427))
         PlacePointerInMacroWindow(1, 1, 1, 1, False)
         GlobVariable.bGLObMasterFlag = False
