@@ -34,12 +34,12 @@ Partial Friend Class frmMain
         Dim svTemp14 As String
         Dim svTemp16 As String
         Dim svTemp17 As String
-        Dim svTemp18 As String
-        Dim svTemp19 As String
-        Dim svTemp20 As String
-        Dim svTemp25 As String
-        Dim svTemp26 As String
-        Dim svTemp27 As String
+        Dim svSortArgs As String
+        Dim svArgsRest As String
+        Dim svAskDefault As String
+        Dim svCheckBoxBits As String
+        Dim svAskPrompt As String
+        Dim svClipboardText As String
         Dim varVariablen As Object = ""
         Dim varValue As Object = ""
 
@@ -52,15 +52,15 @@ Partial Friend Class frmMain
         Dim varTemp1 As Object
         Dim maxMacroVarTemp As Integer
 
-        svTemp25 = ""
-        svTemp27 = ""
-        svTemp19 = ""
-        svTemp20 = ""
-        svTemp26 = ""
+        svCheckBoxBits = ""
+        svClipboardText = ""
+        svArgsRest = ""
+        svAskDefault = ""
+        svAskPrompt = ""
         svTemp14 = ""
         svTemp16 = ""
         svTemp17 = ""
-        svTemp18 = ""
+        svSortArgs = ""
 
         'Seperator
         If InStr(p_svCmdSmall, "{{mathstrseparator") = 1 Then
@@ -215,8 +215,8 @@ Partial Friend Class frmMain
 
                 End If
                 LogWrite(2, p_svCmd, True)
-                svTemp20 = ""
-                svTemp26 = ""
+                svAskDefault = ""
+                svAskPrompt = ""
 
                 bAlwaysFlag = False
                 svTemp14 = p_svCmd
@@ -230,10 +230,10 @@ Partial Friend Class frmMain
                 aTemp = p_svCmd.Split("|"c)
                 StrLengTemp = aTemp.Length
                 If StrLengTemp > 0 Then
-                    svTemp26 = aTemp(0)
+                    svAskPrompt = aTemp(0)
                 End If
                 If StrLengTemp > 1 Then
-                    svTemp20 = aTemp(1)
+                    svAskDefault = aTemp(1)
                 End If
                 If StrLengTemp > 2 Then
                     If Trim(aTemp(2)) = "1" Then
@@ -244,12 +244,12 @@ Partial Friend Class frmMain
                 ' The full command is restored because only its first word is needed after the
                 ' dialog.
                 p_svCmd = svTemp14
-                If svTemp26 = "" Then
-                    svTemp26 = Lang(457)
+                If svAskPrompt = "" Then
+                    svAskPrompt = Lang(457)
                 End If
                 'Empty Variable
-                ReplaceText(svTemp26, "#emptyX5#", "", True)
-                ReplaceText(svTemp20, "#emptyX5#", "", True)
+                ReplaceText(svAskPrompt, "#emptyX5#", "", True)
+                ReplaceText(svAskDefault, "#emptyX5#", "", True)
 
                 ' TopMost is dropped while the dialog is up. It is restored after the loop and on
                 ' the abort paths before and inside the loop.
@@ -281,20 +281,20 @@ Partial Friend Class frmMain
                     .radAsk5.Checked = False
                     .radAsk6.Checked = False
 
-                    .txtAskAnswer.Text = svTemp20
+                    .txtAskAnswer.Text = svAskDefault
                 End With
 
                 ' The dialog repeats until an answer is given, the user aborts, or bAlwaysFlag
                 ' accepts an empty answer. svTemp16 keeps the prompt because the control modes
-                ' clear svTemp26 so that no info text shows; it is restored at the end of each
+                ' clear svAskPrompt so that no info text shows; it is restored at the end of each
                 ' pass.
                 Do
-                    svTemp16 = svTemp26
+                    svTemp16 = svAskPrompt
                     Beep()
                     frmAskNew.txtInfoText.Show()
                     ' Tab order and the hidden info text depend on the mode. The info box is shown
                     ' again at the top of every pass for plain text prompts.
-                    If svTemp26.ToUpper.Trim = "CHECKBOX" Then
+                    If svAskPrompt.ToUpper.Trim = "CHECKBOX" Then
                         With frmAskNew
                             .chkAsk1.TabIndex = 1
                             .chkAsk2.TabIndex = 2
@@ -308,7 +308,7 @@ Partial Friend Class frmMain
                         End With
 
                     End If
-                    If svTemp26.ToUpper.Trim = "RADIOBOX" Then
+                    If svAskPrompt.ToUpper.Trim = "RADIOBOX" Then
                         With frmAskNew
                             .radAsk1.TabIndex = 1
                             .radAsk2.TabIndex = 2
@@ -322,7 +322,7 @@ Partial Friend Class frmMain
                         End With
 
                     End If
-                    If svTemp26.ToUpper.Trim = "COMBOBOX" Then
+                    If svAskPrompt.ToUpper.Trim = "COMBOBOX" Then
                         With frmAskNew
                             .ComboBoxAsk.TabIndex = 1
                             .cmdOK.TabIndex = 2
@@ -351,64 +351,64 @@ Partial Friend Class frmMain
 
                     'checkbox
 
-                    If svTemp26.ToUpper.Trim = "CHECKBOX" Then
+                    If svAskPrompt.ToUpper.Trim = "CHECKBOX" Then
                         ' A preselection of "1" to "6" checks that single box.
-                        svTemp20 = Trim(svTemp20)
-                        If svTemp20 = "1" Then
+                        svAskDefault = Trim(svAskDefault)
+                        If svAskDefault = "1" Then
                             frmAskNew.chkAsk1.Checked = True
                         End If
-                        If svTemp20 = "2" Then
+                        If svAskDefault = "2" Then
                             frmAskNew.chkAsk2.Checked = True
                         End If
-                        If svTemp20 = "3" Then
+                        If svAskDefault = "3" Then
                             frmAskNew.chkAsk3.Checked = True
                         End If
-                        If svTemp20 = "4" Then
+                        If svAskDefault = "4" Then
                             frmAskNew.chkAsk4.Checked = True
                         End If
-                        If svTemp20 = "5" Then
+                        If svAskDefault = "5" Then
                             frmAskNew.chkAsk5.Checked = True
                         End If
-                        If svTemp20 = "6" Then
+                        If svAskDefault = "6" Then
                             frmAskNew.chkAsk6.Checked = True
                         End If
-                        svTemp25 = ""
-                        If svTemp20 <> "" Then
+                        svCheckBoxBits = ""
+                        If svAskDefault <> "" Then
                             ' "C<n>" is a bitmask. Adding 64 makes the binary string exactly seven
                             ' digits while n lies from 0 to 63, so indexes 6 to 1 are bits 0 to 5.
                             ' For example, "C5" gives 69 = "1000101", which checks options 1 and
                             ' 3. "C" alone gives 64, so nothing is checked.
-                            If UCase(svTemp20.Substring(0, 1)) = "C" Then
+                            If UCase(svAskDefault.Substring(0, 1)) = "C" Then
                                 On Error Resume Next
-                                loopi = Val(svTemp20.Substring(1)) + 64
+                                loopi = Val(svAskDefault.Substring(1)) + 64
                                 On Error GoTo 0
                                 Do While loopi <> 0
                                     If (loopi Mod 2) <> 0 Then
-                                        svTemp25 = "1" & svTemp25
+                                        svCheckBoxBits = "1" & svCheckBoxBits
                                     Else
-                                        svTemp25 = "0" & svTemp25
+                                        svCheckBoxBits = "0" & svCheckBoxBits
                                     End If
 
                                     loopi = loopi \ 2
                                 Loop
-                                If svTemp25.Substring(6, 1) = "1" Then
+                                If svCheckBoxBits.Substring(6, 1) = "1" Then
                                     frmAskNew.chkAsk1.Checked = True
                                 End If
-                                If svTemp25.Substring(5, 1) = "1" Then
+                                If svCheckBoxBits.Substring(5, 1) = "1" Then
                                     frmAskNew.chkAsk2.Checked = True
                                 End If
-                                If svTemp25.Substring(4, 1) = "1" Then
+                                If svCheckBoxBits.Substring(4, 1) = "1" Then
                                     frmAskNew.chkAsk3.Checked = True
                                 End If
 
-                                If svTemp25.Substring(3, 1) = "1" Then
+                                If svCheckBoxBits.Substring(3, 1) = "1" Then
                                     frmAskNew.chkAsk4.Checked = True
                                 End If
 
-                                If svTemp25.Substring(2, 1) = "1" Then
+                                If svCheckBoxBits.Substring(2, 1) = "1" Then
                                     frmAskNew.chkAsk5.Checked = True
                                 End If
-                                If svTemp25.Substring(1, 1) = "1" Then
+                                If svCheckBoxBits.Substring(1, 1) = "1" Then
                                     frmAskNew.chkAsk6.Checked = True
                                 End If
                             End If
@@ -445,30 +445,30 @@ Partial Friend Class frmMain
                             frmAskNew.chkAsk6.Text = varReturnValue
                             frmAskNew.chkAsk6.Visible = True
                         End If
-                        ' Clearing svTemp26 here means the info text shown below is empty in the
+                        ' Clearing svAskPrompt here means the info text shown below is empty in the
                         ' control modes.
                         frmAskNew.txtAskAnswer.Text = ""
-                        svTemp26 = ""
+                        svAskPrompt = ""
                     End If
                     'radiobox
-                    If svTemp26.ToUpper.Trim = "RADIOBOX" Then
-                        svTemp20 = Trim(svTemp20)
-                        If svTemp20 = "1" Then
+                    If svAskPrompt.ToUpper.Trim = "RADIOBOX" Then
+                        svAskDefault = Trim(svAskDefault)
+                        If svAskDefault = "1" Then
                             frmAskNew.radAsk1.Checked = True
                         End If
-                        If svTemp20 = "2" Then
+                        If svAskDefault = "2" Then
                             frmAskNew.radAsk2.Checked = True
                         End If
-                        If svTemp20 = "3" Then
+                        If svAskDefault = "3" Then
                             frmAskNew.radAsk3.Checked = True
                         End If
-                        If svTemp20 = "4" Then
+                        If svAskDefault = "4" Then
                             frmAskNew.radAsk4.Checked = True
                         End If
-                        If svTemp20 = "5" Then
+                        If svAskDefault = "5" Then
                             frmAskNew.radAsk5.Checked = True
                         End If
-                        If svTemp20 = "6" Then
+                        If svAskDefault = "6" Then
                             frmAskNew.radAsk6.Checked = True
                         End If
 
@@ -504,7 +504,7 @@ Partial Friend Class frmMain
                         End If
                         frmAskNew.txtAskAnswer.Text = ""
 
-                        svTemp26 = ""
+                        svAskPrompt = ""
                     End If
 
 
@@ -513,7 +513,7 @@ Partial Friend Class frmMain
 
                     ' Items were cleared just above on every pass, so a repeated dialog does not
                     ' collect duplicates.
-                    If svTemp26.ToUpper.Trim = "COMBOBOX" Then
+                    If svAskPrompt.ToUpper.Trim = "COMBOBOX" Then
                         frmAskNew.ComboBoxAsk.Visible = True
                         loopi = 0
                         ' Items are read from index 1 upward and stop at the first "0" or
@@ -530,20 +530,20 @@ Partial Friend Class frmMain
                         ' The script's preselection is 1-based. It is clamped to the list, so "3"
                         ' with two items selects index 1. With no items, Count - 1 gives -1, which
                         ' leaves nothing selected.
-                        Temp1 = Val(svTemp20) - 1
+                        Temp1 = Val(svAskDefault) - 1
                         On Error GoTo 0
                         If Temp1 < 0 Then Temp1 = 0
                         If Temp1 > frmAskNew.ComboBoxAsk.Items.Count - 1 Then Temp1 = frmAskNew.ComboBoxAsk.Items.Count - 1
 
                         frmAskNew.ComboBoxAsk.SelectedIndex = Temp1
                         frmAskNew.txtAskAnswer.Text = ""
-                        svTemp26 = ""
+                        svAskPrompt = ""
 
                     End If
 
                     ' Windows text boxes break lines on CR LF, so single CRs are widened.
-                    svTemp26 = svTemp26.Replace(vbCr, vbCrLf)
-                    frmAskNew.txtInfoText.Text = svTemp26
+                    svAskPrompt = svAskPrompt.Replace(vbCr, vbCrLf)
+                    frmAskNew.txtInfoText.Text = svAskPrompt
                     frmAskNew.ShowDialog()
                     bAskDontWantContinueFlag = True
 
@@ -577,8 +577,8 @@ Partial Friend Class frmMain
                             SetVar("{{SetVarAskX55 " & Trim(Str(1)), varReturnValue)
                         End If
                     End If
-                    ' The prompt is restored because the control modes cleared svTemp26.
-                    svTemp26 = svTemp16
+                    ' The prompt is restored because the control modes cleared svAskPrompt.
+                    svAskPrompt = svTemp16
                 Loop Until bAskDontWantContinueFlag = True
 
                 If bGLObAlwaysOnTop = True Then
@@ -671,32 +671,32 @@ bVariableHasValueLabel:
             ' "{{sort" is 6 characters. The arguments are five comma fields: two names, two
             ' numbers and a flag. For example, "A,B,1,10,1" gives "A", "B", 1, 10 and All = True.
             ' Val stops at the next comma, so each number is read from the rest of the string.
-            svTemp18 = Trim(Mid(p_svCmd, 7))
+            svSortArgs = Trim(Mid(p_svCmd, 7))
 
-            intRichtung = InStr(1, svTemp18, ",")
+            intRichtung = InStr(1, svSortArgs, ",")
 
             If intRichtung = 0 Then
             Else
-                svTemp16 = Trim(Mid(svTemp18, 1, intRichtung - 1))
-                svTemp18 = Mid(svTemp18, intRichtung + 1)
-                intRichtung = InStr(1, svTemp18, ",")
+                svTemp16 = Trim(Mid(svSortArgs, 1, intRichtung - 1))
+                svSortArgs = Mid(svSortArgs, intRichtung + 1)
+                intRichtung = InStr(1, svSortArgs, ",")
 
                 If intRichtung = 0 Then
                 Else
-                    svTemp14 = Trim(Mid(svTemp18, 1, intRichtung - 1))
-                    svTemp18 = Mid(svTemp18, intRichtung + 1)
-                    Val1 = Val(svTemp18)
-                    intRichtung = InStr(1, svTemp18, ",")
+                    svTemp14 = Trim(Mid(svSortArgs, 1, intRichtung - 1))
+                    svSortArgs = Mid(svSortArgs, intRichtung + 1)
+                    Val1 = Val(svSortArgs)
+                    intRichtung = InStr(1, svSortArgs, ",")
                     If intRichtung = 0 Then
                     Else
-                        svTemp18 = Mid(svTemp18, intRichtung + 1)
-                        Val2 = Val(svTemp18)
+                        svSortArgs = Mid(svSortArgs, intRichtung + 1)
+                        Val2 = Val(svSortArgs)
 
-                        intRichtung = InStr(1, svTemp18, ",")
+                        intRichtung = InStr(1, svSortArgs, ",")
                         If intRichtung = 0 Then
                         Else
-                            svTemp18 = Mid(svTemp18, intRichtung + 1)
-                            Numerator = Val(svTemp18)
+                            svSortArgs = Mid(svSortArgs, intRichtung + 1)
+                            Numerator = Val(svSortArgs)
                         End If
                     End If
 
@@ -1021,31 +1021,31 @@ bVariableHasValueLabel:
             ' folder, a second value passed as is, a flag for subfolders, the output file, and an
             ' optional fifth flag. For example, "dir|*.txt|1|list.txt" leaves the fifth flag
             ' False. Fewer than three pipes abort.
-            svTemp19 = Trim(Mid(p_svCmd, 18))
-            intRichtung = InStr(1, svTemp19, "|")
+            svArgsRest = Trim(Mid(p_svCmd, 18))
+            intRichtung = InStr(1, svArgsRest, "|")
             If intRichtung = 0 Then
             Else
-                svTemp16 = Trim(Mid(svTemp19, 1, intRichtung - 1))
-                svTemp19 = Mid(svTemp19, intRichtung + 1)
-                intRichtung = InStr(1, svTemp19, "|")
+                svTemp16 = Trim(Mid(svArgsRest, 1, intRichtung - 1))
+                svArgsRest = Mid(svArgsRest, intRichtung + 1)
+                intRichtung = InStr(1, svArgsRest, "|")
                 If intRichtung = 0 Then
                 Else
-                    svTemp14 = Trim(Mid(svTemp19, 1, intRichtung - 1))
-                    svTemp19 = Mid(svTemp19, intRichtung + 1)         'ScanSubs or not
-                    bTempShowInfoFlaf = Not (Val(svTemp19) = 0)
-                    intRichtung = InStr(1, svTemp19, "|")
+                    svTemp14 = Trim(Mid(svArgsRest, 1, intRichtung - 1))
+                    svArgsRest = Mid(svArgsRest, intRichtung + 1)         'ScanSubs or not
+                    bTempShowInfoFlaf = Not (Val(svArgsRest) = 0)
+                    intRichtung = InStr(1, svArgsRest, "|")
                     If intRichtung = 0 Then
                     Else
-                        svTemp19 = Mid(svTemp19, intRichtung + 1)         'Every SubDirectory with loglines
-                        intRichtung = InStr(1, svTemp19, "|")             'look for third
+                        svArgsRest = Mid(svArgsRest, intRichtung + 1)         'Every SubDirectory with loglines
+                        intRichtung = InStr(1, svArgsRest, "|")             'look for third
                         If intRichtung = 0 Then
-                            svTemp17 = Trim(svTemp19)
+                            svTemp17 = Trim(svArgsRest)
                             bOneMoreTimeFlag = False
                             GoTo bScanDirParamsOkLabel
                         Else
-                            svTemp17 = Trim(Mid(svTemp19, 1, intRichtung - 1))
-                            svTemp19 = Mid(svTemp19, intRichtung + 1)         'Every SubDirectory with loglines
-                            bOneMoreTimeFlag = Not (Val(svTemp19) = 0)
+                            svTemp17 = Trim(Mid(svArgsRest, 1, intRichtung - 1))
+                            svArgsRest = Mid(svArgsRest, intRichtung + 1)         'Every SubDirectory with loglines
+                            bOneMoreTimeFlag = Not (Val(svArgsRest) = 0)
                         End If
                     End If
 
@@ -1131,19 +1131,19 @@ bScanDirParamsOkLabel:
             LogWrite(2, p_svCmd, True)
             ' "{{bracesreplace" is 15 characters. The fields are the open text, the close text and
             ' the mode, separated by "|". Fewer than two pipes abort.
-            svTemp19 = Trim(Mid(p_svCmd, 16))
+            svArgsRest = Trim(Mid(p_svCmd, 16))
 
-            intRichtung = InStr(1, svTemp19, "|")
+            intRichtung = InStr(1, svArgsRest, "|")
 
             If intRichtung = 0 Then
             Else
-                svTemp16 = Trim(Mid(svTemp19, 1, intRichtung - 1))
-                svTemp19 = Mid(svTemp19, intRichtung + 1)
-                intRichtung = InStr(1, svTemp19, "|")
+                svTemp16 = Trim(Mid(svArgsRest, 1, intRichtung - 1))
+                svArgsRest = Mid(svArgsRest, intRichtung + 1)
+                intRichtung = InStr(1, svArgsRest, "|")
                 If intRichtung = 0 Then
                 Else
-                    svTemp14 = Trim(Mid(svTemp19, 1, intRichtung - 1))
-                    svTemp17 = Trim(Mid(svTemp19, intRichtung + 1))
+                    svTemp14 = Trim(Mid(svArgsRest, 1, intRichtung - 1))
+                    svTemp17 = Trim(Mid(svArgsRest, intRichtung + 1))
                     ' An empty mode defaults to "1". The Integer 1 is stored as the string "1".
                     If svTemp17 = "" Then           'Wenn letztes Komma übersprungen wurd Standardwert 1 für normal austausch zuweisen 
                         svTemp17 = 1                'Altausch normal
@@ -1177,37 +1177,37 @@ bScanDirParamsOkLabel:
             ' DoEvents surrounds every clipboard call. Modes other than 0, 1 and 2 write the
             ' clipboard text back unchanged.
             System.Windows.Forms.Application.DoEvents()
-            svTemp27 = My.Computer.Clipboard.GetText()
+            svClipboardText = My.Computer.Clipboard.GetText()
             System.Windows.Forms.Application.DoEvents()
             ' In mode 1 braces become the given texts, and mode 0 reverses this.
             If svTemp17 = "1" Then
-                svTemp27 = Replace(svTemp27, "{", svTemp16)
-                svTemp27 = Replace(svTemp27, "}", svTemp14)
+                svClipboardText = Replace(svClipboardText, "{", svTemp16)
+                svClipboardText = Replace(svClipboardText, "}", svTemp14)
             End If
             If svTemp17 = "0" Then
-                svTemp27 = Replace(svTemp27, svTemp16, "{")
-                svTemp27 = Replace(svTemp27, svTemp14, "}")
+                svClipboardText = Replace(svClipboardText, svTemp16, "{")
+                svClipboardText = Replace(svClipboardText, svTemp14, "}")
             End If
             ' Mode 2 uses the same placeholder-first SendKeys escaping as decode, for the same
             ' ordering reason.
             If svTemp17 = "2" Then
-                svTemp27 = Replace(svTemp27, "{", "#brace-replaceX5#")
-                svTemp27 = Replace(svTemp27, "}", "#brace-replaceX6#")
-                svTemp27 = Replace(svTemp27, "+", "{+}")
-                svTemp27 = Replace(svTemp27, "^", "{^}")
-                svTemp27 = Replace(svTemp27, "%", "{%}")
-                svTemp27 = Replace(svTemp27, "~", "{~}")
-                svTemp27 = Replace(svTemp27, "(", "{(}")
-                svTemp27 = Replace(svTemp27, ")", "{)}")
-                svTemp27 = Replace(svTemp27, "[", "{[}")
-                svTemp27 = Replace(svTemp27, "]", "{]}")
-                svTemp27 = Replace(svTemp27, "#brace-replaceX5#", "{{}")
-                svTemp27 = Replace(svTemp27, "#brace-replaceX6#", "{}}")
+                svClipboardText = Replace(svClipboardText, "{", "#brace-replaceX5#")
+                svClipboardText = Replace(svClipboardText, "}", "#brace-replaceX6#")
+                svClipboardText = Replace(svClipboardText, "+", "{+}")
+                svClipboardText = Replace(svClipboardText, "^", "{^}")
+                svClipboardText = Replace(svClipboardText, "%", "{%}")
+                svClipboardText = Replace(svClipboardText, "~", "{~}")
+                svClipboardText = Replace(svClipboardText, "(", "{(}")
+                svClipboardText = Replace(svClipboardText, ")", "{)}")
+                svClipboardText = Replace(svClipboardText, "[", "{[}")
+                svClipboardText = Replace(svClipboardText, "]", "{]}")
+                svClipboardText = Replace(svClipboardText, "#brace-replaceX5#", "{{}")
+                svClipboardText = Replace(svClipboardText, "#brace-replaceX6#", "{}}")
             End If
             System.Windows.Forms.Application.DoEvents()
             My.Computer.Clipboard.Clear()
             System.Windows.Forms.Application.DoEvents()
-            My.Computer.Clipboard.SetText(svTemp27)
+            My.Computer.Clipboard.SetText(svClipboardText)
             System.Windows.Forms.Application.DoEvents()
             p_KeyFlag = False
 
