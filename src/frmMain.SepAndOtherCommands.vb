@@ -15,21 +15,21 @@ Partial Friend Class frmMain
     ''' is set True only through the two labels at the end.
     ''' </summary>
     Public Sub AuslagerungSepAndOthers(ByRef p_svCmd As String, ByRef p_svCmdSmall As String, ByRef p_KeyFlag As Boolean, ByRef p_bGotoEnde As Boolean)
-        Dim bTemp As Boolean
+        Dim bPlainAsk As Boolean
         Dim aTemp() As String
         Dim bAlwaysFlag As Boolean
         Dim bAskDontWantContinueFlag As Boolean
         Dim bTempShowInfoFlaf As Boolean
-        Dim bOneMoreTimeFlag As Boolean
+        Dim bLogDirsFlag As Boolean
         Dim svTemp1 As String
         Dim intResult As MsgBoxResult
         Dim loopi As Integer
         Dim intRichtung As Short
         Dim Val1 As Integer
         Dim Val2 As Integer
-        Dim Numerator As Integer
+        Dim nRemoveDoubleEntries As Integer
         Dim StrLengTemp As Integer
-        Dim All As Boolean
+        Dim bRemoveDoubleEntries As Boolean
         Dim svCmdHead As String
         Dim svTemp14 As String
         Dim svTemp16 As String
@@ -40,17 +40,17 @@ Partial Friend Class frmMain
         Dim svCheckBoxBits As String
         Dim svAskPrompt As String
         Dim svClipboardText As String
-        Dim varVariablen As Object = ""
+        Dim varCheckBoxValue As Object = ""
         Dim varValue As Object = ""
 
         Dim varString As Object = ""
         Dim varReturnValue As Object = ""
-        Dim varUp As Object
+        Dim varPixelX As Object
 
         Dim Temp1 As Integer
-        Dim varTemp As Object
-        Dim varTemp1 As Object
-        Dim maxMacroVarTemp As Integer
+        Dim varPixelY As Object
+        Dim varPixelX2 As Object
+        Dim nPixelY2 As Integer
 
         svCheckBoxBits = ""
         svClipboardText = ""
@@ -178,12 +178,12 @@ Partial Friend Class frmMain
 
         'ask or globask
         If InStr(p_svCmdSmall, "{{ask") = 1 Or InStr(p_svCmdSmall, "{{globask") = 1 Then
-            ' bTemp records plain ask (True) or globask (False). It picks the store used after the
+            ' bPlainAsk records plain ask (True) or globask (False). It picks the store used after the
             ' dialog closes.
             If InStr(p_svCmdSmall, "{{ask") = 1 Then
-                bTemp = True
+                bPlainAsk = True
             Else
-                bTemp = False
+                bPlainAsk = False
             End If
             LogWrite(1, p_svCmd & svMOdCommentForLog, False)
             SetForegroundWindow(hMOdWinHdlKeyRec)
@@ -550,11 +550,11 @@ Partial Friend Class frmMain
 
                     ' The answer counts as empty only when the answer text, checkbox value, radio
                     ' value and combo string are all empty or 0.
-                    GetVar("{{VarAskCheckBoxX55_0", varVariablen)
+                    GetVar("{{VarAskCheckBoxX55_0", varCheckBoxValue)
                     GetVar("{{VarAskRadioBoxX55_0", varValue)
                     GetVarString("{{StringAskComboBoxX55_0", varString)
                     ReplaceText(varString, "#emptyX5#", "", True)
-                    If GlobVariable.svGLObAskText = "" And varVariablen = 0 And varValue = 0 And varString = "" Then
+                    If GlobVariable.svGLObAskText = "" And varCheckBoxValue = 0 And varValue = 0 And varString = "" Then
                         ' With bAlwaysFlag set, an empty answer is accepted without asking, and
                         ' SetVarAskX55 is set to 1.
                         If bAlwaysFlag = False Then            'bring Box nur wenn Optionen nicht gesperrt
@@ -591,7 +591,7 @@ Partial Friend Class frmMain
                 If Val1 <> 0 Then
                     p_svCmd = Mid(p_svCmd, 1, Val1 - 1)
                 End If
-                If bTemp = True Then
+                If bPlainAsk = True Then
                     SetAskString(p_svCmd & " " & GlobVariable.svGLObAskText, varReturnValue)
                 Else
                     SetAskGlobString(p_svCmd & " " & GlobVariable.svGLObAskText, varReturnValue)
@@ -669,7 +669,7 @@ bVariableHasValueLabel:
 
             LogWrite(2, p_svCmd, True)
             ' "{{sort" is 6 characters. The arguments are five comma fields: two names, two
-            ' numbers and a flag. For example, "A,B,1,10,1" gives "A", "B", 1, 10 and All = True.
+            ' numbers and a flag. For example, "A,B,1,10,1" gives "A", "B", 1, 10 and bRemoveDoubleEntries = True.
             ' Val stops at the next comma, so each number is read from the rest of the string.
             svSortArgs = Trim(Mid(p_svCmd, 7))
 
@@ -696,7 +696,7 @@ bVariableHasValueLabel:
                         If intRichtung = 0 Then
                         Else
                             svSortArgs = Mid(svSortArgs, intRichtung + 1)
-                            Numerator = Val(svSortArgs)
+                            nRemoveDoubleEntries = Val(svSortArgs)
                         End If
                     End If
 
@@ -715,13 +715,13 @@ bVariableHasValueLabel:
                 Exit Sub
             End If
 
-            ' Any non-zero fifth field sets All.
-            If Numerator = 0 Then
-                All = False
-                VarStringSort(svTemp16, svTemp14, Val1, Val2, All)
+            ' Any non-zero fifth field sets bRemoveDoubleEntries.
+            If nRemoveDoubleEntries = 0 Then
+                bRemoveDoubleEntries = False
+                VarStringSort(svTemp16, svTemp14, Val1, Val2, bRemoveDoubleEntries)
             Else
-                All = True
-                VarStringSort(svTemp16, svTemp14, Val1, Val2, All)
+                bRemoveDoubleEntries = True
+                VarStringSort(svTemp16, svTemp14, Val1, Val2, bRemoveDoubleEntries)
             End If
             p_KeyFlag = False
         End If
@@ -749,8 +749,8 @@ bVariableHasValueLabel:
             LogWrite(2, "WindowName: " & svTemp1, False)
 
 
-            mkrGetWindowPos(svTemp1, varUp, varTemp, varTemp1, maxMacroVarTemp)
-            LogWrite(2, "WindowCoordinates: X: " & Trim(Str(varUp)) & ",  Y: " & Trim(Str(varTemp)) & ",  XEnd: " & Trim(Str(varTemp1)) & ",  YEnd: " & Trim(Str(maxMacroVarTemp)), True)
+            mkrGetWindowPos(svTemp1, varPixelX, varPixelY, varPixelX2, nPixelY2)
+            LogWrite(2, "WindowCoordinates: X: " & Trim(Str(varPixelX)) & ",  Y: " & Trim(Str(varPixelY)) & ",  XEnd: " & Trim(Str(varPixelX2)) & ",  YEnd: " & Trim(Str(nPixelY2)), True)
         End If
 
         'Cursor Koordinate
@@ -758,8 +758,8 @@ bVariableHasValueLabel:
             LogWrite(1, p_svCmd & svMOdCommentForLog, False)
             p_KeyFlag = False
 
-            mkrGetCursorPos(p_svCmd, varUp, varTemp)
-            LogWrite(2, "CursorCoordinates: X: " & Trim(Str(varUp)) & ",  Y: " & Trim(Str(varTemp)), True)
+            mkrGetCursorPos(p_svCmd, varPixelX, varPixelY)
+            LogWrite(2, "CursorCoordinates: X: " & Trim(Str(varPixelX)) & ",  Y: " & Trim(Str(varPixelY)), True)
         End If
 
         'Show Info
@@ -1040,12 +1040,12 @@ bVariableHasValueLabel:
                         intRichtung = InStr(1, svArgsRest, "|")             'look for third
                         If intRichtung = 0 Then
                             svTemp17 = Trim(svArgsRest)
-                            bOneMoreTimeFlag = False
+                            bLogDirsFlag = False
                             GoTo bScanDirParamsOkLabel
                         Else
                             svTemp17 = Trim(Mid(svArgsRest, 1, intRichtung - 1))
                             svArgsRest = Mid(svArgsRest, intRichtung + 1)         'Every SubDirectory with loglines
-                            bOneMoreTimeFlag = Not (Val(svArgsRest) = 0)
+                            bLogDirsFlag = Not (Val(svArgsRest) = 0)
                         End If
                     End If
 
@@ -1079,7 +1079,7 @@ bScanDirParamsOkLabel:
             ' The counter is reset before the scan, and its final value is stored in
             ' SetVarScanDirectoriesX55.
             lMOdScanDirCounter = 0
-            ScanDirectories(svTemp16, svTemp14, bTempShowInfoFlaf, intRichtung, bOneMoreTimeFlag)
+            ScanDirectories(svTemp16, svTemp14, bTempShowInfoFlaf, intRichtung, bLogDirsFlag)
 
             FileClose((intRichtung))
             SetVar("{{SetVarScanDirectoriesX55 " & Trim(Str(lMOdScanDirCounter)), varReturnValue)
