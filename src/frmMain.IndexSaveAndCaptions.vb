@@ -12,15 +12,13 @@ Partial Friend Class frmMain
 
 #Region "frmMain - AuslagerungIndex"
     Public Sub AuslagerungIndex(ByRef svCmd As String, ByRef svCmdSmall As String, ByRef KeyFlag As Boolean, ByRef p_bGotoEnde As Boolean)
-        Dim KeyOut, SetValue, buf2 As String
+        Dim KeyOut, svIndexName, buf2 As String
 
         Dim lSpace As Integer
-        Dim i As Short
 
         If InStr(svCmdSmall, "{{setindex") = 1 Then
             ' logging
-            i = 1
-            FktLogging.LogWrite(i, svCmd & svMOdCommentForLog, False)
+            FktLogging.LogWrite(1, svCmd & svMOdCommentForLog, False)
 
             ' KeyFlag stays False for {{setindex. Only the {{index branch sets it, and only after
             ' the command has no argument.
@@ -43,18 +41,17 @@ Partial Friend Class frmMain
             ' fertig
 
             ' Loggen
-            i = 2
-            FktLogging.LogWrite(i, svCmd, True)
+            FktLogging.LogWrite(2, svCmd, True)
             ' Loggen fertig
 
             'werte aufzeichnen
-            SetValue = Trim(Mid(svCmdSmall, 1, 12))
+            svIndexName = Trim(Mid(svCmdSmall, 1, 12))
             ' The value is taken from svCmd, while the slot name comes from svCmdSmall. It is
             ' everything after the 12-character "{{setindexN}" prefix, trimmed. Example:
             ' "{{setindex3} abc" stores "abc" in slot 3.
             svMOdIndexValue = Trim(Mid(svCmd, 13))
 
-            Select Case SetValue
+            Select Case svIndexName
                 Case "{{setindex0}"
                     svMOdIndexValue0 = svMOdIndexValue
                 Case "{{setindex1}"
@@ -94,8 +91,7 @@ Partial Friend Class frmMain
         If InStr(svCmdSmall, "{{index") = 1 Then
 
             ' logging
-            i = 1
-            FktLogging.LogWrite(i, svCmd & svMOdCommentForLog, False)
+            FktLogging.LogWrite(1, svCmd & svMOdCommentForLog, False)
             ' logging Ende
 
             lSpace = InStr(svCmd, " ") ' Index0 ... folgt ?
@@ -117,9 +113,9 @@ Partial Friend Class frmMain
 
             ' Only the first 8 characters are compared ("{{index" plus one digit). Whatever
             ' follows the digit up to the first space is not examined.
-            SetValue = Trim(Mid(svCmdSmall, 1, 8))
+            svIndexName = Trim(Mid(svCmdSmall, 1, 8))
 
-            Select Case SetValue
+            Select Case svIndexName
                 Case "{{index0"
                     svMOdIndexValue = svMOdIndexValue0
                 Case "{{index1"
@@ -156,7 +152,7 @@ Partial Friend Class frmMain
                 'Errorhandling
                 FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
                 Beep()
-                MsgBox(SetValue & Translation.Lang(444) & vbCr & vbCr & Translation.Lang(427), vbOKOnly, Translation.Lang(445) & " {{Index..")
+                MsgBox(svIndexName & Translation.Lang(444) & vbCr & vbCr & Translation.Lang(427), vbOKOnly, Translation.Lang(445) & " {{Index..")
 
                 PlacePointerInMacroWindow(1, 1, 1, 1, False)
                 'End of errorhandling
@@ -165,10 +161,9 @@ Partial Friend Class frmMain
 
             ' The command text is replaced by the stored value, so the caller continues with the
             ' value instead of the {{index command.
-            svCmd = CStr(svMOdIndexValue)
+            svCmd = svMOdIndexValue
             ' logging
-            i = 2
-            FktLogging.LogWrite(i, svCmd, True)
+            FktLogging.LogWrite(2, svCmd, True)
         End If
         Exit Sub
 ' Only the error paths set p_bGotoEnde. EndLoop and the normal Exit Sub leave it as the caller
