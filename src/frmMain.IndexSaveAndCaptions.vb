@@ -196,7 +196,6 @@ EndLoop:
     Private Sub DoFileSaveAs()
         Dim svFilename As String
         Dim svFilter As String
-        Dim svDefExt As String
 
         svFilter = "GalneDor Recorder Files (*.krc)|*.krc"
 
@@ -214,8 +213,7 @@ EndLoop:
                 Exit Sub
             End If
 
-            svDefExt = ".krc"
-            svFilename = FktFile.FileAddExtensionIfNeeded(svFilename, svDefExt)
+            svFilename = FktFile.FileAddExtensionIfNeeded(svFilename, ".krc")
 
             If StoreFile(svFilename, False, False, False) Then
                 ' The block must stay set while txtFilename changes; otherwise the text change
@@ -248,8 +246,8 @@ EndLoop:
 #Region "frmMain - DoComAddCommand"
     Private Sub DoComAddCommand()
 
-        Dim yy1, yy2, yy3, yy6, yy7 As Integer
-        Dim yy4, yy5, yy8 As Integer
+        Dim nCmdFormWidth, nCmdFormTop, nMainTop As Integer
+        Dim nCmdFormLeft, nCmdFormHeight As Integer
 
         Dim svSection As String
         Dim svKey As String
@@ -263,50 +261,47 @@ EndLoop:
         SetStatusTextWarning("")   ' status text leeren
 
         bMOdAbortFlag = False
-        yy3 = Me.Width
-        yy6 = Me.Left
-        yy7 = Me.Top
+        nMainTop = Me.Top
 
         ' Letzte Größe einlesen
         svSection = "Startup"
         svKey = "WidthLargeCmdFormV7"
         svDefault = CStr(445)
-        yy1 = FktCommon.AppGetSettingLong(svSection, svKey, svDefault)
+        nCmdFormWidth = FktCommon.AppGetSettingLong(svSection, svKey, svDefault)
         svKey = "HeightLargeCmdFormV7"
         svDefault = CStr(495)
-        yy5 = FktCommon.AppGetSettingLong(svSection, svKey, svDefault)
+        nCmdFormHeight = FktCommon.AppGetSettingLong(svSection, svKey, svDefault)
 
         ' Letzte Größe noch passend ?
-        If (yy1 > GlobVariable.nGLObScreenWidth) Then yy1 = GlobVariable.nGLObScreenWidth - 10
-        If (yy5 > GlobVariable.nGLObScreenHeight) Then yy5 = GlobVariable.nGLObScreenHeight - 10
+        If (nCmdFormWidth > GlobVariable.nGLObScreenWidth) Then nCmdFormWidth = GlobVariable.nGLObScreenWidth - 10
+        If (nCmdFormHeight > GlobVariable.nGLObScreenHeight) Then nCmdFormHeight = GlobVariable.nGLObScreenHeight - 10
 
-        yy4 = Me.Left
-        yy8 = yy5
-        yy2 = Me.Top
+        nCmdFormLeft = Me.Left
+        nCmdFormTop = Me.Top
 
         ' The entry window opens 235 pixels to the right of the main window and is pulled left if
         ' it would pass the right screen edge.
-        yy4 = yy4 + 235
+        nCmdFormLeft = nCmdFormLeft + 235
 
-        If (yy4 + yy1) > GlobVariable.nGLObScreenWidth Then yy4 = GlobVariable.nGLObScreenWidth - yy1
+        If (nCmdFormLeft + nCmdFormWidth) > GlobVariable.nGLObScreenWidth Then nCmdFormLeft = GlobVariable.nGLObScreenWidth - nCmdFormWidth
         ' The overflow test uses the main window's top plus the entry height. Example: screen
         ' height 1080, Top 700, height 495 gives 1195, so the entry window is placed at 1080 - 495
         ' = 585. Otherwise it uses Me.Top.
-        If (yy8 + yy7) > GlobVariable.nGLObScreenHeight Then yy2 = GlobVariable.nGLObScreenHeight - yy5
+        If (nCmdFormHeight + nMainTop) > GlobVariable.nGLObScreenHeight Then nCmdFormTop = GlobVariable.nGLObScreenHeight - nCmdFormHeight
 
         ' Das Fenster nach oben holen und positionieren
         Me.TopMost = False
         frmCmdEnter.Show()
-        frmCmdEnter.SetDesktopLocation(yy4, yy2)
-        frmCmdEnter.Size = New Size(yy1, yy5)
+        frmCmdEnter.SetDesktopLocation(nCmdFormLeft, nCmdFormTop)
+        frmCmdEnter.Size = New Size(nCmdFormWidth, nCmdFormHeight)
         Application.DoEvents()
 
         ' The help window sits 225 pixels left of and 280 below the entry window. The position is
         ' set again after Show.
-        frmCmdHelp.SetDesktopLocation(yy4 - 225, yy2 + 280) ' Unter dem Haupteingabefenster positionieren
+        frmCmdHelp.SetDesktopLocation(nCmdFormLeft - 225, nCmdFormTop + 280) ' Unter dem Haupteingabefenster positionieren
         frmCmdHelp.Show()
         'eigentlich immer  nach oben holen
-        frmCmdHelp.SetDesktopLocation(yy4 - 225, yy2 + 280) ' Unter dem Haupteingabefenster positionieren
+        frmCmdHelp.SetDesktopLocation(nCmdFormLeft - 225, nCmdFormTop + 280) ' Unter dem Haupteingabefenster positionieren
         frmCmdHelp.Focus()
 
         frmCmdHelp.txtHelp.Text = Translation.Lang(55) 'Bitte schreiben Sie in der MakroDatei keine Kommentar innerhalb eines Befehlsblockes.
@@ -323,7 +318,7 @@ EndLoop:
         frmCmdEnter.Close()
 
         Dim Key As String
-        Dim b As Integer
+        Dim nOldFormMode As Integer
         Dim auBuf_temp As String, auBuf As String
         Dim z As Integer
 
@@ -378,14 +373,14 @@ EndLoop:
         Else
             '---- insert it ----
 
-            b = MOdFormMode
+            nOldFormMode = MOdFormMode
             MOdFormMode = FormModeT.FM_RECORDING_AUTO
             UpdateForm()
             SetFormDirty()
             CodeInsert(Key, bMOdLineFlag, True, True)
             bMOdLineFlag = False
 
-            MOdFormMode = b
+            MOdFormMode = nOldFormMode
             UpdateForm()
         End If
     End Sub
