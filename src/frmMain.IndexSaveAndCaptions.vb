@@ -397,10 +397,10 @@ EndLoop:
             HelpProvider1.HelpNamespace = My.Application.Info.DirectoryPath & "\RecorderDE.chm"
         End If
         'default "Aufzeichnungsmodus"
-        MOdFormModeAsText(0) = Translation.Lang(12) 'Macro Editier-Modus
-        MOdFormModeAsText(1) = Translation.Lang(13) 'Macro Aufzeichnungsmodus
-        MOdFormModeAsText(2) = Translation.Lang(14) 'Macro Ausführung
-        MOdFormModeAsText(3) = Translation.Lang(14)
+        MOdFormModeAsText(FormModeT.FM_EDIT) = Translation.Lang(12) 'Bereit
+        MOdFormModeAsText(FormModeT.FM_PLAYING) = Translation.Lang(13) 'Abspielen
+        MOdFormModeAsText(FormModeT.FM_RECORDING) = Translation.Lang(14) 'Aufzeichnen
+        MOdFormModeAsText(FormModeT.FM_RECORDING_AUTO) = Translation.Lang(14)
 
         'icon and controlbox reset both depend on FormMode:
         MOdFormMode = FormModeT.FM_EDIT : UpdateForm() 'Reset must also reset icon
