@@ -12,18 +12,13 @@ Partial Friend Class frmMain
 
 #Region "frmMain - AuslagerungIndex"
     Public Sub AuslagerungIndex(ByRef svCmd As String, ByRef svCmdSmall As String, ByRef KeyFlag As Boolean, ByRef p_bGotoEnde As Boolean)
-        Dim KeyOut, SetValue, buf2 As String
+        Dim KeyOut, svIndexName, buf2 As String
 
         Dim lSpace As Integer
-        Dim i As Short
-
-        Dim a As Boolean
-        Dim Erg As MsgBoxResult
 
         If InStr(svCmdSmall, "{{setindex") = 1 Then
             ' logging
-            i = 1
-            FktLogging.LogWrite(i, svCmd & svMOdCommentForLog, False)
+            FktLogging.LogWrite(1, svCmd & svMOdCommentForLog, False)
 
             ' KeyFlag stays False for {{setindex. Only the {{index branch sets it, and only after
             ' the command has no argument.
@@ -46,18 +41,17 @@ Partial Friend Class frmMain
             ' fertig
 
             ' Loggen
-            i = 2
-            FktLogging.LogWrite(i, svCmd, True)
+            FktLogging.LogWrite(2, svCmd, True)
             ' Loggen fertig
 
             'werte aufzeichnen
-            SetValue = Trim(Mid(svCmdSmall, 1, 12))
+            svIndexName = Trim(Mid(svCmdSmall, 1, 12))
             ' The value is taken from svCmd, while the slot name comes from svCmdSmall. It is
             ' everything after the 12-character "{{setindexN}" prefix, trimmed. Example:
             ' "{{setindex3} abc" stores "abc" in slot 3.
             svMOdIndexValue = Trim(Mid(svCmd, 13))
 
-            Select Case SetValue
+            Select Case svIndexName
                 Case "{{setindex0}"
                     svMOdIndexValue0 = svMOdIndexValue
                 Case "{{setindex1}"
@@ -80,7 +74,7 @@ Partial Friend Class frmMain
                     svMOdIndexValue9 = svMOdIndexValue
                 Case Else
                     'Errorhandling
-                    a = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
+                    FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
 
                     MsgBox(Translation.Lang(439) & vbCr & svCmd & vbCr & vbCr & Translation.Lang(440) & vbCr & vbCr & Translation.Lang(427))
@@ -97,8 +91,7 @@ Partial Friend Class frmMain
         If InStr(svCmdSmall, "{{index") = 1 Then
 
             ' logging
-            i = 1
-            FktLogging.LogWrite(i, svCmd & svMOdCommentForLog, False)
+            FktLogging.LogWrite(1, svCmd & svMOdCommentForLog, False)
             ' logging Ende
 
             lSpace = InStr(svCmd, " ") ' Index0 ... folgt ?
@@ -106,7 +99,7 @@ Partial Friend Class frmMain
             If lSpace Then buf2 = Trim(Mid(svCmd, lSpace))
             If buf2 <> "" Then
                 'Errorhandling
-                a = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
+                FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
                 Beep()
                 MsgBox(Translation.Lang(441) & vbCr & "'" & svCmd & "'" & vbCr & Translation.Lang(442) & vbCr & vbCr & Translation.Lang(427))
 
@@ -120,9 +113,9 @@ Partial Friend Class frmMain
 
             ' Only the first 8 characters are compared ("{{index" plus one digit). Whatever
             ' follows the digit up to the first space is not examined.
-            SetValue = Trim(Mid(svCmdSmall, 1, 8))
+            svIndexName = Trim(Mid(svCmdSmall, 1, 8))
 
-            Select Case SetValue
+            Select Case svIndexName
                 Case "{{index0"
                     svMOdIndexValue = svMOdIndexValue0
                 Case "{{index1"
@@ -145,7 +138,7 @@ Partial Friend Class frmMain
                     svMOdIndexValue = svMOdIndexValue9
                 Case Else
                     'Errorhandling
-                    a = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
+                    FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     MsgBox(Translation.Lang(439) & vbCr & svCmd & vbCr & vbCr & Translation.Lang(443) & vbCr & vbCr & Translation.Lang(427))
 
@@ -157,9 +150,9 @@ Partial Friend Class frmMain
             'Wenn der Index nicht gesetzt wurde abbrechen
             If IsNothing(svMOdIndexValue) Then
                 'Errorhandling
-                a = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
+                FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
                 Beep()
-                Erg = MsgBox(SetValue & Translation.Lang(444) & vbCr & vbCr & Translation.Lang(427), vbOKOnly, Translation.Lang(445) & " {{Index..")
+                MsgBox(svIndexName & Translation.Lang(444) & vbCr & vbCr & Translation.Lang(427), vbOKOnly, Translation.Lang(445) & " {{Index..")
 
                 PlacePointerInMacroWindow(1, 1, 1, 1, False)
                 'End of errorhandling
@@ -168,10 +161,9 @@ Partial Friend Class frmMain
 
             ' The command text is replaced by the stored value, so the caller continues with the
             ' value instead of the {{index command.
-            svCmd = CStr(svMOdIndexValue)
+            svCmd = svMOdIndexValue
             ' logging
-            i = 2
-            FktLogging.LogWrite(i, svCmd, True)
+            FktLogging.LogWrite(2, svCmd, True)
         End If
         Exit Sub
 ' Only the error paths set p_bGotoEnde. EndLoop and the normal Exit Sub leave it as the caller
@@ -204,7 +196,6 @@ EndLoop:
     Private Sub DoFileSaveAs()
         Dim svFilename As String
         Dim svFilter As String
-        Dim svDefExt As String
 
         svFilter = "GalneDor Recorder Files (*.krc)|*.krc"
 
@@ -222,8 +213,7 @@ EndLoop:
                 Exit Sub
             End If
 
-            svDefExt = ".krc"
-            svFilename = FktFile.FileAddExtensionIfNeeded(svFilename, svDefExt)
+            svFilename = FktFile.FileAddExtensionIfNeeded(svFilename, ".krc")
 
             If StoreFile(svFilename, False, False, False) Then
                 ' The block must stay set while txtFilename changes; otherwise the text change
@@ -256,8 +246,8 @@ EndLoop:
 #Region "frmMain - DoComAddCommand"
     Private Sub DoComAddCommand()
 
-        Dim yy1, yy2, yy3, yy6, yy7 As Integer
-        Dim yy4, yy5, yy8 As Integer
+        Dim nCmdFormWidth, nCmdFormTop, nMainTop As Integer
+        Dim nCmdFormLeft, nCmdFormHeight As Integer
 
         Dim svSection As String
         Dim svKey As String
@@ -271,50 +261,47 @@ EndLoop:
         SetStatusTextWarning("")   ' status text leeren
 
         bMOdAbortFlag = False
-        yy3 = Me.Width
-        yy6 = Me.Left
-        yy7 = Me.Top
+        nMainTop = Me.Top
 
         ' Letzte Größe einlesen
         svSection = "Startup"
         svKey = "WidthLargeCmdFormV7"
         svDefault = CStr(445)
-        yy1 = FktCommon.AppGetSettingLong(svSection, svKey, svDefault)
+        nCmdFormWidth = FktCommon.AppGetSettingLong(svSection, svKey, svDefault)
         svKey = "HeightLargeCmdFormV7"
         svDefault = CStr(495)
-        yy5 = FktCommon.AppGetSettingLong(svSection, svKey, svDefault)
+        nCmdFormHeight = FktCommon.AppGetSettingLong(svSection, svKey, svDefault)
 
         ' Letzte Größe noch passend ?
-        If (yy1 > GlobVariable.nGLObScreenWidth) Then yy1 = GlobVariable.nGLObScreenWidth - 10
-        If (yy5 > GlobVariable.nGLObScreenHeight) Then yy5 = GlobVariable.nGLObScreenHeight - 10
+        If (nCmdFormWidth > GlobVariable.nGLObScreenWidth) Then nCmdFormWidth = GlobVariable.nGLObScreenWidth - 10
+        If (nCmdFormHeight > GlobVariable.nGLObScreenHeight) Then nCmdFormHeight = GlobVariable.nGLObScreenHeight - 10
 
-        yy4 = Me.Left
-        yy8 = yy5
-        yy2 = Me.Top
+        nCmdFormLeft = Me.Left
+        nCmdFormTop = Me.Top
 
         ' The entry window opens 235 pixels to the right of the main window and is pulled left if
         ' it would pass the right screen edge.
-        yy4 = yy4 + 235
+        nCmdFormLeft = nCmdFormLeft + 235
 
-        If (yy4 + yy1) > GlobVariable.nGLObScreenWidth Then yy4 = GlobVariable.nGLObScreenWidth - yy1
+        If (nCmdFormLeft + nCmdFormWidth) > GlobVariable.nGLObScreenWidth Then nCmdFormLeft = GlobVariable.nGLObScreenWidth - nCmdFormWidth
         ' The overflow test uses the main window's top plus the entry height. Example: screen
         ' height 1080, Top 700, height 495 gives 1195, so the entry window is placed at 1080 - 495
         ' = 585. Otherwise it uses Me.Top.
-        If (yy8 + yy7) > GlobVariable.nGLObScreenHeight Then yy2 = GlobVariable.nGLObScreenHeight - yy5
+        If (nCmdFormHeight + nMainTop) > GlobVariable.nGLObScreenHeight Then nCmdFormTop = GlobVariable.nGLObScreenHeight - nCmdFormHeight
 
         ' Das Fenster nach oben holen und positionieren
         Me.TopMost = False
         frmCmdEnter.Show()
-        frmCmdEnter.SetDesktopLocation(yy4, yy2)
-        frmCmdEnter.Size = New Size(yy1, yy5)
+        frmCmdEnter.SetDesktopLocation(nCmdFormLeft, nCmdFormTop)
+        frmCmdEnter.Size = New Size(nCmdFormWidth, nCmdFormHeight)
         Application.DoEvents()
 
         ' The help window sits 225 pixels left of and 280 below the entry window. The position is
         ' set again after Show.
-        frmCmdHelp.SetDesktopLocation(yy4 - 225, yy2 + 280) ' Unter dem Haupteingabefenster positionieren
+        frmCmdHelp.SetDesktopLocation(nCmdFormLeft - 225, nCmdFormTop + 280) ' Unter dem Haupteingabefenster positionieren
         frmCmdHelp.Show()
         'eigentlich immer  nach oben holen
-        frmCmdHelp.SetDesktopLocation(yy4 - 225, yy2 + 280) ' Unter dem Haupteingabefenster positionieren
+        frmCmdHelp.SetDesktopLocation(nCmdFormLeft - 225, nCmdFormTop + 280) ' Unter dem Haupteingabefenster positionieren
         frmCmdHelp.Focus()
 
         frmCmdHelp.txtHelp.Text = Translation.Lang(55) 'Bitte schreiben Sie in der MakroDatei keine Kommentar innerhalb eines Befehlsblockes.
@@ -331,7 +318,7 @@ EndLoop:
         frmCmdEnter.Close()
 
         Dim Key As String
-        Dim b As Integer
+        Dim nOldFormMode As Integer
         Dim auBuf_temp As String, auBuf As String
         Dim z As Integer
 
@@ -386,14 +373,14 @@ EndLoop:
         Else
             '---- insert it ----
 
-            b = MOdFormMode
+            nOldFormMode = MOdFormMode
             MOdFormMode = FormModeT.FM_RECORDING_AUTO
             UpdateForm()
             SetFormDirty()
             CodeInsert(Key, bMOdLineFlag, True, True)
             bMOdLineFlag = False
 
-            MOdFormMode = b
+            MOdFormMode = nOldFormMode
             UpdateForm()
         End If
     End Sub
@@ -410,10 +397,10 @@ EndLoop:
             HelpProvider1.HelpNamespace = My.Application.Info.DirectoryPath & "\RecorderDE.chm"
         End If
         'default "Aufzeichnungsmodus"
-        MOdFormModeAsText(0) = Translation.Lang(12) 'Macro Editier-Modus
-        MOdFormModeAsText(1) = Translation.Lang(13) 'Macro Aufzeichnungsmodus
-        MOdFormModeAsText(2) = Translation.Lang(14) 'Macro Ausführung
-        MOdFormModeAsText(3) = Translation.Lang(14)
+        MOdFormModeAsText(FormModeT.FM_EDIT) = Translation.Lang(12) 'Bereit
+        MOdFormModeAsText(FormModeT.FM_PLAYING) = Translation.Lang(13) 'Abspielen
+        MOdFormModeAsText(FormModeT.FM_RECORDING) = Translation.Lang(14) 'Aufzeichnen
+        MOdFormModeAsText(FormModeT.FM_RECORDING_AUTO) = Translation.Lang(14)
 
         'icon and controlbox reset both depend on FormMode:
         MOdFormMode = FormModeT.FM_EDIT : UpdateForm() 'Reset must also reset icon
