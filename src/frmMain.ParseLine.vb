@@ -53,9 +53,9 @@ Partial Friend Class frmMain
         Dim iMinDigit As Integer
         Dim iMaxDigit As Integer
         Dim ExtractLen As Integer
-        Dim iData2 As Integer
-        Dim iStartTime As Integer
-        Dim iEndTime As Integer
+        Dim nLoops As Integer
+        Dim iTimeout As Integer
+        Dim iRecSize As Integer
         Dim tempValue As Integer
         Dim iLen As Integer
         Dim ExtractStartPos As Integer
@@ -641,17 +641,17 @@ Partial Friend Class frmMain
                 ' The second value defaults to 8 when only one is given, and values below 1 become
                 ' 1. "{{waitforieready 30}" passes 30 and 8; "{{waitforieready 30,0}" passes 30
                 ' and 1.
-                iData2 = 8
+                nLoops = 8
                 If iPos <> 0 Then
-                    iStartTime = CInt(Val(Mid(ListString, 1, iPos - 1)))
-                    iData2 = CInt(Val(Mid(ListString, iPos + 1)))
+                    iTimeout = CInt(Val(Mid(ListString, 1, iPos - 1)))
+                    nLoops = CInt(Val(Mid(ListString, iPos + 1)))
                 Else
-                    iStartTime = CInt(Val(Mid(sBufer, 17)))
+                    iTimeout = CInt(Val(Mid(sBufer, 17)))
                 End If
-                If iData2 < 1 Then
-                    iData2 = 1
+                If nLoops < 1 Then
+                    nLoops = 1
                 End If
-                WaitForIEReady(sBufer, iStartTime, iData2)
+                WaitForIEReady(sBufer, iTimeout, nLoops)
                 If bMOdEndeFlag Then
                     bMOdAbortFlag = True
                     GoTo EXITX5
@@ -686,13 +686,13 @@ Partial Friend Class frmMain
                 ' Skips the 21-letter name; three comma-separated values follow. The iPos test
                 ' reads the second comma, so all three values are required.
                 WorkText = Mid(WorkText, CmdPos + 22)
-                iStartTime = CInt(Val(WorkText))
+                iTimeout = CInt(Val(WorkText))
                 iPos = InStr(1, WorkText, ",")
                 WorkText = Mid(WorkText, iPos + 1)
-                iEndTime = CInt(Val(WorkText))
+                iRecSize = CInt(Val(WorkText))
                 iPos = InStr(1, WorkText, ",")
                 WorkText = Mid(WorkText, iPos + 1)
-                iData2 = CInt(Val(WorkText))
+                nLoops = CInt(Val(WorkText))
                 If iPos = 0 Then
                     AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
@@ -702,13 +702,13 @@ Partial Friend Class frmMain
                     bMOdAbortFlag = True
                     GoTo ESCERRX5
                 End If
-                ' An end value above 100 only beeps and shows Lang(697) as status text. The wait
+                ' A size above 100 only beeps and shows Lang(697) as status text. The wait
                 ' still runs.
-                If iEndTime > 100 Then
+                If iRecSize > 100 Then
                     Beep()
                     SetStatusTextInfo(Lang(697))
                 End If
-                WaitForScreenChange(sBufer, iStartTime, iEndTime, iData2)
+                WaitForScreenChange(sBufer, iTimeout, iRecSize, nLoops)
                 If bMOdEndeFlag Then
                     bMOdAbortFlag = True
                     GoTo EXITX5
