@@ -84,8 +84,8 @@ Partial Friend Class frmMain
         Dim sChar As String
         Dim dtCreate As DateTime
         Dim dtAdd As DateTime
-        Dim MyHDFileInfo As IO.DriveInfo
-        Dim MylDHDFileInfo As IO.DriveInfo
+        Dim MyFreeHDDriveInfo As IO.DriveInfo
+        Dim MyUsedHDDriveInfo As IO.DriveInfo
         Dim foundSomething As Boolean
 
         ' Marker texts for an empty and a one-blank clipboard. Commands that read text arguments
@@ -1873,10 +1873,10 @@ CHECKWINOKX5:
                 WorkText = Strings.Left(WorkText, Len(WorkText) - 1)
                 ' DriveInfo takes a drive letter or root such as "C" or "C:\". Errors from an
                 ' unknown or not-ready drive are skipped by On Error Resume Next.
-                MyHDFileInfo = New IO.DriveInfo(Trim(WorkText))
+                MyFreeHDDriveInfo = New IO.DriveInfo(Trim(WorkText))
                 ' TotalFreeSpace counts all free bytes and ignores per-user quotas. The division
                 ' gives decimal megabytes: 250,000,000,000 bytes gives 250000.
-                DestText = CStr(MyHDFileInfo.TotalFreeSpace / 1000000.0)
+                DestText = CStr(MyFreeHDDriveInfo.TotalFreeSpace / 1000000.0)
                 On Error GoTo 0
                 If DestText = "" Then
                     AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
@@ -1919,10 +1919,10 @@ CHECKWINOKX5:
                 DestText = ""
                 On Error Resume Next
                 WorkText = Strings.Left(WorkText, Len(WorkText) - 1)
-                MylDHDFileInfo = New IO.DriveInfo(Trim(WorkText))
+                MyUsedHDDriveInfo = New IO.DriveInfo(Trim(WorkText))
                 ' Used space is total size minus free space, both in decimal megabytes:
                 ' 500,000,000,000 total and 120,000,000,000 free give 380000.
-                DestText = CStr(MylDHDFileInfo.TotalSize / 1000000.0 - MylDHDFileInfo.TotalFreeSpace / 1000000.0)
+                DestText = CStr(MyUsedHDDriveInfo.TotalSize / 1000000.0 - MyUsedHDDriveInfo.TotalFreeSpace / 1000000.0)
                 On Error GoTo 0
                 If DestText = "" Then
                     AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
