@@ -44,7 +44,6 @@ Partial Friend Class frmMain
         Dim Aero_eingeschaltet As Integer
         Dim NewText As String
         Dim TestText As String
-        Dim PreserveText As String
         Dim iNumberOfRandomChars As Integer
         Dim BreakPos As Integer
         Dim iData As Integer
@@ -1023,7 +1022,6 @@ Partial Friend Class frmMain
                     bGLObMasterFlag = False
                     GoTo ESCERRX5
                 End If
-                PreserveText = p_LineText
                 ' The offset 19 skips "{{createserialtime" (18 letters) and one separator. Syntax is
                 ' "{{createserialtime year,month,day,hour,minute,second}".
                 TestText = TestText.Substring(CmdPos + 19)
@@ -1087,7 +1085,6 @@ Partial Friend Class frmMain
                     bGLObMasterFlag = False
                     GoTo ESCERRX5
                 End If
-                PreserveText = p_LineText
                 ' The offset 16 skips "{{addserialtime" (15 letters) and one separator. Six
                 ' offsets follow and are added to Now in the order years, months, days, hours,
                 ' minutes, seconds. Negative values move back in time.
@@ -1144,7 +1141,6 @@ Partial Friend Class frmMain
                     bGLObMasterFlag = False
                     GoTo ESCERRX5
                 End If
-                PreserveText = p_LineText
                 ' The offset 15 skips "{{serialtodate" (14 letters) and one separator. Syntax is
                 ' "{{serialtodate seconds,unit}".
                 TestText = TestText.Substring(CmdPos + 15)
