@@ -367,7 +367,7 @@ Partial Friend Class frmMain
                 ElseIf InStr(LCase(svMinDigit), "a2") <> 0 Then
                     ' Whether the first letter is checked as vowel or consonant is chosen at
                     ' random. bVokal then flips after every letter.
-                    bVokal = CBool(IIf(Rnd() > 0.5, True, False))
+                    bVokal = Rnd() > 0.5
                     For iCounter = 1 To iNumberOfRandomChars
                         Do
                             Do
@@ -773,7 +773,7 @@ Partial Friend Class frmMain
                 ' -1 means no internal delay is set, so the value typed in txtGenDelay is used
                 ' instead. The fraction is dropped toward zero: 12.7 gives "12".
                 If nMOdInternalGenDelayTime <> -1 Then
-                    sBufer = CStr(Fix(nMOdInternalGenDelayTime))
+                    sBufer = CStr(nMOdInternalGenDelayTime)
                 Else
                     sBufer = CStr(Fix(Val(txtGenDelay.Text)))
                 End If
