@@ -30,7 +30,6 @@ Partial Friend Class frmMain
         Dim StartPos As Integer
         Dim ListPos As Integer
         Dim Parts() As String
-        Dim AllFine As Boolean
         Dim bVokal As Boolean
         Dim Found As Boolean
         Dim iPos As Integer
@@ -143,7 +142,7 @@ Partial Friend Class frmMain
                         ' and clearing bGLObMasterFlag while setting bMOdAbortFlag stops playback.
                         ' Paths through ESCERRX5 also set bMOdEndReadLoop; paths that jump
                         ' straight to EXITX5 do not.
-                        AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                        SetForegroundWindow(hMOdWinHdlKeyRec)
                         Beep()
                         Ergebnis = MsgBox(Lang(545) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                         PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -179,7 +178,7 @@ Partial Friend Class frmMain
                         Case "{{index9"
                             svMOdIndexValue = svMOdIndexValue9
                         Case Else
-                            AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                            SetForegroundWindow(hMOdWinHdlKeyRec)
                             Beep()
                             Ergebnis = MsgBox(Lang(546) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                             PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -191,7 +190,7 @@ Partial Friend Class frmMain
                     ' A slot that holds Nothing stops playback with the slot name in the message.
                     ' An empty string is accepted and just removes the command.
                     If IsNothing(svMOdIndexValue) Then
-                        AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                        SetForegroundWindow(hMOdWinHdlKeyRec)
                         Beep()
                         Ergebnis = MsgBox(foundWhat & Lang(547) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                         PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -243,7 +242,7 @@ Partial Friend Class frmMain
                 ' Without a comma the maximum would have been read from the same text as the
                 ' minimum. The command is rejected instead.
                 If iPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(548) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -267,7 +266,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCrLf & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -297,7 +296,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -334,7 +333,7 @@ Partial Friend Class frmMain
                 WorkText = Mid(WorkText, iPos + 1)
                 svMaxDigit = Trim(WorkText)
                 If iPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(548) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -343,7 +342,7 @@ Partial Friend Class frmMain
                     GoTo ESCERRX5
                 End If
                 If svMinDigit = "" Or svMaxDigit = "" Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(1012) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -392,7 +391,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -444,7 +443,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -481,7 +480,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -514,7 +513,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -546,7 +545,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -578,7 +577,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -610,7 +609,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -659,7 +658,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -693,7 +692,7 @@ Partial Friend Class frmMain
                 WorkText = Mid(WorkText, iPos + 1)
                 nLoops = CInt(Val(WorkText))
                 If iPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(548) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -716,7 +715,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -748,7 +747,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -786,7 +785,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -822,7 +821,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -854,7 +853,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -875,7 +874,7 @@ Partial Friend Class frmMain
             ' line, stops playback here. This happens before the handlers further down see it in
             ' this pass.
             If InStr(TestText, "{{var}") = 1 Or InStr(TestText, "{{globvar}") = 1 Or InStr(TestText, "{{setvar}") = 1 Or InStr(TestText, "{{setglobvar}") = 1 Or InStr(TestText, "{{ask}") = 1 Or InStr(TestText, "{{writeask}") = 1 Then
-                AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                SetForegroundWindow(hMOdWinHdlKeyRec)
                 Beep()
                 MsgBox(Lang(680))
                 PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -897,7 +896,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -930,7 +929,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -958,7 +957,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -988,7 +987,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1013,7 +1012,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1029,7 +1028,7 @@ Partial Friend Class frmMain
                 PartCount = Parts.Length
                 ' Fewer than six comma-separated fields stops playback.
                 If PartCount < 6 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     MsgBox(p_LineText & vbCr & Lang(1014) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1047,7 +1046,7 @@ Partial Friend Class frmMain
                 dtCreate = New DateTime(CInt(Parts(0)), CInt(Parts(1)), CInt(Parts(2)), CInt(Parts(3)), CInt(Parts(4)), CInt(Parts(5)))
                 On Error GoTo 0
                 If dtCreate = Nothing Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     MsgBox(Lang(452) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1076,7 +1075,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1092,7 +1091,7 @@ Partial Friend Class frmMain
                 Parts = TestText.Split(","c)
                 PartCount = Parts.Length
                 If PartCount < 6 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     MsgBox(p_LineText & vbCr & Lang(1014) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1132,7 +1131,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1147,7 +1146,7 @@ Partial Friend Class frmMain
                 Parts = TestText.Split(","c)
                 PartCount = Parts.Length
                 If PartCount < 2 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     MsgBox(p_LineText & vbCr & Lang(1014) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1192,7 +1191,7 @@ Partial Friend Class frmMain
                     ' An unknown unit name stops playback.
                     Case Else
                         DateString = CStr(datum.Date)
-                        AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                        SetForegroundWindow(hMOdWinHdlKeyRec)
                         Beep()
                         MsgBox(Lang(215) & ": '" & p_LineText & "' " & Lang(1034) & vbCr & vbCr & Lang(427))
                         PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1229,7 +1228,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1261,7 +1260,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1297,7 +1296,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1325,7 +1324,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1351,7 +1350,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1377,7 +1376,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1404,7 +1403,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1431,7 +1430,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1458,7 +1457,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1485,7 +1484,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1514,7 +1513,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1541,7 +1540,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1574,7 +1573,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1604,7 +1603,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1631,7 +1630,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1658,7 +1657,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1685,7 +1684,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1713,7 +1712,7 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1745,7 +1744,7 @@ Partial Friend Class frmMain
                     EndBracePos = 16
                 End If
                 If Not (EndBracePos - 15 > 0) Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(876) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1796,7 +1795,7 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1839,7 +1838,7 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1875,7 +1874,7 @@ CHECKWINOKX5:
                 DestText = CStr(MyFreeHDDriveInfo.TotalFreeSpace / 1000000.0)
                 On Error GoTo 0
                 If DestText = "" Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(1021) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1888,7 +1887,7 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1921,7 +1920,7 @@ CHECKWINOKX5:
                 DestText = CStr(MyUsedHDDriveInfo.TotalSize / 1000000.0 - MyUsedHDDriveInfo.TotalFreeSpace / 1000000.0)
                 On Error GoTo 0
                 If DestText = "" Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(1021) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1934,7 +1933,7 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1961,7 +1960,7 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1988,7 +1987,7 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2015,7 +2014,7 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2042,7 +2041,7 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2069,7 +2068,7 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2096,7 +2095,7 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2127,7 +2126,7 @@ CHECKWINOKX5:
                 WorkText = Mid(WorkText, iPos + 1)
                 fTempValue2 = Val(WorkText)
                 If iPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2145,7 +2144,7 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2176,7 +2175,7 @@ CHECKWINOKX5:
                 WorkText = Mid(WorkText, iPos + 1)
                 lTempValue2 = CLng(Val(WorkText))
                 If iPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2194,7 +2193,7 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2223,7 +2222,7 @@ CHECKWINOKX5:
                 WorkText = Mid(WorkText, iPos + 1)
                 lTempValue2 = CLng(Val(WorkText))
                 If iPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2241,7 +2240,7 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2283,7 +2282,7 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2317,7 +2316,7 @@ CHECKWINOKX5:
                 WorkText = Mid(WorkText, iPos + 1)
                 iLen = CInt(Val(WorkText))
                 If iPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2336,7 +2335,7 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2368,7 +2367,7 @@ CHECKWINOKX5:
                 WorkText = Mid(WorkText, iPos + 1)
                 iLen = CInt(Val(WorkText))
                 If iPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2385,7 +2384,7 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2426,7 +2425,7 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2465,7 +2464,7 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2502,7 +2501,7 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2539,7 +2538,7 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2577,7 +2576,7 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2617,7 +2616,7 @@ CHECKWINOKX5:
                 DestText = CStr(Asc(WorkText))
                 On Error GoTo 0
                 If DestText = "999.999" Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(938) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2630,7 +2629,7 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2661,7 +2660,7 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2702,7 +2701,7 @@ CHECKWINOKX5:
                 ExtractLen = CInt(Val(WorkText))
                 ' iPos here is the second separator, so fewer than two separators stops playback.
                 If iPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2714,7 +2713,7 @@ CHECKWINOKX5:
                 ' gives "ell". This check runs before svEmpty is stripped and before start is
                 ' raised to 1.
                 If Len(sTextString) < ExtractStartPos + ExtractLen - 1 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(439) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2736,7 +2735,7 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2773,7 +2772,7 @@ CHECKWINOKX5:
                 WorkText = Mid(WorkText, iPos + 1)
                 TempText2 = Trim(WorkText)
                 If iPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2798,7 +2797,7 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2846,7 +2845,7 @@ CHECKWINOKX5:
                 On Error GoTo 0
                 tempValue = CInt(Val(WorkText))
                 If iPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2871,7 +2870,7 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -2892,7 +2891,7 @@ CHECKWINOKX5:
 
 IMPORTERRX5:
         Beep()
-        AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+        SetForegroundWindow(hMOdWinHdlKeyRec)
         Ergebnis = MsgBox(Lang(374) & "'" & MOdImportProgramName & Lang(471), MsgBoxStyle.Exclamation, Lang(376))
         bMOdAbortFlag = True
         bGLObMasterFlag = False
