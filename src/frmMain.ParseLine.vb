@@ -58,7 +58,6 @@ Partial Friend Class frmMain
         Dim iLen As Integer
         Dim ExtractStartPos As Integer
         Dim EndBracePos As Integer
-        Dim Ergebnis As MsgBoxResult
         Dim datum As DateTime
         Dim TempText As String
         Dim sTextString As String
@@ -144,7 +143,7 @@ Partial Friend Class frmMain
                         ' straight to EXITX5 do not.
                         SetForegroundWindow(hMOdWinHdlKeyRec)
                         Beep()
-                        Ergebnis = MsgBox(Lang(545) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                        MsgBox(Lang(545) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                         PlacePointerInMacroWindow(1, 1, 1, 1, False)
                         bGLObMasterFlag = False
                         bMOdAbortFlag = True
@@ -180,7 +179,7 @@ Partial Friend Class frmMain
                         Case Else
                             SetForegroundWindow(hMOdWinHdlKeyRec)
                             Beep()
-                            Ergebnis = MsgBox(Lang(546) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                            MsgBox(Lang(546) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                             PlacePointerInMacroWindow(1, 1, 1, 1, False)
                             bGLObMasterFlag = False
                             bMOdAbortFlag = True
@@ -192,7 +191,7 @@ Partial Friend Class frmMain
                     If IsNothing(svMOdIndexValue) Then
                         SetForegroundWindow(hMOdWinHdlKeyRec)
                         Beep()
-                        Ergebnis = MsgBox(foundWhat & Lang(547) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                        MsgBox(foundWhat & Lang(547) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                         PlacePointerInMacroWindow(1, 1, 1, 1, False)
                         bGLObMasterFlag = False
                         bMOdAbortFlag = True
@@ -244,7 +243,7 @@ Partial Friend Class frmMain
                 If iPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(548) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(548) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     bGLObMasterFlag = False
                     bMOdAbortFlag = True
@@ -268,7 +267,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCrLf & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCrLf & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -298,7 +297,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -335,7 +334,7 @@ Partial Friend Class frmMain
                 If iPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(548) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(548) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     bGLObMasterFlag = False
                     bMOdAbortFlag = True
@@ -344,7 +343,7 @@ Partial Friend Class frmMain
                 If svMinDigit = "" Or svMaxDigit = "" Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(1012) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(1012) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     bGLObMasterFlag = False
                     bMOdAbortFlag = True
@@ -393,7 +392,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -445,7 +444,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -482,7 +481,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -515,7 +514,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -547,7 +546,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -579,7 +578,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -611,7 +610,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -660,7 +659,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -694,7 +693,7 @@ Partial Friend Class frmMain
                 If iPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(548) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(548) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     bGLObMasterFlag = False
                     bMOdAbortFlag = True
@@ -717,7 +716,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -749,7 +748,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -787,7 +786,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -823,7 +822,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -855,7 +854,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -898,7 +897,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -931,7 +930,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -959,7 +958,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -989,7 +988,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1014,7 +1013,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1077,7 +1076,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1133,7 +1132,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1230,7 +1229,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1262,7 +1261,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1298,7 +1297,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1326,7 +1325,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1352,7 +1351,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1378,7 +1377,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1405,7 +1404,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1432,7 +1431,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1459,7 +1458,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1486,7 +1485,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1515,7 +1514,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1542,7 +1541,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1575,7 +1574,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1605,7 +1604,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1632,7 +1631,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1659,7 +1658,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1686,7 +1685,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1714,7 +1713,7 @@ Partial Friend Class frmMain
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1746,7 +1745,7 @@ Partial Friend Class frmMain
                 If Not (EndBracePos - 15 > 0) Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(876) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(876) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1797,7 +1796,7 @@ CHECKWINOKX5:
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1840,7 +1839,7 @@ CHECKWINOKX5:
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1876,7 +1875,7 @@ CHECKWINOKX5:
                 If DestText = "" Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(1021) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(1021) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1889,7 +1888,7 @@ CHECKWINOKX5:
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1922,7 +1921,7 @@ CHECKWINOKX5:
                 If DestText = "" Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(1021) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(1021) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1935,7 +1934,7 @@ CHECKWINOKX5:
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1962,7 +1961,7 @@ CHECKWINOKX5:
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1989,7 +1988,7 @@ CHECKWINOKX5:
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2016,7 +2015,7 @@ CHECKWINOKX5:
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2043,7 +2042,7 @@ CHECKWINOKX5:
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2070,7 +2069,7 @@ CHECKWINOKX5:
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2097,7 +2096,7 @@ CHECKWINOKX5:
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2128,7 +2127,7 @@ CHECKWINOKX5:
                 If iPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     bGLObMasterFlag = False
                     bMOdAbortFlag = True
@@ -2146,7 +2145,7 @@ CHECKWINOKX5:
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2177,7 +2176,7 @@ CHECKWINOKX5:
                 If iPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     bGLObMasterFlag = False
                     bMOdAbortFlag = True
@@ -2195,7 +2194,7 @@ CHECKWINOKX5:
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2224,7 +2223,7 @@ CHECKWINOKX5:
                 If iPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     bGLObMasterFlag = False
                     bMOdAbortFlag = True
@@ -2242,7 +2241,7 @@ CHECKWINOKX5:
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2284,7 +2283,7 @@ CHECKWINOKX5:
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2318,7 +2317,7 @@ CHECKWINOKX5:
                 If iPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     bGLObMasterFlag = False
                     bMOdAbortFlag = True
@@ -2337,7 +2336,7 @@ CHECKWINOKX5:
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2369,7 +2368,7 @@ CHECKWINOKX5:
                 If iPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     bGLObMasterFlag = False
                     bMOdAbortFlag = True
@@ -2386,7 +2385,7 @@ CHECKWINOKX5:
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2427,7 +2426,7 @@ CHECKWINOKX5:
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2466,7 +2465,7 @@ CHECKWINOKX5:
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2503,7 +2502,7 @@ CHECKWINOKX5:
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2540,7 +2539,7 @@ CHECKWINOKX5:
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2578,7 +2577,7 @@ CHECKWINOKX5:
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2618,7 +2617,7 @@ CHECKWINOKX5:
                 If DestText = "999.999" Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(938) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(938) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2631,7 +2630,7 @@ CHECKWINOKX5:
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2662,7 +2661,7 @@ CHECKWINOKX5:
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2703,7 +2702,7 @@ CHECKWINOKX5:
                 If iPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     bGLObMasterFlag = False
                     bMOdAbortFlag = True
@@ -2715,7 +2714,7 @@ CHECKWINOKX5:
                 If Len(sTextString) < ExtractStartPos + ExtractLen - 1 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(439) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(439) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     bGLObMasterFlag = False
                     bMOdAbortFlag = True
@@ -2737,7 +2736,7 @@ CHECKWINOKX5:
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2774,7 +2773,7 @@ CHECKWINOKX5:
                 If iPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     bGLObMasterFlag = False
                     bMOdAbortFlag = True
@@ -2799,7 +2798,7 @@ CHECKWINOKX5:
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2847,7 +2846,7 @@ CHECKWINOKX5:
                 If iPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     bGLObMasterFlag = False
                     bMOdAbortFlag = True
@@ -2872,7 +2871,7 @@ CHECKWINOKX5:
                 If EndPos = 0 Then
                     SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2892,7 +2891,7 @@ CHECKWINOKX5:
 IMPORTERRX5:
         Beep()
         SetForegroundWindow(hMOdWinHdlKeyRec)
-        Ergebnis = MsgBox(Lang(374) & "'" & MOdImportProgramName & Lang(471), MsgBoxStyle.Exclamation, Lang(376))
+        MsgBox(Lang(374) & "'" & MOdImportProgramName & Lang(471), MsgBoxStyle.Exclamation, Lang(376))
         bMOdAbortFlag = True
         bGLObMasterFlag = False
         GoTo EXITX5
