@@ -72,7 +72,7 @@ Partial Friend Class frmMain
         Dim TempText1 As String
         Dim TempText2 As String
         Dim sBufer As String = ""
-        Dim svFindClipText As String
+        Dim svClipboardText As String
         Dim NewStr As String
         Dim TargetTextX5 As String
         Dim DestText As String = ""
@@ -419,26 +419,26 @@ Partial Friend Class frmMain
                     bClipRaw = True
                 End If
                 CmdPos = InStr(TestText, "{{clipboard") - 1
-                svFindClipText = My.Computer.Clipboard.GetText()
+                svClipboardText = My.Computer.Clipboard.GetText()
                 ' An empty clipboard becomes the svEmpty marker and a single blank becomes the
                 ' svSpace marker, so the command still leaves visible text behind. Commands that
                 ' read text arguments strip svEmpty again before they use it.
-                If svFindClipText = "" Then
-                    svFindClipText = svEmpty
+                If svClipboardText = "" Then
+                    svClipboardText = svEmpty
                 End If
-                If svFindClipText = " " Then
-                    svFindClipText = svSpace
+                If svClipboardText = " " Then
+                    svClipboardText = svSpace
                 End If
                 If Not bClipRaw Then
                     ' Braces are escaped in three steps: each "{" becomes a temporary token, each
                     ' "}" becomes "{}}", then the token becomes "{{}". Replacing "{" directly
                     ' would let the second step rewrite the braces just added. Example: "a{b}"
                     ' becomes "a{{}b{}}". The token itself must not occur in the clipboard text.
-                    FktCommon.ReplaceText(svFindClipText, "{", "hat34amu77na", True)
-                    FktCommon.ReplaceText(svFindClipText, "}", "{}}", True)
-                    FktCommon.ReplaceText(svFindClipText, "hat34amu77na", "{{}", True)
+                    FktCommon.ReplaceText(svClipboardText, "{", "hat34amu77na", True)
+                    FktCommon.ReplaceText(svClipboardText, "}", "{}}", True)
+                    FktCommon.ReplaceText(svClipboardText, "hat34amu77na", "{{}", True)
                 End If
-                NewText = Strings.Left(p_LineText, CmdPos) & svFindClipText
+                NewText = Strings.Left(p_LineText, CmdPos) & svClipboardText
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
