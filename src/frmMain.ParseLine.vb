@@ -1289,7 +1289,6 @@ Partial Friend Class frmMain
                 On Error Resume Next
                 WorkText = Strings.Left(WorkText, Len(WorkText) - 1)
                 On Error GoTo 0
-                CmdPos = InStr(TestText, "{{importnextline") - 1
                 ReadNextImportFileLine(CInt(Val(WorkText)), MOdPartText)
                 NewText = Strings.Left(p_LineText, CmdPos) & MOdPartText
                 StartPos = InStr(p_LineText, "{{")
