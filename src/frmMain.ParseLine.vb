@@ -30,7 +30,6 @@ Partial Friend Class frmMain
         Dim StartPos As Integer
         Dim ListPos As Integer
         Dim Parts() As String
-        Dim AllFine As Boolean
         Dim bVokal As Boolean
         Dim Found As Boolean
         Dim iPos As Integer
@@ -44,7 +43,6 @@ Partial Friend Class frmMain
         Dim Aero_eingeschaltet As Integer
         Dim NewText As String
         Dim TestText As String
-        Dim PreserveText As String
         Dim iNumberOfRandomChars As Integer
         Dim BreakPos As Integer
         Dim iData As Integer
@@ -53,14 +51,13 @@ Partial Friend Class frmMain
         Dim iMinDigit As Integer
         Dim iMaxDigit As Integer
         Dim ExtractLen As Integer
-        Dim iData2 As Integer
-        Dim iStartTime As Integer
-        Dim iEndTime As Integer
+        Dim nLoops As Integer
+        Dim iTimeout As Integer
+        Dim iRecSize As Integer
         Dim tempValue As Integer
         Dim iLen As Integer
         Dim ExtractStartPos As Integer
         Dim EndBracePos As Integer
-        Dim Ergebnis As MsgBoxResult
         Dim datum As DateTime
         Dim TempText As String
         Dim sTextString As String
@@ -75,7 +72,7 @@ Partial Friend Class frmMain
         Dim TempText1 As String
         Dim TempText2 As String
         Dim sBufer As String = ""
-        Dim svFindClipText As String
+        Dim svClipboardText As String
         Dim NewStr As String
         Dim TargetTextX5 As String
         Dim DestText As String = ""
@@ -84,8 +81,8 @@ Partial Friend Class frmMain
         Dim sChar As String
         Dim dtCreate As DateTime
         Dim dtAdd As DateTime
-        Dim MyHDFileInfo As IO.DriveInfo
-        Dim MylDHDFileInfo As IO.DriveInfo
+        Dim MyFreeHDDriveInfo As IO.DriveInfo
+        Dim MyUsedHDDriveInfo As IO.DriveInfo
         Dim foundSomething As Boolean
 
         ' Marker texts for an empty and a one-blank clipboard. Commands that read text arguments
@@ -144,9 +141,9 @@ Partial Friend Class frmMain
                         ' and clearing bGLObMasterFlag while setting bMOdAbortFlag stops playback.
                         ' Paths through ESCERRX5 also set bMOdEndReadLoop; paths that jump
                         ' straight to EXITX5 do not.
-                        AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                        SetForegroundWindow(hMOdWinHdlKeyRec)
                         Beep()
-                        Ergebnis = MsgBox(Lang(545) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                        MsgBox(Lang(545) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                         PlacePointerInMacroWindow(1, 1, 1, 1, False)
                         bGLObMasterFlag = False
                         bMOdAbortFlag = True
@@ -180,9 +177,9 @@ Partial Friend Class frmMain
                         Case "{{index9"
                             svMOdIndexValue = svMOdIndexValue9
                         Case Else
-                            AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                            SetForegroundWindow(hMOdWinHdlKeyRec)
                             Beep()
-                            Ergebnis = MsgBox(Lang(546) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                            MsgBox(Lang(546) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                             PlacePointerInMacroWindow(1, 1, 1, 1, False)
                             bGLObMasterFlag = False
                             bMOdAbortFlag = True
@@ -192,9 +189,9 @@ Partial Friend Class frmMain
                     ' A slot that holds Nothing stops playback with the slot name in the message.
                     ' An empty string is accepted and just removes the command.
                     If IsNothing(svMOdIndexValue) Then
-                        AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                        SetForegroundWindow(hMOdWinHdlKeyRec)
                         Beep()
-                        Ergebnis = MsgBox(foundWhat & Lang(547) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                        MsgBox(foundWhat & Lang(547) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                         PlacePointerInMacroWindow(1, 1, 1, 1, False)
                         bGLObMasterFlag = False
                         bMOdAbortFlag = True
@@ -244,9 +241,9 @@ Partial Friend Class frmMain
                 ' Without a comma the maximum would have been read from the same text as the
                 ' minimum. The command is rejected instead.
                 If iPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(548) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(548) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     bGLObMasterFlag = False
                     bMOdAbortFlag = True
@@ -268,9 +265,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCrLf & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCrLf & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -298,9 +295,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -335,18 +332,18 @@ Partial Friend Class frmMain
                 WorkText = Mid(WorkText, iPos + 1)
                 svMaxDigit = Trim(WorkText)
                 If iPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(548) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(548) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     bGLObMasterFlag = False
                     bMOdAbortFlag = True
                     GoTo ESCERRX5
                 End If
                 If svMinDigit = "" Or svMaxDigit = "" Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(1012) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(1012) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     bGLObMasterFlag = False
                     bMOdAbortFlag = True
@@ -368,7 +365,7 @@ Partial Friend Class frmMain
                 ElseIf InStr(LCase(svMinDigit), "a2") <> 0 Then
                     ' Whether the first letter is checked as vowel or consonant is chosen at
                     ' random. bVokal then flips after every letter.
-                    bVokal = CBool(IIf(Rnd() > 0.5, True, False))
+                    bVokal = Rnd() > 0.5
                     For iCounter = 1 To iNumberOfRandomChars
                         Do
                             Do
@@ -393,9 +390,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -422,32 +419,32 @@ Partial Friend Class frmMain
                     bClipRaw = True
                 End If
                 CmdPos = InStr(TestText, "{{clipboard") - 1
-                svFindClipText = My.Computer.Clipboard.GetText()
+                svClipboardText = My.Computer.Clipboard.GetText()
                 ' An empty clipboard becomes the svEmpty marker and a single blank becomes the
                 ' svSpace marker, so the command still leaves visible text behind. Commands that
                 ' read text arguments strip svEmpty again before they use it.
-                If svFindClipText = "" Then
-                    svFindClipText = svEmpty
+                If svClipboardText = "" Then
+                    svClipboardText = svEmpty
                 End If
-                If svFindClipText = " " Then
-                    svFindClipText = svSpace
+                If svClipboardText = " " Then
+                    svClipboardText = svSpace
                 End If
                 If Not bClipRaw Then
                     ' Braces are escaped in three steps: each "{" becomes a temporary token, each
                     ' "}" becomes "{}}", then the token becomes "{{}". Replacing "{" directly
                     ' would let the second step rewrite the braces just added. Example: "a{b}"
                     ' becomes "a{{}b{}}". The token itself must not occur in the clipboard text.
-                    FktCommon.ReplaceText(svFindClipText, "{", "hat34amu77na", True)
-                    FktCommon.ReplaceText(svFindClipText, "}", "{}}", True)
-                    FktCommon.ReplaceText(svFindClipText, "hat34amu77na", "{{}", True)
+                    FktCommon.ReplaceText(svClipboardText, "{", "hat34amu77na", True)
+                    FktCommon.ReplaceText(svClipboardText, "}", "{}}", True)
+                    FktCommon.ReplaceText(svClipboardText, "hat34amu77na", "{{}", True)
                 End If
-                NewText = Strings.Left(p_LineText, CmdPos) & svFindClipText
+                NewText = Strings.Left(p_LineText, CmdPos) & svClipboardText
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -482,9 +479,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -515,9 +512,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -547,9 +544,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -579,9 +576,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -611,9 +608,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -641,17 +638,17 @@ Partial Friend Class frmMain
                 ' The second value defaults to 8 when only one is given, and values below 1 become
                 ' 1. "{{waitforieready 30}" passes 30 and 8; "{{waitforieready 30,0}" passes 30
                 ' and 1.
-                iData2 = 8
+                nLoops = 8
                 If iPos <> 0 Then
-                    iStartTime = CInt(Val(Mid(ListString, 1, iPos - 1)))
-                    iData2 = CInt(Val(Mid(ListString, iPos + 1)))
+                    iTimeout = CInt(Val(Mid(ListString, 1, iPos - 1)))
+                    nLoops = CInt(Val(Mid(ListString, iPos + 1)))
                 Else
-                    iStartTime = CInt(Val(Mid(sBufer, 17)))
+                    iTimeout = CInt(Val(Mid(sBufer, 17)))
                 End If
-                If iData2 < 1 Then
-                    iData2 = 1
+                If nLoops < 1 Then
+                    nLoops = 1
                 End If
-                WaitForIEReady(sBufer, iStartTime, iData2)
+                WaitForIEReady(sBufer, iTimeout, nLoops)
                 If bMOdEndeFlag Then
                     bMOdAbortFlag = True
                     GoTo EXITX5
@@ -660,9 +657,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -686,29 +683,29 @@ Partial Friend Class frmMain
                 ' Skips the 21-letter name; three comma-separated values follow. The iPos test
                 ' reads the second comma, so all three values are required.
                 WorkText = Mid(WorkText, CmdPos + 22)
-                iStartTime = CInt(Val(WorkText))
+                iTimeout = CInt(Val(WorkText))
                 iPos = InStr(1, WorkText, ",")
                 WorkText = Mid(WorkText, iPos + 1)
-                iEndTime = CInt(Val(WorkText))
+                iRecSize = CInt(Val(WorkText))
                 iPos = InStr(1, WorkText, ",")
                 WorkText = Mid(WorkText, iPos + 1)
-                iData2 = CInt(Val(WorkText))
+                nLoops = CInt(Val(WorkText))
                 If iPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(548) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(548) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     bGLObMasterFlag = False
                     bMOdAbortFlag = True
                     GoTo ESCERRX5
                 End If
-                ' An end value above 100 only beeps and shows Lang(697) as status text. The wait
+                ' A size above 100 only beeps and shows Lang(697) as status text. The wait
                 ' still runs.
-                If iEndTime > 100 Then
+                If iRecSize > 100 Then
                     Beep()
                     SetStatusTextInfo(Lang(697))
                 End If
-                WaitForScreenChange(sBufer, iStartTime, iEndTime, iData2)
+                WaitForScreenChange(sBufer, iTimeout, iRecSize, nLoops)
                 If bMOdEndeFlag Then
                     bMOdAbortFlag = True
                     GoTo EXITX5
@@ -717,9 +714,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -749,9 +746,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -774,7 +771,7 @@ Partial Friend Class frmMain
                 ' -1 means no internal delay is set, so the value typed in txtGenDelay is used
                 ' instead. The fraction is dropped toward zero: 12.7 gives "12".
                 If nMOdInternalGenDelayTime <> -1 Then
-                    sBufer = CStr(Fix(nMOdInternalGenDelayTime))
+                    sBufer = CStr(nMOdInternalGenDelayTime)
                 Else
                     sBufer = CStr(Fix(Val(txtGenDelay.Text)))
                 End If
@@ -787,9 +784,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -823,9 +820,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -855,9 +852,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -876,7 +873,7 @@ Partial Friend Class frmMain
             ' line, stops playback here. This happens before the handlers further down see it in
             ' this pass.
             If InStr(TestText, "{{var}") = 1 Or InStr(TestText, "{{globvar}") = 1 Or InStr(TestText, "{{setvar}") = 1 Or InStr(TestText, "{{setglobvar}") = 1 Or InStr(TestText, "{{ask}") = 1 Or InStr(TestText, "{{writeask}") = 1 Then
-                AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                SetForegroundWindow(hMOdWinHdlKeyRec)
                 Beep()
                 MsgBox(Lang(680))
                 PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -898,9 +895,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -931,9 +928,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -959,9 +956,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -989,9 +986,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1014,16 +1011,15 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
                     bGLObMasterFlag = False
                     GoTo ESCERRX5
                 End If
-                PreserveText = p_LineText
                 ' The offset 19 skips "{{createserialtime" (18 letters) and one separator. Syntax is
                 ' "{{createserialtime year,month,day,hour,minute,second}".
                 TestText = TestText.Substring(CmdPos + 19)
@@ -1031,7 +1027,7 @@ Partial Friend Class frmMain
                 PartCount = Parts.Length
                 ' Fewer than six comma-separated fields stops playback.
                 If PartCount < 6 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     MsgBox(p_LineText & vbCr & Lang(1014) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1049,7 +1045,7 @@ Partial Friend Class frmMain
                 dtCreate = New DateTime(CInt(Parts(0)), CInt(Parts(1)), CInt(Parts(2)), CInt(Parts(3)), CInt(Parts(4)), CInt(Parts(5)))
                 On Error GoTo 0
                 If dtCreate = Nothing Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     MsgBox(Lang(452) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1078,16 +1074,15 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
                     bGLObMasterFlag = False
                     GoTo ESCERRX5
                 End If
-                PreserveText = p_LineText
                 ' The offset 16 skips "{{addserialtime" (15 letters) and one separator. Six
                 ' offsets follow and are added to Now in the order years, months, days, hours,
                 ' minutes, seconds. Negative values move back in time.
@@ -1095,7 +1090,7 @@ Partial Friend Class frmMain
                 Parts = TestText.Split(","c)
                 PartCount = Parts.Length
                 If PartCount < 6 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     MsgBox(p_LineText & vbCr & Lang(1014) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1135,23 +1130,22 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
                     bGLObMasterFlag = False
                     GoTo ESCERRX5
                 End If
-                PreserveText = p_LineText
                 ' The offset 15 skips "{{serialtodate" (14 letters) and one separator. Syntax is
                 ' "{{serialtodate seconds,unit}".
                 TestText = TestText.Substring(CmdPos + 15)
                 Parts = TestText.Split(","c)
                 PartCount = Parts.Length
                 If PartCount < 2 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
                     MsgBox(p_LineText & vbCr & Lang(1014) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1196,7 +1190,7 @@ Partial Friend Class frmMain
                     ' An unknown unit name stops playback.
                     Case Else
                         DateString = CStr(datum.Date)
-                        AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                        SetForegroundWindow(hMOdWinHdlKeyRec)
                         Beep()
                         MsgBox(Lang(215) & ": '" & p_LineText & "' " & Lang(1034) & vbCr & vbCr & Lang(427))
                         PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -1233,9 +1227,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1265,9 +1259,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1295,15 +1289,14 @@ Partial Friend Class frmMain
                 On Error Resume Next
                 WorkText = Strings.Left(WorkText, Len(WorkText) - 1)
                 On Error GoTo 0
-                CmdPos = InStr(TestText, "{{importnextline") - 1
                 ReadNextImportFileLine(CInt(Val(WorkText)), MOdPartText)
                 NewText = Strings.Left(p_LineText, CmdPos) & MOdPartText
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1329,9 +1322,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1355,9 +1348,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1381,9 +1374,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1408,9 +1401,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1435,9 +1428,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1462,9 +1455,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1489,9 +1482,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1518,9 +1511,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1545,9 +1538,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1578,9 +1571,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1608,9 +1601,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1635,9 +1628,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1662,9 +1655,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1689,9 +1682,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1717,9 +1710,9 @@ Partial Friend Class frmMain
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1749,9 +1742,9 @@ Partial Friend Class frmMain
                     EndBracePos = 16
                 End If
                 If Not (EndBracePos - 15 > 0) Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(876) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(876) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1800,9 +1793,9 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1843,9 +1836,9 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1873,15 +1866,15 @@ CHECKWINOKX5:
                 WorkText = Strings.Left(WorkText, Len(WorkText) - 1)
                 ' DriveInfo takes a drive letter or root such as "C" or "C:\". Errors from an
                 ' unknown or not-ready drive are skipped by On Error Resume Next.
-                MyHDFileInfo = New IO.DriveInfo(Trim(WorkText))
+                MyFreeHDDriveInfo = New IO.DriveInfo(Trim(WorkText))
                 ' TotalFreeSpace counts all free bytes and ignores per-user quotas. The division
                 ' gives decimal megabytes: 250,000,000,000 bytes gives 250000.
-                DestText = CStr(MyHDFileInfo.TotalFreeSpace / 1000000.0)
+                DestText = CStr(MyFreeHDDriveInfo.TotalFreeSpace / 1000000.0)
                 On Error GoTo 0
                 If DestText = "" Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(1021) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(1021) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1892,9 +1885,9 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1919,15 +1912,15 @@ CHECKWINOKX5:
                 DestText = ""
                 On Error Resume Next
                 WorkText = Strings.Left(WorkText, Len(WorkText) - 1)
-                MylDHDFileInfo = New IO.DriveInfo(Trim(WorkText))
+                MyUsedHDDriveInfo = New IO.DriveInfo(Trim(WorkText))
                 ' Used space is total size minus free space, both in decimal megabytes:
                 ' 500,000,000,000 total and 120,000,000,000 free give 380000.
-                DestText = CStr(MylDHDFileInfo.TotalSize / 1000000.0 - MylDHDFileInfo.TotalFreeSpace / 1000000.0)
+                DestText = CStr(MyUsedHDDriveInfo.TotalSize / 1000000.0 - MyUsedHDDriveInfo.TotalFreeSpace / 1000000.0)
                 On Error GoTo 0
                 If DestText = "" Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(1021) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(1021) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1938,9 +1931,9 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1965,9 +1958,9 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -1992,9 +1985,9 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2019,9 +2012,9 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2046,9 +2039,9 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2073,9 +2066,9 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2100,9 +2093,9 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2131,9 +2124,9 @@ CHECKWINOKX5:
                 WorkText = Mid(WorkText, iPos + 1)
                 fTempValue2 = Val(WorkText)
                 If iPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     bGLObMasterFlag = False
                     bMOdAbortFlag = True
@@ -2149,9 +2142,9 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2180,9 +2173,9 @@ CHECKWINOKX5:
                 WorkText = Mid(WorkText, iPos + 1)
                 lTempValue2 = CLng(Val(WorkText))
                 If iPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     bGLObMasterFlag = False
                     bMOdAbortFlag = True
@@ -2198,9 +2191,9 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2227,9 +2220,9 @@ CHECKWINOKX5:
                 WorkText = Mid(WorkText, iPos + 1)
                 lTempValue2 = CLng(Val(WorkText))
                 If iPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     bGLObMasterFlag = False
                     bMOdAbortFlag = True
@@ -2245,9 +2238,9 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2287,9 +2280,9 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2321,9 +2314,9 @@ CHECKWINOKX5:
                 WorkText = Mid(WorkText, iPos + 1)
                 iLen = CInt(Val(WorkText))
                 If iPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     bGLObMasterFlag = False
                     bMOdAbortFlag = True
@@ -2340,9 +2333,9 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2372,9 +2365,9 @@ CHECKWINOKX5:
                 WorkText = Mid(WorkText, iPos + 1)
                 iLen = CInt(Val(WorkText))
                 If iPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     bGLObMasterFlag = False
                     bMOdAbortFlag = True
@@ -2389,9 +2382,9 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2430,9 +2423,9 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2469,9 +2462,9 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2506,9 +2499,9 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2543,9 +2536,9 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2581,9 +2574,9 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2621,9 +2614,9 @@ CHECKWINOKX5:
                 DestText = CStr(Asc(WorkText))
                 On Error GoTo 0
                 If DestText = "999.999" Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(938) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(938) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2634,9 +2627,9 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2665,9 +2658,9 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2706,9 +2699,9 @@ CHECKWINOKX5:
                 ExtractLen = CInt(Val(WorkText))
                 ' iPos here is the second separator, so fewer than two separators stops playback.
                 If iPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     bGLObMasterFlag = False
                     bMOdAbortFlag = True
@@ -2718,9 +2711,9 @@ CHECKWINOKX5:
                 ' gives "ell". This check runs before svEmpty is stripped and before start is
                 ' raised to 1.
                 If Len(sTextString) < ExtractStartPos + ExtractLen - 1 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(439) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(439) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     bGLObMasterFlag = False
                     bMOdAbortFlag = True
@@ -2740,9 +2733,9 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2777,9 +2770,9 @@ CHECKWINOKX5:
                 WorkText = Mid(WorkText, iPos + 1)
                 TempText2 = Trim(WorkText)
                 If iPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     bGLObMasterFlag = False
                     bMOdAbortFlag = True
@@ -2802,9 +2795,9 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2850,9 +2843,9 @@ CHECKWINOKX5:
                 On Error GoTo 0
                 tempValue = CInt(Val(WorkText))
                 If iPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(700) & vbCr & "'" & p_LineText & "'" & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     bGLObMasterFlag = False
                     bMOdAbortFlag = True
@@ -2875,9 +2868,9 @@ CHECKWINOKX5:
                 StartPos = InStr(p_LineText, "{{")
                 EndPos = InStr(StartPos, p_LineText, "}")
                 If EndPos = 0 Then
-                    AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
+                    SetForegroundWindow(hMOdWinHdlKeyRec)
                     Beep()
-                    Ergebnis = MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
+                    MsgBox(Lang(446) & p_LineText & vbCr & Lang(549) & vbCr & vbCr & Lang(427))
                     PlacePointerInMacroWindow(1, 1, 1, 1, False)
                     EndPos = 2000
                     bMOdAbortFlag = True
@@ -2896,8 +2889,8 @@ CHECKWINOKX5:
 
 IMPORTERRX5:
         Beep()
-        AllFine = SetForegroundWindow(hMOdWinHdlKeyRec)
-        Ergebnis = MsgBox(Lang(374) & "'" & MOdImportProgramName & Lang(471), MsgBoxStyle.Exclamation, Lang(376))
+        SetForegroundWindow(hMOdWinHdlKeyRec)
+        MsgBox(Lang(374) & "'" & MOdImportProgramName & Lang(471), MsgBoxStyle.Exclamation, Lang(376))
         bMOdAbortFlag = True
         bGLObMasterFlag = False
         GoTo EXITX5
