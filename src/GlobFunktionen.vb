@@ -26,14 +26,13 @@ Module GlobFunktionen
     Public Sub OpenFileInMSWrite(ByRef p_Filename As String)
         'This procedure opens an MacroX QMA file in MS Write, could be menaingful for analyzing
 
-        Dim svShell, svDataKra, svData As String
-        Dim iRetVal As Integer
+        Dim svShell As String
 
         svShell = "Write " + Chr(34) + p_Filename + Chr(34)
 
         On Error GoTo ErrorOpenFileInMSWrite
 
-        iRetVal = Shell(svShell, 1)
+        Shell(svShell, AppWinStyle.NormalFocus)
 
         Exit Sub
 
@@ -54,13 +53,12 @@ ErrorOpenFileInMSWrite:
     Public Sub OpenFileInNotepad(ByRef p_Filename As String)
 
         Dim svShell As String
-        Dim iRetVal As Integer
 
         svShell = "Notepad " + Chr(34) + p_Filename + Chr(34)
 
         On Error GoTo ErrorOpenMacroFileInNotepad
 
-        iRetVal = Shell(svShell, 1)
+        Shell(svShell, AppWinStyle.NormalFocus)
         Exit Sub
 
 ErrorOpenMacroFileInNotepad:
@@ -137,13 +135,13 @@ ErrorReadingFileMacroHotKeys:
     End Sub
     Public Sub NTToggleKeyNumlock()
         'toggles numlock
-        Call SendKeyDown(&H90)
-        Call SendKeyUp(&H90)
+        Call SendKeyDown(VK_NUMLOCK)
+        Call SendKeyUp(VK_NUMLOCK)
     End Sub
     Public Sub NTToggleKeyCaps()
         'toggles capslock
-        Call SendKeyDown(&H14)
-        Call SendKeyUp(&H14)
+        Call SendKeyDown(VK_CAPITAL)
+        Call SendKeyUp(VK_CAPITAL)
     End Sub
     Public Function GetModifiersAsText(ByRef p_Modifiers As Short)
         Dim svModifiers As String = ""
@@ -166,7 +164,7 @@ ErrorReadingFileMacroHotKeys:
         Dim Proc As Process
         Dim svProcessName As String
         Dim WindowTitle As String
-        Dim bMode As Short
+        Dim nMode As Short
         Dim iPos As Short
         Dim svSoughtWindowNameDetail As String
 
@@ -190,7 +188,7 @@ ErrorReadingFileMacroHotKeys:
                     'compare with #MKR#Title
                     svSoughtWindowNameDetail = svGLObSoughtWindowName
 
-                    bMode = 0
+                    nMode = 0
                     If UCase(WindowTitle) = UCase(frmMain.Text) And UCase(svSoughtWindowNameDetail) <> "#MKRX5#" Then
                         'exclude main window
                     Else
@@ -200,14 +198,14 @@ ErrorReadingFileMacroHotKeys:
                         End If
                         'check window name detail
                         If InStr(svSoughtWindowNameDetail, "<=") = 1 Then
-                            bMode = 1
+                            nMode = 1
                             svSoughtWindowNameDetail = Replace(svSoughtWindowNameDetail, "<=", "", 1, 1)
                         End If
                         If Not InStr(svSoughtWindowNameDetail, "=>") = 0 And InStr(svSoughtWindowNameDetail, "=>") = Len(svSoughtWindowNameDetail) - 1 Then
-                            bMode = 2
+                            nMode = 2
                             svSoughtWindowNameDetail = Left$(svSoughtWindowNameDetail, Len(svSoughtWindowNameDetail) - 2)
                         End If
-                        If bMode = 0 Then 'compare all letters
+                        If nMode = 0 Then 'compare all letters
                             If svSoughtWindowNameDetail = "" Then
                                 If WindowTitle = svSoughtWindowNameDetail Then
                                     bGLObSoughtWindowNameExists = True
@@ -221,14 +219,14 @@ ErrorReadingFileMacroHotKeys:
                             End If
                         End If
                     End If
-                    If bMode = 1 Then
+                    If nMode = 1 Then
                         'compare no of first letters
                         If InStr(UCase(WindowTitle), UCase(svSoughtWindowNameDetail)) = 1 Then
                             bGLObSoughtWindowNameExists = True
                             lGLObSoughtWindowHdl = hwnd
                         End If
                     End If
-                    If bMode = 2 Then
+                    If nMode = 2 Then
                         'compare no ot last letters
                         iPos = InStr(UCase(WindowTitle), UCase(svSoughtWindowNameDetail))
                         If Not iPos = 0 Then
@@ -281,7 +279,6 @@ ErrorReadingFileMacroHotKeys:
         Dim lRetVal As Integer
         Dim lForegroundThreadID As UInteger
         Dim lThisThreadID As UInteger
-        Dim lHwnd As IntPtr
 
         If CType(hWnd, IntPtr) = GetForegroundWindow() Then
             Return True
@@ -290,8 +287,7 @@ ErrorReadingFileMacroHotKeys:
         If bGLObUseForeground = True Then
             lForegroundThreadID = GetWindowThreadProcessId(GetForegroundWindow, 0)
         Else
-            lHwnd = frmMain.Handle
-            lForegroundThreadID = GetWindowThreadProcessId(CType(lHwnd.ToInt32, IntPtr), 0)
+            lForegroundThreadID = GetWindowThreadProcessId(frmMain.Handle, 0)
         End If
 
         lThisThreadID = GetWindowThreadProcessId(CType(hWnd, IntPtr), 0)
@@ -338,13 +334,13 @@ ErrorReadingFileMacroHotKeys:
 
     End Function
     Public Sub VarStringSort(ByRef svKind As String, ByRef Name As String, ByRef StartNo As Integer, ByRef EndNo As Integer, ByRef bRemoveDoubbleEntries As Boolean)
-        Dim VarNo, Kind As Integer
-        Dim Value, svVarName As String
-        Dim i, Anzahl, j As Integer
+        Dim nFileNo, nKeyWordLength As Integer
+        Dim svVarNo, svCommand As String
+        Dim i, Anzahl As Integer
         Dim arr() As String
         Dim Inhalt, svNewInhalt As String
 
-        Value = ""
+        svVarNo = ""
         Inhalt = ""
         'if a variable is changed in window variables, the file with all variables
         'is not updated. It is updated, id PutRAMVariablesToFile is applied before sorting
@@ -355,28 +351,28 @@ ErrorReadingFileMacroHotKeys:
         Anzahl = 0
         For i = StartNo To EndNo
 
-            svVarName = "{{" & svKind & Name & Trim$(Str(i)) & " "
+            svCommand = "{{" & svKind & Name & Trim$(Str(i)) & " "
 
             If UCase(svKind) = "VAR" Then
 
-                Kind = 5
+                nKeyWordLength = 5
                 Dim VarKind As String = "var"
-                frmMain.GetVarNo(svVarName, Value, Kind)
-                frmMain.OpenVarFile(VarNo, "input")
-                If VarNo = -1 Then Exit Sub
-                frmMain.ReadVariable(VarNo, Value, Inhalt, VarKind)  'reads kra "xxx" and expands variable
+                frmMain.GetVarNo(svCommand, svVarNo, nKeyWordLength)
+                frmMain.OpenVarFile(nFileNo, "input")
+                If nFileNo = -1 Then Exit Sub
+                frmMain.ReadVariable(nFileNo, svVarNo, Inhalt, VarKind)  'reads kra "xxx" and expands variable
 
             End If
 
 
             If UCase(svKind) = "STRING" Then
 
-                Kind = 8   'like VAR, but do now read kra "xxx",
+                nKeyWordLength = 8   'like VAR, but do now read kra "xxx",
                 Dim VarKind As String = "varstring"
-                frmMain.GetVarNo(svVarName, Value, Kind)
-                frmMain.OpenVarFile(VarNo, "input")
-                If VarNo = -1 Then Exit Sub
-                frmMain.ReadVariable(VarNo, Value, Inhalt, VarKind)
+                frmMain.GetVarNo(svCommand, svVarNo, nKeyWordLength)
+                frmMain.OpenVarFile(nFileNo, "input")
+                If nFileNo = -1 Then Exit Sub
+                frmMain.ReadVariable(nFileNo, svVarNo, Inhalt, VarKind)
 
             End If
 
@@ -408,40 +404,38 @@ ErrorReadingFileMacroHotKeys:
         'write variables to rang varone to varlast
         For i = StartNo To EndNo
 
-            j = 0
-            svVarName = "{{Set" & svKind & Name & Trim$(Str(i)) & " " & Trim(arr(i - StartNo + 1))
-            j = j + 1
+            svCommand = "{{Set" & svKind & Name & Trim$(Str(i)) & " " & Trim(arr(i - StartNo + 1))
 
             If UCase(svKind) = "VAR" Then
 
-                Kind = 8  'like set vaR, but max 250 characters
+                nKeyWordLength = 8  'like set vaR, but max 250 characters
                 Dim VarKind As String = "var"
                 svNewInhalt = ""
-                frmMain.GetVarNo(svVarName, Value, Kind)
-                frmMain.OpenVarFile(VarNo, "input")
-                If VarNo = -1 Then Exit Sub
-                frmMain.WriteVariable(svVarName, VarNo, Value, svNewInhalt, VarKind)
+                frmMain.GetVarNo(svCommand, svVarNo, nKeyWordLength)
+                frmMain.OpenVarFile(nFileNo, "input")
+                If nFileNo = -1 Then Exit Sub
+                frmMain.WriteVariable(svCommand, nFileNo, svVarNo, svNewInhalt, VarKind)
 
             End If
 
             If UCase(svKind) = "STRING" Then
 
-                Kind = 11
+                nKeyWordLength = 11
                 Dim VarKind As String = "varstring"
                 svNewInhalt = ""
-                frmMain.GetVarNo(svVarName, Value, Kind)
-                frmMain.OpenVarFile(VarNo, "input")
-                If VarNo = -1 Then Exit Sub
-                frmMain.WriteVariable(svVarName, VarNo, Value, svNewInhalt, VarKind)
+                frmMain.GetVarNo(svCommand, svVarNo, nKeyWordLength)
+                frmMain.OpenVarFile(nFileNo, "input")
+                If nFileNo = -1 Then Exit Sub
+                frmMain.WriteVariable(svCommand, nFileNo, svVarNo, svNewInhalt, VarKind)
 
             End If
 
         Next i
 
         'reset filepointer
-        Call frmMain.OpenVarFile(VarNo, "input")
+        Call frmMain.OpenVarFile(nFileNo, "input")
         'reload variables in ram after macro to avoid conflict
-        Call frmMain.PutFileVariablesToRAM(VarNo)
+        Call frmMain.PutFileVariablesToRAM(nFileNo)
 
     End Sub
     Public Sub ImaQuicksortDim1VAR(ByRef Values() As String, ByVal Min As Short, ByVal Max As Short, ByVal intNoOfDimensions As Short)
