@@ -12,9 +12,8 @@ Module FktInputValidation
     ''' beep.
     ''' </summary>
     Public Sub EditTextCharSet_KeyPress(ByRef keyascii As Short, ByRef zeichenmenge As String)
-        Dim a_string As String
+        Dim svClipboardText As String
         Dim idx As Integer
-        Dim Ctrl As Short
 
         Select Case keyascii
             ' Copy, cut and backspace always pass, because they add no characters.
@@ -26,9 +25,9 @@ Module FktInputValidation
                 ' A paste is refused as a whole if any one character is outside the set; empty
                 ' clipboard text passes.
                 If My.Computer.Clipboard.ContainsText Then
-                    a_string = My.Computer.Clipboard.GetText
-                    For idx = 1 To Len(a_string)
-                        If (InStr(zeichenmenge, Mid(a_string, idx, 1)) = 0) Then
+                    svClipboardText = My.Computer.Clipboard.GetText
+                    For idx = 1 To Len(svClipboardText)
+                        If (InStr(zeichenmenge, Mid(svClipboardText, idx, 1)) = 0) Then
                             keyascii = 0
                             Beep()
                             Exit Select
