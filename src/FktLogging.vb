@@ -50,12 +50,12 @@ LogNewErr:
             objMOdStreamWriterLog.WriteLine(Now.ToString("dd.MMM.yyyy, HH:mm") & "   (" & (GlobVariable.stwGLObLogWatch.ElapsedMilliseconds / 1000).ToString("###,##0.000") & " s)")
             On Error GoTo 0
         End If
-        On Error GoTo WriteValidationMessageErr
+        On Error GoTo LogWriteErr
         objMOdStreamWriterLog.WriteLine(p_Text)
         On Error GoTo 0
         If bNewLine Then objMOdStreamWriterLog.WriteLine("")
         Exit Sub
-WriteValidationMessageErr:
+LogWriteErr:
         ' The error message is shown once; bGLObLogError then suppresses repeats.
         If Not GlobVariable.bGLObLogError Then
             MsgBox(Lang(710) & GlobVariable.svGLObPathAppData & "\" & LOG_FILENAME & Lang(711))
