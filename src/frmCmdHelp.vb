@@ -12,9 +12,7 @@ Friend Class frmCmdHelp
     End Sub
     Private Sub txtHelp_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtHelp.KeyDown
         ' KeyCode carries no modifier bits, so Shift+F1 or Ctrl+F1 also opens help.
-        Dim KeyCode As Short = e.KeyCode
-
-        Select Case KeyCode
+        Select Case e.KeyCode
             Case System.Windows.Forms.Keys.F1
                 ' An empty language setting counts as English; every other language value opens
                 ' the German help file.

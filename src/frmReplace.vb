@@ -86,11 +86,8 @@ Friend Class frmReplace
 	End Sub
 	
 	Private Sub txtSearchFor_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles txtSearchFor.KeyDown
-		Dim KeyCode As Short = eventArgs.KeyCode
-		Dim Shift As Short = eventArgs.KeyData \ &H10000
-		
 		' F3 repeats Find next only while the search box has focus.
-		If KeyCode = System.Windows.Forms.Keys.F3 Then
+		If eventArgs.KeyCode = System.Windows.Forms.Keys.F3 Then
 			' Find Next button
 			cmdFindNext_Click(cmdFindNext, New System.EventArgs())
 		End If
