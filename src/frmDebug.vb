@@ -22,12 +22,12 @@ Friend Class frmDebug
 		' Minimized bounds are not stored, so the last saved size and position are kept.
 		If Not Me.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
 			If Me.Width >= 340 Then
-				FktCommon.AppSaveSetting("Startup", "WidthLargeDebugFormV7", CStr(Me.Width))
+				FktCommon.AppSaveSetting("Startup", "WidthLargeDebugFormV7", Me.Width)
 			Else
 				FktCommon.AppSaveSetting("Startup", "WidthLargeDebugFormV7", "340")
 			End If
 			If Me.Height >= 200 Then
-				FktCommon.AppSaveSetting("Startup", "HeightLargeDebugFormV7", CStr(Me.Height))
+				FktCommon.AppSaveSetting("Startup", "HeightLargeDebugFormV7", Me.Height)
 			Else
 				FktCommon.AppSaveSetting("Startup", "HeightLargeDebugFormV7", "200")
 			End If
