@@ -84,22 +84,16 @@ Partial Friend Class frmMain
 
     End Sub
     Private Sub NumLockTurnOn()
-        Const nSkTmpAuxVarX5 As Object = "NumLockTurnOn"
-
         ' The toggle flips the state, so it runs only when NumLock differs from the wanted state.
         If NumLock() = False Then NTToggleKeyNumlock()
 
     End Sub
 
     Private Sub NumLockTurnOff()
-        Const nSkTmpAuxVarX5 As Object = "NumLockTurnOff"
-
         If NumLock() = True Then NTToggleKeyNumlock()
 
     End Sub
     Public Sub PrepareEnd()
-        Const nSkTmpAuxVarX5 As Object = "PrepareEnd"
-
         ' Hooks are removed before input is unblocked; the errors of both cleanup calls are
         ' ignored so shutdown continues.
         WindowsHooksDisable()
@@ -127,7 +121,6 @@ Partial Friend Class frmMain
 
     End Sub
     Public Sub ApplyRelWinFilterIfNeeded()
-        Const nSkTmpAuxVarX5 As Object = "ApplyRelWinFilterIfNeeded"
         Dim nRelFilterLoop As Integer
         Dim svUCMdRelativeWindowsName As String
 
@@ -151,8 +144,6 @@ Partial Friend Class frmMain
 
     End Sub
     Public Sub EnterSwitchCommand()
-        Const nSkTmpAuxVarX5 As Object = "EnterSwitchCommand"
-
         Dim pWinHdl As Long
         Dim nFktResult As Integer
         Dim nStrCount As Integer
@@ -209,8 +200,6 @@ Partial Friend Class frmMain
 
     End Sub
     Public Sub ReadWinCoordinates()
-        Const nSkTmpAuxVarX5 As Object = "ReadWinCoordinates"
-
         Dim Winhandle As Integer
         Dim bFunctionResult As Integer
 
@@ -234,8 +223,6 @@ Partial Friend Class frmMain
 
     End Sub
     Public Sub mkrCheckWindow(ByRef p_ProgramName As String, ByRef p_Command As String)
-        Const nSkTmpAuxVarX5 As Object = "mkrCheckWindow"
-
         If bGLObUseNewSwitch = True Then
             If Not BribenorSwitchToWindowNew(p_ProgramName) Then
                 ' p_Command becomes "0" only when switching fails; otherwise the caller's value is
@@ -259,8 +246,6 @@ ErrorHandler:
         On Error GoTo 0
     End Sub
     Private Sub WinHookAltPausePart(ByVal p_KeyCode As Integer, ByVal p_nBribenorModifier As Integer, ByRef p_DiscardEvent As Boolean)
-
-        Const nSkTmpAuxVarX5 As Object = "WinHookAltPausePart"
 
         ' 27/12/07
 
@@ -353,8 +338,6 @@ ErrorHandler:
     End Sub
     Public Sub WaitForIEReady(ByRef p_bAnswer As String, ByVal p_iTimeout As Integer, ByVal p_nLoops As Integer)
 
-        Const nSkTmpAuxVarX5 As Object = "WaitForIEReady2"
-
         Dim v_nCounter As Integer
         Dim v_dStartTime As Object
         Dim v_nDelta_t As Object
@@ -423,8 +406,6 @@ LabelStartX5:
 
     End Sub
     Public Sub PrepareScreenChange()
-        Const nSkTmpAuxVarX5 As Object = "PrepareScreenChange"
-
         Dim v_capture As Bitmap
         Dim xloop As Integer
         Dim yloop As Integer
@@ -474,8 +455,6 @@ LabelStartX5:
     End Sub
 
     Public Sub WaitForScreenChange(ByRef p_bAnswer As String, ByVal p_iTimeout As Integer, ByVal p_iRecSize As Integer, ByVal p_nLoops As Integer)
-        Const nSkTmpAuxVarX5 As Object = "WaitForScreenChange"
-
         Dim xloop As Integer
         Dim yloop As Integer
 
@@ -627,8 +606,6 @@ LabelEndX5:
 
     End Sub
     Public Sub ReadNextImportFileLine(ByRef nTargetLine As Integer, ByRef p_svFileHandle As String)
-        Const nSkTmpAuxVarX5 As Object = "ReadNextImportFileLine"
-
         Dim bFunctionResult As Boolean
         Dim nNext4Loop As Integer
         Dim nLenghtLoop As Integer
