@@ -27,15 +27,13 @@ Partial Friend Class frmMain
     Private bMOdWaitForKey As Boolean
 
     Public Sub GetImportPart()
-        Dim bExitFlag As Boolean
-        Dim bFunctionResult As Boolean
         ' check that we wanted to import values
         ' if import from file is requested process the import
 
         ''  IMPORT File Option
 
         If MOdImportFlag = False Then
-            bFunctionResult = SetForegroundWindow(hMOdWinHdlKeyRec)
+            SetForegroundWindow(hMOdWinHdlKeyRec)
             Beep()
             MsgBox(Lang(551))
             bMOdAbortFlag = True
@@ -51,8 +49,6 @@ Partial Friend Class frmMain
             If MOdImportText = "" Then
                 MOdPartText = ""
             Else
-                bExitFlag = False
-
                 ' treating , or ; or , as a comma replacement 07/11/13
                 If MOdSeperatorFlag = False Then
                     MOdImportSeparator = ","
@@ -65,7 +61,6 @@ Partial Friend Class frmMain
                     ' Without a separator the whole text is the last field, and the Mid below
                     ' leaves MOdImportText empty.
                     MOdImportPos = Len(MOdImportText) + 1
-                    bExitFlag = True
                 End If
                 MOdPartText = Mid(MOdImportText, 1, MOdImportPos - 1)
                 MOdImportText = Mid(MOdImportText, MOdImportPos + 1)
@@ -145,7 +140,6 @@ Partial Friend Class frmMain
     End Sub
     Public Sub EnterSwitchCommand()
         Dim pWinHdl As Long
-        Dim nFktResult As Integer
         Dim nStrCount As Integer
 
         Dim BUFSIZE As Integer = 160
@@ -153,7 +147,7 @@ Partial Friend Class frmMain
         Dim psvAnswer1 As String = New String(Chr(32), 160)
 
         pWinHdl = CLng(GetForegroundWindow())
-        nFktResult = GetWindowText(CInt(pWinHdl), psvAnswer1, BUFSIZE)
+        GetWindowText(CInt(pWinHdl), psvAnswer1, BUFSIZE)
 
         Dim svWindowName As String = ""
 
@@ -201,7 +195,6 @@ Partial Friend Class frmMain
     End Sub
     Public Sub ReadWinCoordinates()
         Dim Winhandle As Integer
-        Dim bFunctionResult As Integer
 
         If frmOptions.bMOdEnableMouseRelativeRec Then 'write translated coordinates
             bMOdRelativeMouseRecBlocked = False
@@ -213,7 +206,7 @@ Partial Friend Class frmMain
             ' An empty title blocks relative mouse recording, as no window rectangle is stored for
             ' it.
             If svMOdWindowName <> "" Then
-                bFunctionResult = CInt(GetWindowRect(Winhandle, rMOdRelativeWindowsRect))
+                GetWindowRect(Winhandle, rMOdRelativeWindowsRect)
 
             Else
                 bMOdRelativeMouseRecBlocked = True
@@ -250,7 +243,6 @@ ErrorHandler:
         ' 27/12/07
 
         Dim v_KeyText As String = ""
-        Dim v_UpperKeyCase As String
         Dim v_bKeyHasShift As Boolean
         Dim v_SKVariable As String = ""
 
@@ -286,14 +278,13 @@ ErrorHandler:
             ApplyCommonKeys(p_KeyCode, v_KeyText, v_bKeyHasShift)
             v_KeyText = Replace(v_KeyText, "{", "")
             v_KeyText = Replace(v_KeyText, "}", "")
-            v_UpperKeyCase = ""
 
             Dim nHklValue As Integer
-            Dim key As String
+            Dim key As Integer
 
             nHklValue = GetKeyboardLayout(0) '#HK08
 
-            key = CStr(MapVirtualKeyEx(p_KeyCode, 2, nHklValue))
+            key = MapVirtualKeyEx(p_KeyCode, 2, nHklValue)
 
             On Error Resume Next '#HK02
 
@@ -301,7 +292,7 @@ ErrorHandler:
                 ' A single-character key is replaced by the character MapVirtualKeyEx gives for
                 ' the current layout; if the conversion fails, the error is ignored and the
                 ' earlier text is kept.
-                v_KeyText = LCase(Chr(CInt(key)))
+                v_KeyText = LCase(Chr(key))
             End If
 
             On Error GoTo 0
@@ -329,9 +320,7 @@ ErrorHandler:
                 v_KeyText = "ALT"
             End If
 
-            v_UpperKeyCase = v_KeyText
-
-            SetVarString("{{SetStringWaitForKeyX55 " & v_UpperKeyCase, v_SKVariable) '#HK09
+            SetVarString("{{SetStringWaitForKeyX55 " & v_KeyText, v_SKVariable) '#HK09
 
         End If
 
@@ -606,10 +595,8 @@ LabelEndX5:
 
     End Sub
     Public Sub ReadNextImportFileLine(ByRef nTargetLine As Integer, ByRef p_svFileHandle As String)
-        Dim bFunctionResult As Boolean
         Dim nNext4Loop As Integer
         Dim nLenghtLoop As Integer
-        Dim nDisplayAnswer As Integer
         Dim svCharX5 As String
 
         ' if we need to choose another line we close and reopen the file and read in the lines
@@ -668,8 +655,8 @@ LXReadFurtherX5:
 ' An open failure always shows a message and aborts, whatever p_svFileHandle held.
 L1:
         Beep()
-        bFunctionResult = SetForegroundWindow(hMOdWinHdlKeyRec)
-        nDisplayAnswer = MsgBox(Lang(973), MsgBoxStyle.Exclamation, Lang(376))
+        SetForegroundWindow(hMOdWinHdlKeyRec)
+        MsgBox(Lang(973), MsgBoxStyle.Exclamation, Lang(376))
         bMOdAbortFlag = True
         p_svFileHandle = "0"
 
@@ -680,8 +667,8 @@ L2: 'On Error
         ' argument holds "1" or "0".
         If p_svFileHandle = "ShowError" Then
             Beep()
-            bFunctionResult = SetForegroundWindow(hMOdWinHdlKeyRec)
-            nDisplayAnswer = MsgBox(Lang(17) & ": '" & MOdImportProgramName & Lang(472),
+            SetForegroundWindow(hMOdWinHdlKeyRec)
+            MsgBox(Lang(17) & ": '" & MOdImportProgramName & Lang(472),
                                 MsgBoxStyle.Exclamation, Lang(376))
             bMOdAbortFlag = True
         End If
