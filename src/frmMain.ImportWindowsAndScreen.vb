@@ -328,15 +328,15 @@ ErrorHandler:
     Public Sub WaitForIEReady(ByRef p_bAnswer As String, ByVal p_iTimeout As Integer, ByVal p_nLoops As Integer)
 
         Dim v_nCounter As Integer
-        Dim v_dStartTime As Object
+        Dim v_dDeadline As Object
         Dim v_nDelta_t As Object
         Dim v_IEwin As Object
         Dim v_SHDocVw As SHDocVw.ShellWindows
 
         MySleep(600, "")  '#IE23 adjusted French
 
-        ' Although named a start time, this is the deadline: now plus p_iTimeout seconds.
-        v_dStartTime = DateAdd(DateInterval.Second, p_iTimeout, Now)
+        ' The deadline: now plus p_iTimeout seconds.
+        v_dDeadline = DateAdd(DateInterval.Second, p_iTimeout, Now)
 
         For v_nCounter = 1 To p_nLoops
             ' Reset each pass, so the answer reflects the last pass; with p_nLoops below 1 the
@@ -359,7 +359,7 @@ LabelStartX5:
                                 bMOdEndeFlag = True
                                 Exit Sub
                             End If
-                            If (v_dStartTime < Now) Then
+                            If (v_dDeadline < Now) Then
                                 p_bAnswer = "0" '#IE22
                                 v_SHDocVw = Nothing
                                 Exit For
@@ -370,7 +370,7 @@ LabelStartX5:
                             'verify timeout
                             MySleep(250, "") '#IE19 adjusted French
 
-                            v_nDelta_t = DateDiff(DateInterval.Second, Now, CDate(v_dStartTime))
+                            v_nDelta_t = DateDiff(DateInterval.Second, Now, CDate(v_dDeadline))
                             If v_nDelta_t < 0 Then v_nDelta_t = 0
                             SetStatusTextInfo(Lang(544) & Str(v_nDelta_t) & " s")
 
@@ -449,7 +449,7 @@ LabelStartX5:
 
         Dim v_CaptureString As String
         Dim v_CalculateCRC As Integer
-        Dim v_dStartTime As DateTime
+        Dim v_dDeadline As DateTime
 
         Dim v_nDelta_t As Integer
         Dim v_nCounter As Integer
@@ -461,7 +461,7 @@ LabelStartX5:
 
 
         p_bAnswer = "0"
-        v_dStartTime = DateAdd(DateInterval.Second, p_iTimeout, Now)
+        v_dDeadline = DateAdd(DateInterval.Second, p_iTimeout, Now)
 
         v_iStartMousePos = System.Windows.Forms.Cursor.Position
 
@@ -542,7 +542,7 @@ LabelStartX5:
             ' This pass's capture is compared with the baseline.
             If v_CalculateCRC <> iMOdInitalPattern Then Exit For
 
-            If (v_dStartTime < Now) Then
+            If (v_dDeadline < Now) Then
                 p_bAnswer = "0" '#IE22
                 GoTo LabelEndX5
             End If
@@ -552,7 +552,7 @@ LabelStartX5:
             'verify timeout
             MySleep(150, "")  '#IE23 adjusted French
 
-            v_nDelta_t = DateDiff(DateInterval.Second, Now, v_dStartTime)
+            v_nDelta_t = DateDiff(DateInterval.Second, Now, v_dDeadline)
             If v_nDelta_t < 0 Then v_nDelta_t = 0
             SetStatusTextInfo(Lang(544) & Str(v_nDelta_t) & " s")
 
@@ -566,7 +566,7 @@ LabelStartX5:
 
         MySleep(150, "")
 
-        v_nDelta_t = DateDiff(DateInterval.Second, Now, v_dStartTime)
+        v_nDelta_t = DateDiff(DateInterval.Second, Now, v_dDeadline)
         If v_nDelta_t < 0 Then v_nDelta_t = 0
 
         SetStatusTextInfo(Lang(544) & Str(v_nDelta_t) & " s" & Lang(694)) '#31
@@ -594,7 +594,7 @@ LabelEndX5:
         SetStatusTextInfo("")
 
     End Sub
-    Public Sub ReadNextImportFileLine(ByRef nTargetLine As Integer, ByRef p_svFileHandle As String)
+    Public Sub ReadNextImportFileLine(ByRef nTargetLine As Integer, ByRef p_svAnswer As String)
         Dim nNext4Loop As Integer
         Dim nLenghtLoop As Integer
         Dim svCharX5 As String
@@ -648,31 +648,31 @@ LXReadFurtherX5:
             End If
         Next
 
-        p_svFileHandle = "1"
+        p_svAnswer = "1"
 
         Exit Sub
 
-' An open failure always shows a message and aborts, whatever p_svFileHandle held.
+' An open failure always shows a message and aborts, whatever p_svAnswer held.
 L1:
         Beep()
         SetForegroundWindow(hMOdWinHdlKeyRec)
         MsgBox(Lang(973), MsgBoxStyle.Exclamation, Lang(376))
         bMOdAbortFlag = True
-        p_svFileHandle = "0"
+        p_svAnswer = "0"
 
         Exit Sub
 
 L2: 'On Error
         ' On input "ShowError" asks for a message and abort on read failure; on output the
         ' argument holds "1" or "0".
-        If p_svFileHandle = "ShowError" Then
+        If p_svAnswer = "ShowError" Then
             Beep()
             SetForegroundWindow(hMOdWinHdlKeyRec)
             MsgBox(Lang(17) & ": '" & MOdImportProgramName & Lang(472),
                                 MsgBoxStyle.Exclamation, Lang(376))
             bMOdAbortFlag = True
         End If
-        p_svFileHandle = "0"
+        p_svAnswer = "0"
         Exit Sub
 
     End Sub
