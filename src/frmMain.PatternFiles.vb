@@ -82,17 +82,12 @@ Partial Friend Class frmMain
 		Dim intPattRow(1, 1) As Integer
 
 		Dim readrow As Integer
-		Dim readstart As Integer
-		Dim readendrow As Integer
-		Dim readendcol As Integer
 		Dim z As Integer
 		Dim readcol As Integer
 		Dim startx As Integer
-		Dim stopx As Integer
 		Dim lngcol As Integer
 		Dim lngRow As Integer
         Dim lngMiddle As Integer
-		Dim lngBottom As Integer
 		Dim arrMiddleMemOld() As Integer
 		Dim arrMiddleMemNew() As Integer
 		Dim arrBottomMemOld() As Integer
@@ -106,12 +101,6 @@ Partial Friend Class frmMain
 		Dim boolDestDownFirst As Boolean
 		Dim lngDeltaLine As Integer
 		Dim bmcScreen As BitmapBytesRGB24
-        Dim boolDestSideRight As Boolean
-		Dim boolDestSideLeft As Boolean
-		Dim boolDestDiagLeftUp As Boolean
-		Dim boolDestDiagRightUp As Boolean
-		Dim boolDestDiagLeftDown As Boolean
-		Dim boolDestDiagRightDown As Boolean
         Dim boolOnlyOne As Boolean
 		Dim boolFindAllPattern As Boolean
 		Dim lngXfindPattern As Integer
@@ -121,61 +110,30 @@ Partial Friend Class frmMain
 		Dim intActionField As Integer
 		Dim hMemDC As IntPtr
 		Dim lngX As Integer
-		Dim lngY As Integer
-        Dim hbmpOrig As IntPtr
         Dim vntTemp As System.Drawing.Graphics
         Dim vntBitmap As System.Drawing.Graphics
-		Dim intResult As Integer
 		Dim strMothership As String
 		Dim intWidth As Integer
 		Dim intHight As Integer
-		Dim intSleep As Integer
 		Dim lngCurPos As FktWinAPI.PointType
 		Dim intScanDx As Integer
 		Dim intScanDy As Integer
-		Dim txt As String
 		Dim intSizePattern As Integer
-		Dim lngCnt As Integer
 		Dim hMothershipDC As IntPtr
-		Dim intSelection As Integer
-		Dim rIngeloesung As Integer
-		Dim bSilence As Boolean
-        Dim bResult As Integer
 		Dim strSetVar As String
 
-        Dim lngPixelX As Integer
-        Dim lngPixelY As Integer
 		Dim lngMaxWidth As Integer
 		Dim lngMaxHight As Integer
-		Dim rResult As Integer
 
-		Dim strX As String
-		Dim strY As String
-		Dim intpointer As Integer
-		Dim intposition As Integer
-
-		Dim curpointer As System.IntPtr
-		Dim screend As Object
 		Dim intPatternNum As Integer
 
-		Dim boolMultPattern As Boolean
-		Dim boolSetVar As Boolean
 		Dim boolFileGone As Boolean
 		Dim intFileNo As Integer
 		Dim boolOk As Boolean
-        Dim hMonitor As Object
-        Dim ScreenUp As Integer
-		Dim ScreenRight As Integer
-		Dim ScreenDown As Integer
-		Dim ScreenLeft As Integer
 		Dim boolRightOk As Boolean
 		Dim boolLeftOk As Boolean
 		Dim lngFoundPatternCnt As Integer
-		Dim i_PosX As Integer
-        Dim i_PosY As Integer
         Dim strHelp As String
-		Dim strSetVarResultX As String
-		Dim strSetVarResultY As String
 		Dim rowsearchpattern As Integer
 		Dim colsearchpattern As Integer
 
@@ -183,7 +141,6 @@ Partial Friend Class frmMain
 
 
 		strSetVar = ""
-        Dim pColor As Integer = &HCC0020
 
         Dim screenrect As Rectangle = Screen.PrimaryScreen.Bounds
 		lngMaxWidth = screenrect.Width
@@ -261,9 +218,9 @@ Partial Friend Class frmMain
         intHight = Val(stemp)
 
 		If I = 0 Then
-            boolOkSearch = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
+            FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
             Beep()
-			rIngeloesung = MsgBox(Translation.Lang(548) & ControlChars.Cr & "'" & p_Command & "'" & ControlChars.Cr & ControlChars.Cr & Translation.Lang(427), MsgBoxStyle.OkOnly)
+			MsgBox(Translation.Lang(548) & ControlChars.Cr & "'" & p_Command & "'" & ControlChars.Cr & ControlChars.Cr & Translation.Lang(427), MsgBoxStyle.OkOnly)
             PlacePointerInMacroWindow(1, 1, 1, 1, False)
 			GlobVariable.bGLObMasterFlag = False
 			bMOdAbortFlag = True
@@ -320,7 +277,7 @@ Partial Friend Class frmMain
         On Error GoTo 0
 
         If boolOk = False Then
-            boolOkSearch = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
+            FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
             Beep()
             MsgBox(Translation.Lang(903) & ControlChars.Cr & strMothership & ControlChars.Cr & Translation.Lang(904) & ControlChars.Cr & ControlChars.Cr & Translation.Lang(427), MsgBoxStyle.OkOnly)
             PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -479,18 +436,18 @@ Partial Friend Class frmMain
                         If lngRow < intYfindPattern Then
                             arrMiddleMemOld(lngcol) = lngMiddle
                             If boolDrawBox = True And boolDestUpExist = False Then
-                                bResult = FktWinAPI.SetPixel(window_cDC, lngcol, lngRow, &HFF0000)
+                                FktWinAPI.SetPixel(window_cDC, lngcol, lngRow, &HFF0000)
                             End If
                             If boolDestUpExist = False Then
-                                bResult = FktWinAPI.SetPixel(window_cDC, lngcol, lngRow + 1, arrMiddleMemNew(lngcol))
+                                FktWinAPI.SetPixel(window_cDC, lngcol, lngRow + 1, arrMiddleMemNew(lngcol))
                             End If
                         Else
                             arrBottomMemOld(lngcol) = lngMiddle
                             If boolDrawBox = True And boolDestDownExist = False Then
-                                bResult = FktWinAPI.SetPixel(window_cDC, lngcol, lngRow, &HFF0000)
+                                FktWinAPI.SetPixel(window_cDC, lngcol, lngRow, &HFF0000)
                             End If
                             If boolDestDownExist = False Then
-                                bResult = FktWinAPI.SetPixel(window_cDC, lngcol, lngRow - 1, arrBottomMemNew(lngcol))
+                                FktWinAPI.SetPixel(window_cDC, lngcol, lngRow - 1, arrBottomMemNew(lngcol))
                             End If
                         End If
                     Else
@@ -594,7 +551,7 @@ Partial Friend Class frmMain
                                     ' Mode 3 outlines the candidate square at every column and,
                                     ' through the reset below, never counts a match.
                                     If rowsearchpattern = 1 Or rowsearchpattern = intSizePattern Or colsearchpattern = 1 Or colsearchpattern = intSizePattern Then
-                                        bResult = FktWinAPI.SetPixel(window_cDC, lngcol + rowsearchpattern, lngRow + colsearchpattern, 14768160)
+                                        FktWinAPI.SetPixel(window_cDC, lngcol + rowsearchpattern, lngRow + colsearchpattern, 14768160)
                                     End If
                                 End If
                             Next
@@ -721,12 +678,7 @@ EndSub:
 	End Sub
 
 	Public Function DIGetPixelFindPattern(ByVal p_x As Integer, ByVal p_y As Integer, ByVal p_Hight As Integer, ByVal p_Width As Integer, ByRef bBytes As BitmapBytesRGB24) As Integer
-		Dim lngX As Integer
-		Dim lngY As Integer
 		Dim z As Integer
-
-        lngY = p_Hight
-		lngX = p_Width
 
 		' Offset of pixel (x, y) with width * 3 bytes per row; e.g. x=2, y=1, width 1364 gives
 		' 4092 + 6 = 4098. p_Width must be the width of the locked bitmap.
@@ -757,18 +709,9 @@ EndSub:
 		Dim lngCurPos As FktWinAPI.PointType
 		Dim I As Integer
         Dim mshipDC As IntPtr
-        Dim ThumbworldDestDC As IntPtr
-        Dim ThumbworldDestVcl As Object
-		Dim intResult As Integer
-        Dim ThumbworldDestDescription As String
 		Dim bmcBitmap As BitmapBytesRGB24
 		Dim y As Integer
-		Dim lngCol As Integer
-        Dim lngRow As Integer
         Dim lngColor As Integer
-		Dim intBoxSizeX As Integer
-		Dim intBoxSizeY As Integer
-        Dim rect As Rectangle
         Dim hDC As Integer
 		Dim hBitmap As IntPtr
 		Dim hImageContext As IntPtr
@@ -781,9 +724,7 @@ EndSub:
 		Dim intPattY As Integer
 		Dim x As Integer
 		Dim intFilenummer As Integer
-		Dim boolOkSearch As Boolean
 		Dim strFindpattern As String
-		Dim strSetVar As String
 		Dim arrPatt(,,) As Integer
 
 
@@ -793,7 +734,7 @@ EndSub:
 		iY = lngCurPos.y
 
 		If bTwoStep Then
-			boolOkSearch = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
+			FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
             Beep()
             MsgBox(Translation.Lang(983), MsgBoxStyle.OkOnly)
             MySleep((Val(frmFindPattern.txtSec.Text) * 1000), "")
@@ -884,7 +825,7 @@ EndSub:
                 arrPatt(intPattX, intPattY, 1) = y
                 arrPatt(intPattX, intPattY, 2) = x
 
-                lngRow = FktWinAPI.SetPixel(hDC, x, y, &HFF0000)
+                FktWinAPI.SetPixel(hDC, x, y, &HFF0000)
             Next
 			intPattX = 0
         Next
@@ -898,7 +839,7 @@ EndSub:
         For y = 1 To p_PatternSize Step 1
             For x = 1 To p_PatternSize Step 1
                 ' Restores the captured colours over the marks drawn above.
-                lngRow = FktWinAPI.SetPixel(hDC, arrPatt(x, y, 2), arrPatt(x, y, 1), arrPatt(x, y, 0))
+                FktWinAPI.SetPixel(hDC, arrPatt(x, y, 2), arrPatt(x, y, 1), arrPatt(x, y, 0))
             Next
         Next
 
@@ -906,7 +847,7 @@ EndSub:
         '==========================
         If bDelta = True Then
 
-            boolOkSearch = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
+            FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
 
             MsgBox(Translation.Lang(902), MsgBoxStyle.OkOnly)
             MySleep((Val(frmFindPattern.txtSec.Text) * 1000), "")
@@ -919,7 +860,7 @@ EndSub:
 
             Beep()
 
-            boolOkSearch = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
+            FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
 
         End If
 
@@ -936,14 +877,9 @@ EndeNoDC:
     End Sub
 
 	Public Function DIGetPixelReadPattern(ByVal p_x As Integer, ByVal p_y As Integer, ByVal p_Hight As Integer, ByVal p_Width As Integer, ByRef bBytes As BitmapBytesRGB24) As Integer
-		Dim lngX As Integer
-		Dim lngY As Integer
 		Dim z As Integer
 
-		lngX = p_x
-		lngY = p_y
-
-		z = p_Width * 3 * lngY + lngX * 3
+		z = p_Width * 3 * p_y + p_x * 3
 
 		On Error GoTo EndeNoDC
 
