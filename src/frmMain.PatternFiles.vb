@@ -84,7 +84,7 @@ Partial Friend Class frmMain
 		Dim readrow As Integer
 		Dim z As Integer
 		Dim readcol As Integer
-		Dim startx As Integer
+		Dim lngRowsScanned As Integer
 		Dim lngcol As Integer
 		Dim lngRow As Integer
         Dim lngMiddle As Integer
@@ -101,7 +101,7 @@ Partial Friend Class frmMain
 		Dim boolDestDownFirst As Boolean
 		Dim lngDeltaLine As Integer
 		Dim bmcScreen As BitmapBytesRGB24
-        Dim boolOnlyOne As Boolean
+        Dim boolCornersOnly As Boolean
 		Dim boolFindAllPattern As Boolean
 		Dim lngXfindPattern As Integer
 		Dim lngYfindPattern As Integer
@@ -112,7 +112,7 @@ Partial Friend Class frmMain
 		Dim lngX As Integer
         Dim vntTemp As System.Drawing.Graphics
         Dim vntBitmap As System.Drawing.Graphics
-		Dim strMothership As String
+		Dim strPatternFile As String
 		Dim intWidth As Integer
 		Dim intHight As Integer
 		Dim lngCurPos As FktWinAPI.PointType
@@ -127,7 +127,7 @@ Partial Friend Class frmMain
 
 		Dim intPatternNum As Integer
 
-		Dim boolFileGone As Boolean
+		Dim boolWholeScreen As Boolean
 		Dim intFileNo As Integer
 		Dim boolOk As Boolean
 		Dim boolRightOk As Boolean
@@ -137,7 +137,7 @@ Partial Friend Class frmMain
 		Dim rowsearchpattern As Integer
 		Dim colsearchpattern As Integer
 
-        Dim posaehm As Integer
+        Dim posCommand As Integer
 
 
 		strSetVar = ""
@@ -192,9 +192,9 @@ Partial Friend Class frmMain
 
 		' "{{findpattern" has 13 characters, so Mid starts right after it. Each Val then reads the
 		' number at the start of the remaining text after the next comma.
-		posaehm = InStr(p_Command, "{{findpattern") - 1
+		posCommand = InStr(p_Command, "{{findpattern") - 1
 		stemp = p_Command
-        stemp = Mid(stemp, posaehm + 14)
+        stemp = Mid(stemp, posCommand + 14)
 		intPatternNum = Val(stemp)
 
 		I = InStr(1, stemp, ",")
@@ -255,31 +255,31 @@ Partial Friend Class frmMain
 		End If
 
 		If intActionField = 4 Or intActionField = 14 Then
-			boolOnlyOne = True
+			boolCornersOnly = True
 		Else
-			boolOnlyOne = False
+			boolCornersOnly = False
 		End If
 
 		If intActionField = 10 Or intActionField = 14 Or intActionField = 12 Or intActionField = 11 Then
-			boolFileGone = True
+			boolWholeScreen = True
 		Else
-			boolFileGone = False
+			boolWholeScreen = False
 		End If
 
 
-		strMothership = GlobVariable.svGLObFilename
+		strPatternFile = GlobVariable.svGLObFilename
 		' Pattern files are named after the macro file without its last four characters, e.g.
 		' "demo.mac" with pattern 3 gives "demo_FP_3.fpd". ReadPatternKraNew builds the same name,
 		' and both must stay identical.
-		strMothership = Mid(strMothership, 1, Len(strMothership) - 4) & "_FP_" & Trim(Str(intPatternNum)) & ".fpd"
+		strPatternFile = Mid(strPatternFile, 1, Len(strPatternFile) - 4) & "_FP_" & Trim(Str(intPatternNum)) & ".fpd"
 		On Error Resume Next
-        boolOk = File.Exists(strMothership)
+        boolOk = File.Exists(strPatternFile)
         On Error GoTo 0
 
         If boolOk = False Then
             FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
             Beep()
-            MsgBox(Translation.Lang(903) & ControlChars.Cr & strMothership & ControlChars.Cr & Translation.Lang(904) & ControlChars.Cr & ControlChars.Cr & Translation.Lang(427), MsgBoxStyle.OkOnly)
+            MsgBox(Translation.Lang(903) & ControlChars.Cr & strPatternFile & ControlChars.Cr & Translation.Lang(904) & ControlChars.Cr & ControlChars.Cr & Translation.Lang(427), MsgBoxStyle.OkOnly)
             PlacePointerInMacroWindow(1, 1, 1, 1, False)
 			GlobVariable.bGLObMasterFlag = False
 			bMOdAbortFlag = True
@@ -287,7 +287,7 @@ Partial Friend Class frmMain
 			GoTo EndSub
         Else
             intFileNo = FreeFile()
-            FileOpen(intFileNo, strMothership, OpenMode.Input)
+            FileOpen(intFileNo, strPatternFile, OpenMode.Input)
 
             ' File layout: the size, then size * size colours row by row, left to right, as
             ' ReadPatternKraNew writes them. Index 0 of each dimension stays unused.
@@ -348,14 +348,14 @@ Partial Friend Class frmMain
             End If
 
 			' Modes 10 to 14 ignore the given area and centre the search on the whole screen.
-			If boolFileGone = True Then
+			If boolWholeScreen = True Then
 				intWidth = lngMaxWidth - 2
 				intHight = lngMaxHight - 2
 				intXfindPattern = intWidth \ 2
 				intYfindPattern = intHight \ 2
 			End If
 
-			startx = 0
+			lngRowsScanned = 0
 			boolDestDownExist = True
 			boolDestUpExist = True
 			boolDrawBox = True
@@ -405,7 +405,7 @@ Partial Friend Class frmMain
 
             Do
                 System.Windows.Forms.Application.DoEvents()
-                startx = startx + 1
+                lngRowsScanned = lngRowsScanned + 1
 
                 If boolDestDownFirst Then
 
@@ -505,7 +505,7 @@ Partial Friend Class frmMain
                             '*****************************************************
 
                             'check the center of pattern
-                            If boolOnlyOne = False Then
+                            If boolCornersOnly = False Then
                                 ' For size 7 the centre index is 3, read at offset (3, 3).
                                 lngMiddle = DIGetPixelFindPattern(lngcol + (intSizePattern \ 2), lngRow + (intSizePattern \ 2), lngMaxHight, lngMaxWidth, bmcScreen)
                                 If bMOdAbortFlag = True Then
@@ -520,26 +520,25 @@ Partial Friend Class frmMain
                         End If
 
                         ' In modes 4 and 14, matching corners alone count as a match.
-                        If boolOnlyOne = True Then
+                        If boolCornersOnly = True Then
                             If boolOkSearch = True Then
                                 GoTo EndCode
                             End If
                         End If
 
-                        For rowsearchpattern = 1 To intSizePattern
+                        For colsearchpattern = 1 To intSizePattern
                             System.Windows.Forms.Application.DoEvents()
 
-                            For colsearchpattern = 1 To intSizePattern
-                                lngMiddle = DIGetPixelFindPattern(lngcol + rowsearchpattern, lngRow + colsearchpattern, lngMaxHight, lngMaxWidth, bmcScreen)
+                            For rowsearchpattern = 1 To intSizePattern
+                                lngMiddle = DIGetPixelFindPattern(lngcol + colsearchpattern, lngRow + rowsearchpattern, lngMaxHight, lngMaxWidth, bmcScreen)
 
                                 If bMOdAbortFlag = True Then
                                     GoTo EndSub
                                 End If
 
                                 ' Cell (row r, column c) of the pattern is compared with the
-                                ' screen at offset (c, r): rowsearchpattern is the x offset and is
-                                ' matched against the column index.
-                                If lngMiddle <> intPattRow(colsearchpattern, rowsearchpattern) Then
+                                ' screen at offset (c, r).
+                                If lngMiddle <> intPattRow(rowsearchpattern, colsearchpattern) Then
                                     If boolFindAllPattern = False Then
                                         boolOkSearch = False
                                     End If
@@ -550,8 +549,8 @@ Partial Friend Class frmMain
                                 If boolFindAllPattern = True Then
                                     ' Mode 3 outlines the candidate square at every column and,
                                     ' through the reset below, never counts a match.
-                                    If rowsearchpattern = 1 Or rowsearchpattern = intSizePattern Or colsearchpattern = 1 Or colsearchpattern = intSizePattern Then
-                                        FktWinAPI.SetPixel(window_cDC, lngcol + rowsearchpattern, lngRow + colsearchpattern, 14768160)
+                                    If colsearchpattern = 1 Or colsearchpattern = intSizePattern Or rowsearchpattern = 1 Or rowsearchpattern = intSizePattern Then
+                                        FktWinAPI.SetPixel(window_cDC, lngcol + colsearchpattern, lngRow + rowsearchpattern, 14768160)
                                     End If
                                 End If
                             Next
@@ -568,19 +567,16 @@ EndCode:
                         If boolOkSearch = True Then
                             p_Value = 1
 
-                            sContent = CStr(1)
+                            sContent = "1"
 
-                            ' The column goes into lngYfindPattern and the row into
-                            ' lngXfindPattern. The _X_ variables below therefore receive the
-                            ' column and the _Y_ variables the row. The reported point is the
-                            ' pattern's first cell, compared at lngcol+1, lngRow+1: the corner
-                            ' ReadPatternKraNew recorded.
-                            lngXfindPattern = lngRow + 1
-                            lngYfindPattern = lngcol + 1
+                            ' The reported point is the pattern's first cell, compared at
+                            ' lngcol+1, lngRow+1: the corner ReadPatternKraNew recorded.
+                            lngYfindPattern = lngRow + 1
+                            lngXfindPattern = lngcol + 1
                         Else
                             p_Value = 0
-                            lngYfindPattern = 0
                             lngXfindPattern = 0
+                            lngYfindPattern = 0
                         End If
                     End If
 
@@ -616,8 +612,8 @@ EndCode:
                     p_Value = 1
                     GoTo EndSub
                 End If
-                If startx Mod 50 = 0 Then
-                    SetStatusTextInfo("FindPattern: " & startx & " / " & intHight)
+                If lngRowsScanned Mod 50 = 0 Then
+                    SetStatusTextInfo("FindPattern: " & lngRowsScanned & " / " & intHight)
                 End If
 
                 If boolOkSearch = True Then
@@ -631,10 +627,10 @@ EndCode:
                 If boolDeclareX = True And boolOkSearch = True Then
                     boolOkSearch = False
 
-                    strHelp = "{{SetVarFindPatternCoord" & Trim(Str(lngFoundPatternCnt)) & "_X_" & Trim(Str(intPatternNum)) & " " & lngYfindPattern
+                    strHelp = "{{SetVarFindPatternCoord" & Trim(Str(lngFoundPatternCnt)) & "_X_" & Trim(Str(intPatternNum)) & " " & lngXfindPattern
                     SetVar(strHelp, strSetVar)
 
-                    strHelp = "{{SetVarFindPatternCoord" & Trim(Str(lngFoundPatternCnt)) & "_Y_" & Trim(Str(intPatternNum)) & " " & lngXfindPattern
+                    strHelp = "{{SetVarFindPatternCoord" & Trim(Str(lngFoundPatternCnt)) & "_Y_" & Trim(Str(intPatternNum)) & " " & lngYfindPattern
                     SetVar(strHelp, strSetVar)
 
                 ElseIf boolOkSearch = True Then
@@ -653,8 +649,8 @@ EndCode:
 
             ' These hold a match position only if the last position checked was a match; otherwise
             ' they are 0.
-            SetVar("{{SetVarFindPatternCoord_X_" & Trim(Str(intPatternNum)) & " " & lngYfindPattern, strSetVar)
-            SetVar("{{SetVarFindPatternCoord_Y_" & Trim(Str(intPatternNum)) & " " & lngXfindPattern, strSetVar)
+            SetVar("{{SetVarFindPatternCoord_X_" & Trim(Str(intPatternNum)) & " " & lngXfindPattern, strSetVar)
+            SetVar("{{SetVarFindPatternCoord_Y_" & Trim(Str(intPatternNum)) & " " & lngYfindPattern, strSetVar)
         End If
 
 EndSub:
