@@ -292,7 +292,7 @@ Partial Friend Class frmMain
     ' Insert > Mouse entry (F6): a click line at the mouse cursor
     Private Sub mnuMouseEntry_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuMouseEntry.Click
         Dim pCursor As FktWinAPI.PointType
-        Dim b As FormModeT = MOdFormMode
+        Dim lLoc_OldState As FormModeT = MOdFormMode
 
         GetCursorPos(pCursor)
         CodeCalculateOldVars()
@@ -301,7 +301,7 @@ Partial Friend Class frmMain
         SetFormDirty()
         CodeInsert("{{MouseLeftClick " & pCursor.x & "," & pCursor.y & "}", bMOdLineFlag, True, True)
         bMOdLineFlag = False
-        MOdFormMode = b
+        MOdFormMode = lLoc_OldState
         UpdateForm()
     End Sub
 
