@@ -435,7 +435,7 @@ LabelStartX5:
         Next
         v_capture.Dispose()
 
-        iMOdInitalPattern = CInt(CRC32(v_CaptureString))
+        iMOdInitalPattern = CRC32(v_CaptureString)
 
         ' Set only after a full capture; an exit on bMOdAbortFlag leaves the flag false, so
         ' WaitForScreenChange takes its own baseline.
@@ -495,7 +495,7 @@ LabelStartX5:
             Next
             v_capture.Dispose()
 
-            iMOdInitalPattern = CInt(CRC32(v_CaptureString))
+            iMOdInitalPattern = CRC32(v_CaptureString)
 
         End If
 
@@ -531,7 +531,7 @@ LabelStartX5:
 
             Next
             capture.Dispose()
-            v_CalculateCRC = CInt(CRC32(v_CaptureString))
+            v_CalculateCRC = CRC32(v_CaptureString)
 
             If bMOdAbortFlag Then
                 bGLObMasterFlag = False  'to not wait for the current command cycle '12/09/08
@@ -588,7 +588,7 @@ LabelStartX5:
         Next
         v_capture2.Dispose()
 
-        v_CalculateCRC = CInt(CRC32(v_CaptureString))
+        v_CalculateCRC = CRC32(v_CaptureString)
 
 LabelEndX5:
         SetStatusTextInfo("")
