@@ -27,15 +27,13 @@ Partial Friend Class frmMain
     Private bMOdWaitForKey As Boolean
 
     Public Sub GetImportPart()
-        Dim bExitFlag As Boolean
-        Dim bFunctionResult As Boolean
         ' check that we wanted to import values
         ' if import from file is requested process the import
 
         ''  IMPORT File Option
 
         If MOdImportFlag = False Then
-            bFunctionResult = SetForegroundWindow(hMOdWinHdlKeyRec)
+            SetForegroundWindow(hMOdWinHdlKeyRec)
             Beep()
             MsgBox(Lang(551))
             bMOdAbortFlag = True
@@ -51,8 +49,6 @@ Partial Friend Class frmMain
             If MOdImportText = "" Then
                 MOdPartText = ""
             Else
-                bExitFlag = False
-
                 ' treating , or ; or , as a comma replacement 07/11/13
                 If MOdSeperatorFlag = False Then
                     MOdImportSeparator = ","
@@ -65,7 +61,6 @@ Partial Friend Class frmMain
                     ' Without a separator the whole text is the last field, and the Mid below
                     ' leaves MOdImportText empty.
                     MOdImportPos = Len(MOdImportText) + 1
-                    bExitFlag = True
                 End If
                 MOdPartText = Mid(MOdImportText, 1, MOdImportPos - 1)
                 MOdImportText = Mid(MOdImportText, MOdImportPos + 1)
@@ -84,22 +79,16 @@ Partial Friend Class frmMain
 
     End Sub
     Private Sub NumLockTurnOn()
-        Const nSkTmpAuxVarX5 As Object = "NumLockTurnOn"
-
         ' The toggle flips the state, so it runs only when NumLock differs from the wanted state.
         If NumLock() = False Then NTToggleKeyNumlock()
 
     End Sub
 
     Private Sub NumLockTurnOff()
-        Const nSkTmpAuxVarX5 As Object = "NumLockTurnOff"
-
         If NumLock() = True Then NTToggleKeyNumlock()
 
     End Sub
     Public Sub PrepareEnd()
-        Const nSkTmpAuxVarX5 As Object = "PrepareEnd"
-
         ' Hooks are removed before input is unblocked; the errors of both cleanup calls are
         ' ignored so shutdown continues.
         WindowsHooksDisable()
@@ -127,7 +116,6 @@ Partial Friend Class frmMain
 
     End Sub
     Public Sub ApplyRelWinFilterIfNeeded()
-        Const nSkTmpAuxVarX5 As Object = "ApplyRelWinFilterIfNeeded"
         Dim nRelFilterLoop As Integer
         Dim svUCMdRelativeWindowsName As String
 
@@ -151,10 +139,7 @@ Partial Friend Class frmMain
 
     End Sub
     Public Sub EnterSwitchCommand()
-        Const nSkTmpAuxVarX5 As Object = "EnterSwitchCommand"
-
         Dim pWinHdl As Long
-        Dim nFktResult As Integer
         Dim nStrCount As Integer
 
         Dim BUFSIZE As Integer = 160
@@ -162,7 +147,7 @@ Partial Friend Class frmMain
         Dim psvAnswer1 As String = New String(Chr(32), 160)
 
         pWinHdl = CLng(GetForegroundWindow())
-        nFktResult = GetWindowText(CInt(pWinHdl), psvAnswer1, BUFSIZE)
+        GetWindowText(CInt(pWinHdl), psvAnswer1, BUFSIZE)
 
         Dim svWindowName As String = ""
 
@@ -209,10 +194,7 @@ Partial Friend Class frmMain
 
     End Sub
     Public Sub ReadWinCoordinates()
-        Const nSkTmpAuxVarX5 As Object = "ReadWinCoordinates"
-
         Dim Winhandle As Integer
-        Dim bFunctionResult As Integer
 
         If frmOptions.bMOdEnableMouseRelativeRec Then 'write translated coordinates
             bMOdRelativeMouseRecBlocked = False
@@ -224,7 +206,7 @@ Partial Friend Class frmMain
             ' An empty title blocks relative mouse recording, as no window rectangle is stored for
             ' it.
             If svMOdWindowName <> "" Then
-                bFunctionResult = CInt(GetWindowRect(Winhandle, rMOdRelativeWindowsRect))
+                GetWindowRect(Winhandle, rMOdRelativeWindowsRect)
 
             Else
                 bMOdRelativeMouseRecBlocked = True
@@ -234,8 +216,6 @@ Partial Friend Class frmMain
 
     End Sub
     Public Sub mkrCheckWindow(ByRef p_ProgramName As String, ByRef p_Command As String)
-        Const nSkTmpAuxVarX5 As Object = "mkrCheckWindow"
-
         If bGLObUseNewSwitch = True Then
             If Not BribenorSwitchToWindowNew(p_ProgramName) Then
                 ' p_Command becomes "0" only when switching fails; otherwise the caller's value is
@@ -260,12 +240,9 @@ ErrorHandler:
     End Sub
     Private Sub WinHookAltPausePart(ByVal p_KeyCode As Integer, ByVal p_nBribenorModifier As Integer, ByRef p_DiscardEvent As Boolean)
 
-        Const nSkTmpAuxVarX5 As Object = "WinHookAltPausePart"
-
         ' 27/12/07
 
         Dim v_KeyText As String = ""
-        Dim v_UpperKeyCase As String
         Dim v_bKeyHasShift As Boolean
         Dim v_SKVariable As String = ""
 
@@ -301,14 +278,13 @@ ErrorHandler:
             ApplyCommonKeys(p_KeyCode, v_KeyText, v_bKeyHasShift)
             v_KeyText = Replace(v_KeyText, "{", "")
             v_KeyText = Replace(v_KeyText, "}", "")
-            v_UpperKeyCase = ""
 
             Dim nHklValue As Integer
-            Dim key As String
+            Dim key As Integer
 
             nHklValue = GetKeyboardLayout(0) '#HK08
 
-            key = CStr(MapVirtualKeyEx(p_KeyCode, 2, nHklValue))
+            key = MapVirtualKeyEx(p_KeyCode, 2, nHklValue)
 
             On Error Resume Next '#HK02
 
@@ -316,7 +292,7 @@ ErrorHandler:
                 ' A single-character key is replaced by the character MapVirtualKeyEx gives for
                 ' the current layout; if the conversion fails, the error is ignored and the
                 ' earlier text is kept.
-                v_KeyText = LCase(Chr(CInt(key)))
+                v_KeyText = LCase(Chr(key))
             End If
 
             On Error GoTo 0
@@ -344,27 +320,23 @@ ErrorHandler:
                 v_KeyText = "ALT"
             End If
 
-            v_UpperKeyCase = v_KeyText
-
-            SetVarString("{{SetStringWaitForKeyX55 " & v_UpperKeyCase, v_SKVariable) '#HK09
+            SetVarString("{{SetStringWaitForKeyX55 " & v_KeyText, v_SKVariable) '#HK09
 
         End If
 
     End Sub
     Public Sub WaitForIEReady(ByRef p_bAnswer As String, ByVal p_iTimeout As Integer, ByVal p_nLoops As Integer)
 
-        Const nSkTmpAuxVarX5 As Object = "WaitForIEReady2"
-
         Dim v_nCounter As Integer
-        Dim v_dStartTime As Object
+        Dim v_dDeadline As Object
         Dim v_nDelta_t As Object
         Dim v_IEwin As Object
         Dim v_SHDocVw As SHDocVw.ShellWindows
 
         MySleep(600, "")  '#IE23 adjusted French
 
-        ' Although named a start time, this is the deadline: now plus p_iTimeout seconds.
-        v_dStartTime = DateAdd(DateInterval.Second, p_iTimeout, Now)
+        ' The deadline: now plus p_iTimeout seconds.
+        v_dDeadline = DateAdd(DateInterval.Second, p_iTimeout, Now)
 
         For v_nCounter = 1 To p_nLoops
             ' Reset each pass, so the answer reflects the last pass; with p_nLoops below 1 the
@@ -387,7 +359,7 @@ LabelStartX5:
                                 bMOdEndeFlag = True
                                 Exit Sub
                             End If
-                            If (v_dStartTime < Now) Then
+                            If (v_dDeadline < Now) Then
                                 p_bAnswer = "0" '#IE22
                                 v_SHDocVw = Nothing
                                 Exit For
@@ -398,7 +370,7 @@ LabelStartX5:
                             'verify timeout
                             MySleep(250, "") '#IE19 adjusted French
 
-                            v_nDelta_t = DateDiff(DateInterval.Second, Now, CDate(v_dStartTime))
+                            v_nDelta_t = DateDiff(DateInterval.Second, Now, CDate(v_dDeadline))
                             If v_nDelta_t < 0 Then v_nDelta_t = 0
                             SetStatusTextInfo(Lang(544) & Str(v_nDelta_t) & " s")
 
@@ -423,8 +395,6 @@ LabelStartX5:
 
     End Sub
     Public Sub PrepareScreenChange()
-        Const nSkTmpAuxVarX5 As Object = "PrepareScreenChange"
-
         Dim v_capture As Bitmap
         Dim xloop As Integer
         Dim yloop As Integer
@@ -465,7 +435,7 @@ LabelStartX5:
         Next
         v_capture.Dispose()
 
-        iMOdInitalPattern = CInt(CRC32(v_CaptureString))
+        iMOdInitalPattern = CRC32(v_CaptureString)
 
         ' Set only after a full capture; an exit on bMOdAbortFlag leaves the flag false, so
         ' WaitForScreenChange takes its own baseline.
@@ -474,14 +444,12 @@ LabelStartX5:
     End Sub
 
     Public Sub WaitForScreenChange(ByRef p_bAnswer As String, ByVal p_iTimeout As Integer, ByVal p_iRecSize As Integer, ByVal p_nLoops As Integer)
-        Const nSkTmpAuxVarX5 As Object = "WaitForScreenChange"
-
         Dim xloop As Integer
         Dim yloop As Integer
 
         Dim v_CaptureString As String
         Dim v_CalculateCRC As Integer
-        Dim v_dStartTime As DateTime
+        Dim v_dDeadline As DateTime
 
         Dim v_nDelta_t As Integer
         Dim v_nCounter As Integer
@@ -493,7 +461,7 @@ LabelStartX5:
 
 
         p_bAnswer = "0"
-        v_dStartTime = DateAdd(DateInterval.Second, p_iTimeout, Now)
+        v_dDeadline = DateAdd(DateInterval.Second, p_iTimeout, Now)
 
         v_iStartMousePos = System.Windows.Forms.Cursor.Position
 
@@ -527,7 +495,7 @@ LabelStartX5:
             Next
             v_capture.Dispose()
 
-            iMOdInitalPattern = CInt(CRC32(v_CaptureString))
+            iMOdInitalPattern = CRC32(v_CaptureString)
 
         End If
 
@@ -563,7 +531,7 @@ LabelStartX5:
 
             Next
             capture.Dispose()
-            v_CalculateCRC = CInt(CRC32(v_CaptureString))
+            v_CalculateCRC = CRC32(v_CaptureString)
 
             If bMOdAbortFlag Then
                 bGLObMasterFlag = False  'to not wait for the current command cycle '12/09/08
@@ -574,7 +542,7 @@ LabelStartX5:
             ' This pass's capture is compared with the baseline.
             If v_CalculateCRC <> iMOdInitalPattern Then Exit For
 
-            If (v_dStartTime < Now) Then
+            If (v_dDeadline < Now) Then
                 p_bAnswer = "0" '#IE22
                 GoTo LabelEndX5
             End If
@@ -584,7 +552,7 @@ LabelStartX5:
             'verify timeout
             MySleep(150, "")  '#IE23 adjusted French
 
-            v_nDelta_t = DateDiff(DateInterval.Second, Now, v_dStartTime)
+            v_nDelta_t = DateDiff(DateInterval.Second, Now, v_dDeadline)
             If v_nDelta_t < 0 Then v_nDelta_t = 0
             SetStatusTextInfo(Lang(544) & Str(v_nDelta_t) & " s")
 
@@ -598,7 +566,7 @@ LabelStartX5:
 
         MySleep(150, "")
 
-        v_nDelta_t = DateDiff(DateInterval.Second, Now, v_dStartTime)
+        v_nDelta_t = DateDiff(DateInterval.Second, Now, v_dDeadline)
         If v_nDelta_t < 0 Then v_nDelta_t = 0
 
         SetStatusTextInfo(Lang(544) & Str(v_nDelta_t) & " s" & Lang(694)) '#31
@@ -620,19 +588,15 @@ LabelStartX5:
         Next
         v_capture2.Dispose()
 
-        v_CalculateCRC = CInt(CRC32(v_CaptureString))
+        v_CalculateCRC = CRC32(v_CaptureString)
 
 LabelEndX5:
         SetStatusTextInfo("")
 
     End Sub
-    Public Sub ReadNextImportFileLine(ByRef nTargetLine As Integer, ByRef p_svFileHandle As String)
-        Const nSkTmpAuxVarX5 As Object = "ReadNextImportFileLine"
-
-        Dim bFunctionResult As Boolean
+    Public Sub ReadNextImportFileLine(ByRef nTargetLine As Integer, ByRef p_svAnswer As String)
         Dim nNext4Loop As Integer
         Dim nLenghtLoop As Integer
-        Dim nDisplayAnswer As Integer
         Dim svCharX5 As String
 
         ' if we need to choose another line we close and reopen the file and read in the lines
@@ -684,31 +648,31 @@ LXReadFurtherX5:
             End If
         Next
 
-        p_svFileHandle = "1"
+        p_svAnswer = "1"
 
         Exit Sub
 
-' An open failure always shows a message and aborts, whatever p_svFileHandle held.
+' An open failure always shows a message and aborts, whatever p_svAnswer held.
 L1:
         Beep()
-        bFunctionResult = SetForegroundWindow(hMOdWinHdlKeyRec)
-        nDisplayAnswer = MsgBox(Lang(973), MsgBoxStyle.Exclamation, Lang(376))
+        SetForegroundWindow(hMOdWinHdlKeyRec)
+        MsgBox(Lang(973), MsgBoxStyle.Exclamation, Lang(376))
         bMOdAbortFlag = True
-        p_svFileHandle = "0"
+        p_svAnswer = "0"
 
         Exit Sub
 
 L2: 'On Error
         ' On input "ShowError" asks for a message and abort on read failure; on output the
         ' argument holds "1" or "0".
-        If p_svFileHandle = "ShowError" Then
+        If p_svAnswer = "ShowError" Then
             Beep()
-            bFunctionResult = SetForegroundWindow(hMOdWinHdlKeyRec)
-            nDisplayAnswer = MsgBox(Lang(17) & ": '" & MOdImportProgramName & Lang(472),
+            SetForegroundWindow(hMOdWinHdlKeyRec)
+            MsgBox(Lang(17) & ": '" & MOdImportProgramName & Lang(472),
                                 MsgBoxStyle.Exclamation, Lang(376))
             bMOdAbortFlag = True
         End If
-        p_svFileHandle = "0"
+        p_svAnswer = "0"
         Exit Sub
 
     End Sub

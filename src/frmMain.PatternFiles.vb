@@ -82,17 +82,12 @@ Partial Friend Class frmMain
 		Dim intPattRow(1, 1) As Integer
 
 		Dim readrow As Integer
-		Dim readstart As Integer
-		Dim readendrow As Integer
-		Dim readendcol As Integer
 		Dim z As Integer
 		Dim readcol As Integer
-		Dim startx As Integer
-		Dim stopx As Integer
+		Dim lngRowsScanned As Integer
 		Dim lngcol As Integer
 		Dim lngRow As Integer
         Dim lngMiddle As Integer
-		Dim lngBottom As Integer
 		Dim arrMiddleMemOld() As Integer
 		Dim arrMiddleMemNew() As Integer
 		Dim arrBottomMemOld() As Integer
@@ -106,13 +101,7 @@ Partial Friend Class frmMain
 		Dim boolDestDownFirst As Boolean
 		Dim lngDeltaLine As Integer
 		Dim bmcScreen As BitmapBytesRGB24
-        Dim boolDestSideRight As Boolean
-		Dim boolDestSideLeft As Boolean
-		Dim boolDestDiagLeftUp As Boolean
-		Dim boolDestDiagRightUp As Boolean
-		Dim boolDestDiagLeftDown As Boolean
-		Dim boolDestDiagRightDown As Boolean
-        Dim boolOnlyOne As Boolean
+        Dim boolCornersOnly As Boolean
 		Dim boolFindAllPattern As Boolean
 		Dim lngXfindPattern As Integer
 		Dim lngYfindPattern As Integer
@@ -121,69 +110,37 @@ Partial Friend Class frmMain
 		Dim intActionField As Integer
 		Dim hMemDC As IntPtr
 		Dim lngX As Integer
-		Dim lngY As Integer
-        Dim hbmpOrig As IntPtr
         Dim vntTemp As System.Drawing.Graphics
         Dim vntBitmap As System.Drawing.Graphics
-		Dim intResult As Integer
-		Dim strMothership As String
+		Dim strPatternFile As String
 		Dim intWidth As Integer
 		Dim intHight As Integer
-		Dim intSleep As Integer
 		Dim lngCurPos As FktWinAPI.PointType
 		Dim intScanDx As Integer
 		Dim intScanDy As Integer
-		Dim txt As String
 		Dim intSizePattern As Integer
-		Dim lngCnt As Integer
 		Dim hMothershipDC As IntPtr
-		Dim intSelection As Integer
-		Dim rIngeloesung As Integer
-		Dim bSilence As Boolean
-        Dim bResult As Integer
 		Dim strSetVar As String
 
-        Dim lngPixelX As Integer
-        Dim lngPixelY As Integer
 		Dim lngMaxWidth As Integer
 		Dim lngMaxHight As Integer
-		Dim rResult As Integer
 
-		Dim strX As String
-		Dim strY As String
-		Dim intpointer As Integer
-		Dim intposition As Integer
-
-		Dim curpointer As System.IntPtr
-		Dim screend As Object
 		Dim intPatternNum As Integer
 
-		Dim boolMultPattern As Boolean
-		Dim boolSetVar As Boolean
-		Dim boolFileGone As Boolean
+		Dim boolWholeScreen As Boolean
 		Dim intFileNo As Integer
 		Dim boolOk As Boolean
-        Dim hMonitor As Object
-        Dim ScreenUp As Integer
-		Dim ScreenRight As Integer
-		Dim ScreenDown As Integer
-		Dim ScreenLeft As Integer
 		Dim boolRightOk As Boolean
 		Dim boolLeftOk As Boolean
 		Dim lngFoundPatternCnt As Integer
-		Dim i_PosX As Integer
-        Dim i_PosY As Integer
         Dim strHelp As String
-		Dim strSetVarResultX As String
-		Dim strSetVarResultY As String
 		Dim rowsearchpattern As Integer
 		Dim colsearchpattern As Integer
 
-        Dim posaehm As Integer
+        Dim posCommand As Integer
 
 
 		strSetVar = ""
-        Dim pColor As Integer = &HCC0020
 
         Dim screenrect As Rectangle = Screen.PrimaryScreen.Bounds
 		lngMaxWidth = screenrect.Width
@@ -235,9 +192,9 @@ Partial Friend Class frmMain
 
 		' "{{findpattern" has 13 characters, so Mid starts right after it. Each Val then reads the
 		' number at the start of the remaining text after the next comma.
-		posaehm = InStr(p_Command, "{{findpattern") - 1
+		posCommand = InStr(p_Command, "{{findpattern") - 1
 		stemp = p_Command
-        stemp = Mid(stemp, posaehm + 14)
+        stemp = Mid(stemp, posCommand + 14)
 		intPatternNum = Val(stemp)
 
 		I = InStr(1, stemp, ",")
@@ -261,9 +218,9 @@ Partial Friend Class frmMain
         intHight = Val(stemp)
 
 		If I = 0 Then
-            boolOkSearch = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
+            FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
             Beep()
-			rIngeloesung = MsgBox(Translation.Lang(548) & ControlChars.Cr & "'" & p_Command & "'" & ControlChars.Cr & ControlChars.Cr & Translation.Lang(427), MsgBoxStyle.OkOnly)
+			MsgBox(Translation.Lang(548) & ControlChars.Cr & "'" & p_Command & "'" & ControlChars.Cr & ControlChars.Cr & Translation.Lang(427), MsgBoxStyle.OkOnly)
             PlacePointerInMacroWindow(1, 1, 1, 1, False)
 			GlobVariable.bGLObMasterFlag = False
 			bMOdAbortFlag = True
@@ -298,31 +255,31 @@ Partial Friend Class frmMain
 		End If
 
 		If intActionField = 4 Or intActionField = 14 Then
-			boolOnlyOne = True
+			boolCornersOnly = True
 		Else
-			boolOnlyOne = False
+			boolCornersOnly = False
 		End If
 
 		If intActionField = 10 Or intActionField = 14 Or intActionField = 12 Or intActionField = 11 Then
-			boolFileGone = True
+			boolWholeScreen = True
 		Else
-			boolFileGone = False
+			boolWholeScreen = False
 		End If
 
 
-		strMothership = GlobVariable.svGLObFilename
+		strPatternFile = GlobVariable.svGLObFilename
 		' Pattern files are named after the macro file without its last four characters, e.g.
 		' "demo.mac" with pattern 3 gives "demo_FP_3.fpd". ReadPatternKraNew builds the same name,
 		' and both must stay identical.
-		strMothership = Mid(strMothership, 1, Len(strMothership) - 4) & "_FP_" & Trim(Str(intPatternNum)) & ".fpd"
+		strPatternFile = Mid(strPatternFile, 1, Len(strPatternFile) - 4) & "_FP_" & Trim(Str(intPatternNum)) & ".fpd"
 		On Error Resume Next
-        boolOk = File.Exists(strMothership)
+        boolOk = File.Exists(strPatternFile)
         On Error GoTo 0
 
         If boolOk = False Then
-            boolOkSearch = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
+            FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
             Beep()
-            MsgBox(Translation.Lang(903) & ControlChars.Cr & strMothership & ControlChars.Cr & Translation.Lang(904) & ControlChars.Cr & ControlChars.Cr & Translation.Lang(427), MsgBoxStyle.OkOnly)
+            MsgBox(Translation.Lang(903) & ControlChars.Cr & strPatternFile & ControlChars.Cr & Translation.Lang(904) & ControlChars.Cr & ControlChars.Cr & Translation.Lang(427), MsgBoxStyle.OkOnly)
             PlacePointerInMacroWindow(1, 1, 1, 1, False)
 			GlobVariable.bGLObMasterFlag = False
 			bMOdAbortFlag = True
@@ -330,7 +287,7 @@ Partial Friend Class frmMain
 			GoTo EndSub
         Else
             intFileNo = FreeFile()
-            FileOpen(intFileNo, strMothership, OpenMode.Input)
+            FileOpen(intFileNo, strPatternFile, OpenMode.Input)
 
             ' File layout: the size, then size * size colours row by row, left to right, as
             ' ReadPatternKraNew writes them. Index 0 of each dimension stays unused.
@@ -391,14 +348,14 @@ Partial Friend Class frmMain
             End If
 
 			' Modes 10 to 14 ignore the given area and centre the search on the whole screen.
-			If boolFileGone = True Then
+			If boolWholeScreen = True Then
 				intWidth = lngMaxWidth - 2
 				intHight = lngMaxHight - 2
 				intXfindPattern = intWidth \ 2
 				intYfindPattern = intHight \ 2
 			End If
 
-			startx = 0
+			lngRowsScanned = 0
 			boolDestDownExist = True
 			boolDestUpExist = True
 			boolDrawBox = True
@@ -448,7 +405,7 @@ Partial Friend Class frmMain
 
             Do
                 System.Windows.Forms.Application.DoEvents()
-                startx = startx + 1
+                lngRowsScanned = lngRowsScanned + 1
 
                 If boolDestDownFirst Then
 
@@ -479,18 +436,18 @@ Partial Friend Class frmMain
                         If lngRow < intYfindPattern Then
                             arrMiddleMemOld(lngcol) = lngMiddle
                             If boolDrawBox = True And boolDestUpExist = False Then
-                                bResult = FktWinAPI.SetPixel(window_cDC, lngcol, lngRow, &HFF0000)
+                                FktWinAPI.SetPixel(window_cDC, lngcol, lngRow, &HFF0000)
                             End If
                             If boolDestUpExist = False Then
-                                bResult = FktWinAPI.SetPixel(window_cDC, lngcol, lngRow + 1, arrMiddleMemNew(lngcol))
+                                FktWinAPI.SetPixel(window_cDC, lngcol, lngRow + 1, arrMiddleMemNew(lngcol))
                             End If
                         Else
                             arrBottomMemOld(lngcol) = lngMiddle
                             If boolDrawBox = True And boolDestDownExist = False Then
-                                bResult = FktWinAPI.SetPixel(window_cDC, lngcol, lngRow, &HFF0000)
+                                FktWinAPI.SetPixel(window_cDC, lngcol, lngRow, &HFF0000)
                             End If
                             If boolDestDownExist = False Then
-                                bResult = FktWinAPI.SetPixel(window_cDC, lngcol, lngRow - 1, arrBottomMemNew(lngcol))
+                                FktWinAPI.SetPixel(window_cDC, lngcol, lngRow - 1, arrBottomMemNew(lngcol))
                             End If
                         End If
                     Else
@@ -548,7 +505,7 @@ Partial Friend Class frmMain
                             '*****************************************************
 
                             'check the center of pattern
-                            If boolOnlyOne = False Then
+                            If boolCornersOnly = False Then
                                 ' For size 7 the centre index is 3, read at offset (3, 3).
                                 lngMiddle = DIGetPixelFindPattern(lngcol + (intSizePattern \ 2), lngRow + (intSizePattern \ 2), lngMaxHight, lngMaxWidth, bmcScreen)
                                 If bMOdAbortFlag = True Then
@@ -563,26 +520,25 @@ Partial Friend Class frmMain
                         End If
 
                         ' In modes 4 and 14, matching corners alone count as a match.
-                        If boolOnlyOne = True Then
+                        If boolCornersOnly = True Then
                             If boolOkSearch = True Then
                                 GoTo EndCode
                             End If
                         End If
 
-                        For rowsearchpattern = 1 To intSizePattern
+                        For colsearchpattern = 1 To intSizePattern
                             System.Windows.Forms.Application.DoEvents()
 
-                            For colsearchpattern = 1 To intSizePattern
-                                lngMiddle = DIGetPixelFindPattern(lngcol + rowsearchpattern, lngRow + colsearchpattern, lngMaxHight, lngMaxWidth, bmcScreen)
+                            For rowsearchpattern = 1 To intSizePattern
+                                lngMiddle = DIGetPixelFindPattern(lngcol + colsearchpattern, lngRow + rowsearchpattern, lngMaxHight, lngMaxWidth, bmcScreen)
 
                                 If bMOdAbortFlag = True Then
                                     GoTo EndSub
                                 End If
 
                                 ' Cell (row r, column c) of the pattern is compared with the
-                                ' screen at offset (c, r): rowsearchpattern is the x offset and is
-                                ' matched against the column index.
-                                If lngMiddle <> intPattRow(colsearchpattern, rowsearchpattern) Then
+                                ' screen at offset (c, r).
+                                If lngMiddle <> intPattRow(rowsearchpattern, colsearchpattern) Then
                                     If boolFindAllPattern = False Then
                                         boolOkSearch = False
                                     End If
@@ -593,8 +549,8 @@ Partial Friend Class frmMain
                                 If boolFindAllPattern = True Then
                                     ' Mode 3 outlines the candidate square at every column and,
                                     ' through the reset below, never counts a match.
-                                    If rowsearchpattern = 1 Or rowsearchpattern = intSizePattern Or colsearchpattern = 1 Or colsearchpattern = intSizePattern Then
-                                        bResult = FktWinAPI.SetPixel(window_cDC, lngcol + rowsearchpattern, lngRow + colsearchpattern, 14768160)
+                                    If colsearchpattern = 1 Or colsearchpattern = intSizePattern Or rowsearchpattern = 1 Or rowsearchpattern = intSizePattern Then
+                                        FktWinAPI.SetPixel(window_cDC, lngcol + colsearchpattern, lngRow + rowsearchpattern, 14768160)
                                     End If
                                 End If
                             Next
@@ -611,19 +567,16 @@ EndCode:
                         If boolOkSearch = True Then
                             p_Value = 1
 
-                            sContent = CStr(1)
+                            sContent = "1"
 
-                            ' The column goes into lngYfindPattern and the row into
-                            ' lngXfindPattern. The _X_ variables below therefore receive the
-                            ' column and the _Y_ variables the row. The reported point is the
-                            ' pattern's first cell, compared at lngcol+1, lngRow+1: the corner
-                            ' ReadPatternKraNew recorded.
-                            lngXfindPattern = lngRow + 1
-                            lngYfindPattern = lngcol + 1
+                            ' The reported point is the pattern's first cell, compared at
+                            ' lngcol+1, lngRow+1: the corner ReadPatternKraNew recorded.
+                            lngYfindPattern = lngRow + 1
+                            lngXfindPattern = lngcol + 1
                         Else
                             p_Value = 0
-                            lngYfindPattern = 0
                             lngXfindPattern = 0
+                            lngYfindPattern = 0
                         End If
                     End If
 
@@ -659,8 +612,8 @@ EndCode:
                     p_Value = 1
                     GoTo EndSub
                 End If
-                If startx Mod 50 = 0 Then
-                    SetStatusTextInfo("FindPattern: " & startx & " / " & intHight)
+                If lngRowsScanned Mod 50 = 0 Then
+                    SetStatusTextInfo("FindPattern: " & lngRowsScanned & " / " & intHight)
                 End If
 
                 If boolOkSearch = True Then
@@ -674,10 +627,10 @@ EndCode:
                 If boolDeclareX = True And boolOkSearch = True Then
                     boolOkSearch = False
 
-                    strHelp = "{{SetVarFindPatternCoord" & Trim(Str(lngFoundPatternCnt)) & "_X_" & Trim(Str(intPatternNum)) & " " & lngYfindPattern
+                    strHelp = "{{SetVarFindPatternCoord" & Trim(Str(lngFoundPatternCnt)) & "_X_" & Trim(Str(intPatternNum)) & " " & lngXfindPattern
                     SetVar(strHelp, strSetVar)
 
-                    strHelp = "{{SetVarFindPatternCoord" & Trim(Str(lngFoundPatternCnt)) & "_Y_" & Trim(Str(intPatternNum)) & " " & lngXfindPattern
+                    strHelp = "{{SetVarFindPatternCoord" & Trim(Str(lngFoundPatternCnt)) & "_Y_" & Trim(Str(intPatternNum)) & " " & lngYfindPattern
                     SetVar(strHelp, strSetVar)
 
                 ElseIf boolOkSearch = True Then
@@ -696,8 +649,8 @@ EndCode:
 
             ' These hold a match position only if the last position checked was a match; otherwise
             ' they are 0.
-            SetVar("{{SetVarFindPatternCoord_X_" & Trim(Str(intPatternNum)) & " " & lngYfindPattern, strSetVar)
-            SetVar("{{SetVarFindPatternCoord_Y_" & Trim(Str(intPatternNum)) & " " & lngXfindPattern, strSetVar)
+            SetVar("{{SetVarFindPatternCoord_X_" & Trim(Str(intPatternNum)) & " " & lngXfindPattern, strSetVar)
+            SetVar("{{SetVarFindPatternCoord_Y_" & Trim(Str(intPatternNum)) & " " & lngYfindPattern, strSetVar)
         End If
 
 EndSub:
@@ -721,12 +674,7 @@ EndSub:
 	End Sub
 
 	Public Function DIGetPixelFindPattern(ByVal p_x As Integer, ByVal p_y As Integer, ByVal p_Hight As Integer, ByVal p_Width As Integer, ByRef bBytes As BitmapBytesRGB24) As Integer
-		Dim lngX As Integer
-		Dim lngY As Integer
 		Dim z As Integer
-
-        lngY = p_Hight
-		lngX = p_Width
 
 		' Offset of pixel (x, y) with width * 3 bytes per row; e.g. x=2, y=1, width 1364 gives
 		' 4092 + 6 = 4098. p_Width must be the width of the locked bitmap.
@@ -757,18 +705,9 @@ EndSub:
 		Dim lngCurPos As FktWinAPI.PointType
 		Dim I As Integer
         Dim mshipDC As IntPtr
-        Dim ThumbworldDestDC As IntPtr
-        Dim ThumbworldDestVcl As Object
-		Dim intResult As Integer
-        Dim ThumbworldDestDescription As String
 		Dim bmcBitmap As BitmapBytesRGB24
 		Dim y As Integer
-		Dim lngCol As Integer
-        Dim lngRow As Integer
         Dim lngColor As Integer
-		Dim intBoxSizeX As Integer
-		Dim intBoxSizeY As Integer
-        Dim rect As Rectangle
         Dim hDC As Integer
 		Dim hBitmap As IntPtr
 		Dim hImageContext As IntPtr
@@ -781,9 +720,7 @@ EndSub:
 		Dim intPattY As Integer
 		Dim x As Integer
 		Dim intFilenummer As Integer
-		Dim boolOkSearch As Boolean
 		Dim strFindpattern As String
-		Dim strSetVar As String
 		Dim arrPatt(,,) As Integer
 
 
@@ -793,7 +730,7 @@ EndSub:
 		iY = lngCurPos.y
 
 		If bTwoStep Then
-			boolOkSearch = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
+			FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
             Beep()
             MsgBox(Translation.Lang(983), MsgBoxStyle.OkOnly)
             MySleep((Val(frmFindPattern.txtSec.Text) * 1000), "")
@@ -884,7 +821,7 @@ EndSub:
                 arrPatt(intPattX, intPattY, 1) = y
                 arrPatt(intPattX, intPattY, 2) = x
 
-                lngRow = FktWinAPI.SetPixel(hDC, x, y, &HFF0000)
+                FktWinAPI.SetPixel(hDC, x, y, &HFF0000)
             Next
 			intPattX = 0
         Next
@@ -898,7 +835,7 @@ EndSub:
         For y = 1 To p_PatternSize Step 1
             For x = 1 To p_PatternSize Step 1
                 ' Restores the captured colours over the marks drawn above.
-                lngRow = FktWinAPI.SetPixel(hDC, arrPatt(x, y, 2), arrPatt(x, y, 1), arrPatt(x, y, 0))
+                FktWinAPI.SetPixel(hDC, arrPatt(x, y, 2), arrPatt(x, y, 1), arrPatt(x, y, 0))
             Next
         Next
 
@@ -906,7 +843,7 @@ EndSub:
         '==========================
         If bDelta = True Then
 
-            boolOkSearch = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
+            FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
 
             MsgBox(Translation.Lang(902), MsgBoxStyle.OkOnly)
             MySleep((Val(frmFindPattern.txtSec.Text) * 1000), "")
@@ -919,7 +856,7 @@ EndSub:
 
             Beep()
 
-            boolOkSearch = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
+            FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
 
         End If
 
@@ -936,14 +873,9 @@ EndeNoDC:
     End Sub
 
 	Public Function DIGetPixelReadPattern(ByVal p_x As Integer, ByVal p_y As Integer, ByVal p_Hight As Integer, ByVal p_Width As Integer, ByRef bBytes As BitmapBytesRGB24) As Integer
-		Dim lngX As Integer
-		Dim lngY As Integer
 		Dim z As Integer
 
-		lngX = p_x
-		lngY = p_y
-
-		z = p_Width * 3 * lngY + lngX * 3
+		z = p_Width * 3 * p_y + p_x * 3
 
 		On Error GoTo EndeNoDC
 
