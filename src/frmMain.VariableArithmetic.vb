@@ -29,7 +29,6 @@ Partial Friend Class frmMain
     ''' </summary>
     Public Sub IncVar(ByRef p_Command As String, ByRef p_Value As Object) Implements Eval3.iEvalFunctions.IncVar
 
-        Dim bActivateRetcode As Boolean
         Dim p_P1 As Double
         Dim p_P2 As Double
 
@@ -65,7 +64,7 @@ Partial Friend Class frmMain
         If lNeg = 0 Then
             ' CType from Long to IntPtr overflows in a 32-bit process if the stored handle is
             ' outside the Int32 range.
-            bActivateRetcode = FktWinAPI.SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
+            FktWinAPI.SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
             Beep()
             MsgBox(Translation.Lang(518) & Chr(13) & p_Command & Chr(13) & Chr(13) & Translation.Lang(427))
             PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -111,7 +110,6 @@ Partial Friend Class frmMain
     ''' </summary>
     Public Sub DecVar(ByRef p_Command As String, ByRef p_Value As Object) Implements Eval3.iEvalFunctions.DecVar
 
-        Dim bActivateRetcode As Boolean
         Dim p_P1 As Double
         Dim p_P2 As Double
         Dim V_Sum As Double
@@ -140,7 +138,7 @@ Partial Friend Class frmMain
         'get variable
         lNeg = InStr(p_Command, " ")
         If lNeg = 0 Then
-            bActivateRetcode = FktWinAPI.SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
+            FktWinAPI.SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
             Beep()
             MsgBox(Translation.Lang(518) & Chr(13) & p_Command & Chr(13) & Chr(13) & Translation.Lang(427))
             PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -177,7 +175,6 @@ Partial Friend Class frmMain
     ''' </summary>
     Public Sub MultVar(ByRef p_Command As String, ByRef p_Value As Object) Implements Eval3.iEvalFunctions.MultVar
 
-        Dim bActivateRetcode As Boolean
         Dim p_P1 As Double
         Dim p_P2 As Double
         Dim V_Sum As Double
@@ -206,7 +203,7 @@ Partial Friend Class frmMain
         'get variable
         lNeg = InStr(p_Command, " ")
         If lNeg = 0 Then
-            bActivateRetcode = FktWinAPI.SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
+            FktWinAPI.SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
             Beep()
             MsgBox(Translation.Lang(518) & Chr(13) & p_Command & Chr(13) & Chr(13) & Translation.Lang(427))
             PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -245,7 +242,6 @@ Partial Friend Class frmMain
     ''' </summary>
     Public Sub DivVar(ByRef p_Command As String, ByRef p_Value As Object) Implements Eval3.iEvalFunctions.DivVar
 
-        Dim bActivateRetcode As Boolean
         Dim p_P1 As Double
         Dim p_P2 As Double
         Dim V_Sum As Double
@@ -274,7 +270,7 @@ Partial Friend Class frmMain
         'get variable
         lNeg = InStr(p_Command, " ")
         If lNeg = 0 Then
-            bActivateRetcode = FktWinAPI.SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
+            FktWinAPI.SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
             Beep()
             MsgBox(Translation.Lang(518) & Chr(13) & p_Command & Chr(13) & Chr(13) & Translation.Lang(427))
             PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -287,7 +283,7 @@ Partial Friend Class frmMain
 
         ' This also catches operand text that Val reads as 0, such as a word or "0.0".
         If p_P1 = 0 Then
-            bActivateRetcode = FktWinAPI.SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
+            FktWinAPI.SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
             Beep()
             MsgBox(Translation.Lang(519) & Chr(13) & p_Command & Chr(13) & Chr(13) & Translation.Lang(427))
             PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -551,7 +547,6 @@ Partial Friend Class frmMain
 
         'writes globale string variables in the global variable file
 
-        Dim bActivateRetcode As Boolean
         Dim iFileNr As Integer
 
         Dim iVarType As String = "var"
@@ -574,7 +569,7 @@ Partial Friend Class frmMain
             ' Ask text that is not numeric aborts the macro.
             If IsNumeric(sVarLine) = False Then
 
-                bActivateRetcode = FktWinAPI.SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
+                FktWinAPI.SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
                 Beep()
                 MsgBox(Translation.Lang(520) & Chr(13) & Chr(13) & Translation.Lang(427))
                 PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -600,7 +595,6 @@ Partial Friend Class frmMain
 
         'increase globale numerical variable
 
-        Dim bActivateRetcode As Boolean
         Dim p_P1 As Double
         Dim p_P2 As Double
         Dim V_Sum As Double
@@ -622,7 +616,7 @@ Partial Friend Class frmMain
         'get variable
         lNeg = InStr(p_Command, " ")
         If lNeg = 0 Then
-            bActivateRetcode = FktWinAPI.SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
+            FktWinAPI.SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
             Beep()
             MsgBox(Translation.Lang(518) & Chr(13) & p_Command & Chr(13) & Chr(13) & Translation.Lang(427))
             PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -656,7 +650,6 @@ Partial Friend Class frmMain
 
         'decrease globale numerical variable
 
-        Dim bActivateRetcode As Boolean
         Dim p_P1 As Double
         Dim p_P2 As Double
         Dim V_Sum As Double
@@ -678,7 +671,7 @@ Partial Friend Class frmMain
         'get variable
         lNeg = InStr(p_Command, " ")
         If lNeg = 0 Then
-            bActivateRetcode = FktWinAPI.SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
+            FktWinAPI.SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
             Beep()
             MsgBox(Translation.Lang(518) & Chr(13) & p_Command & Chr(13) & Chr(13) & Translation.Lang(427))
             PlacePointerInMacroWindow(1, 1, 1, 1, False)
