@@ -29,21 +29,21 @@ Partial Friend Class frmMain
     ''' </summary>
     Public Sub IncVar(ByRef p_Command As String, ByRef p_Value As Object) Implements Eval3.iEvalFunctions.IncVar
 
-        Dim p_P1 As Double
-        Dim p_P2 As Double
+        Dim V_Operand As Double
+        Dim V_Stored As Double
 
         Dim V_Sum As Double
-        Dim lNeg As Integer
+        Dim lPos As Integer
 
         Dim iFileNr As Integer
-        Dim iVersion As String = "var"
+        Dim iVarType As String = "var"
         Dim Nr As String = ""
-        ' iBase goes to GetVarNo along with the command, and the commands here pass different
+        ' iKeyWordLength goes to GetVarNo along with the command, and the commands here pass different
         ' values. When copying one of these methods, check this number too.
-        Dim iBase As Integer = 8
+        Dim iKeyWordLength As Integer = 8
 
 
-        GetVarNo(p_Command, Nr, iBase)
+        GetVarNo(p_Command, Nr, iKeyWordLength)
 
         If GlobVariable.bGLObVarFileWrittenInRAM = False Then
             OpenVarFile(iFileNr, "input")
@@ -55,13 +55,13 @@ Partial Friend Class frmMain
         End If
 
         'read base variable
-        ReadVariableInRAM(iFileNr, Nr, p_Value, iVersion)
+        ReadVariableInRAM(iFileNr, Nr, p_Value, iVarType)
 
         'get variable
-        lNeg = InStr(p_Command, " ")
+        lPos = InStr(p_Command, " ")
         ' Without a space the command has no operand. The user is told, the pointer is placed in
         ' the macro window, and the macro is aborted and marked not to be saved.
-        If lNeg = 0 Then
+        If lPos = 0 Then
             ' CType from Long to IntPtr overflows in a 32-bit process if the stored handle is
             ' outside the Int32 range.
             FktWinAPI.SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
@@ -74,12 +74,12 @@ Partial Friend Class frmMain
             ' Mid keeps the text from the first space on. Val skips the leading blanks and stops
             ' at the first character it cannot parse, so " 2.5x" gives 2.5 and text without a
             ' leading number gives 0.
-            p_P1 = Val(Mid(p_Command, lNeg))
+            V_Operand = Val(Mid(p_Command, lPos))
         End If
 
-        p_P2 = Val(p_Value)
+        V_Stored = Val(p_Value)
 
-        V_Sum = p_P2 + p_P1
+        V_Sum = V_Stored + V_Operand
 
         ' Str puts a blank before non-negative numbers and always writes "." as the decimal point.
         ' Trim drops the blank, so 7.5 is stored as "7.5", and Val reads it back the same way
@@ -97,10 +97,10 @@ Partial Friend Class frmMain
         End If
 
         'TestLog
-        FktLogging.LogWrite(2, iVersion + Nr + ": " + p_Value, True)
+        FktLogging.LogWrite(2, iVarType + Nr + ": " + p_Value, True)
 
         'Write variable in RAM
-        WriteVariableInRAM(p_Command, iFileNr, Nr, p_Value, iVersion)
+        WriteVariableInRAM(p_Command, iFileNr, Nr, p_Value, iVarType)
 
     End Sub
 
@@ -110,17 +110,17 @@ Partial Friend Class frmMain
     ''' </summary>
     Public Sub DecVar(ByRef p_Command As String, ByRef p_Value As Object) Implements Eval3.iEvalFunctions.DecVar
 
-        Dim p_P1 As Double
-        Dim p_P2 As Double
-        Dim V_Sum As Double
-        Dim lNeg As Integer
+        Dim V_Operand As Double
+        Dim V_Stored As Double
+        Dim V_Result As Double
+        Dim lPos As Integer
         Dim iFileNr As Integer
-        Dim iVersion As String = "var"
+        Dim iVarType As String = "var"
         Dim Nr As String = ""
-        Dim iBase As Integer = 8
+        Dim iKeyWordLength As Integer = 8
 
 
-        GetVarNo(p_Command, Nr, iBase)
+        GetVarNo(p_Command, Nr, iKeyWordLength)
 
         'read variable in file
         'Search variable
@@ -133,11 +133,11 @@ Partial Friend Class frmMain
 
 
         'read base variable
-        ReadVariableInRAM(iFileNr, Nr, p_Value, iVersion)
+        ReadVariableInRAM(iFileNr, Nr, p_Value, iVarType)
 
         'get variable
-        lNeg = InStr(p_Command, " ")
-        If lNeg = 0 Then
+        lPos = InStr(p_Command, " ")
+        If lPos = 0 Then
             FktWinAPI.SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
             Beep()
             MsgBox(Translation.Lang(518) & Chr(13) & p_Command & Chr(13) & Chr(13) & Translation.Lang(427))
@@ -145,14 +145,14 @@ Partial Friend Class frmMain
             bMOdAbortFlag = True    'Abort macro
             GlobVariable.bGLObMasterFlag = False  'prevent macro from being saved 
         Else
-            p_P1 = Val(Mid(p_Command, lNeg))
+            V_Operand = Val(Mid(p_Command, lPos))
         End If
 
-        p_P2 = Val(p_Value)
+        V_Stored = Val(p_Value)
 
-        V_Sum = p_P2 - p_P1
+        V_Result = V_Stored - V_Operand
 
-        p_Value = Trim(Str(V_Sum))
+        p_Value = Trim(Str(V_Result))
 
 
         If GlobVariable.bGLObVarFileWrittenInRAM = False Then
@@ -163,10 +163,10 @@ Partial Friend Class frmMain
         End If
 
         'TestLog
-        FktLogging.LogWrite(2, iVersion + Nr + ": " + p_Value, True)
+        FktLogging.LogWrite(2, iVarType + Nr + ": " + p_Value, True)
 
         'Write variable in RAM
-        WriteVariableInRAM(p_Command, iFileNr, Nr, p_Value, iVersion)
+        WriteVariableInRAM(p_Command, iFileNr, Nr, p_Value, iVarType)
 
     End Sub
 
@@ -175,17 +175,17 @@ Partial Friend Class frmMain
     ''' </summary>
     Public Sub MultVar(ByRef p_Command As String, ByRef p_Value As Object) Implements Eval3.iEvalFunctions.MultVar
 
-        Dim p_P1 As Double
-        Dim p_P2 As Double
-        Dim V_Sum As Double
-        Dim lNeg As Integer
+        Dim V_Operand As Double
+        Dim V_Stored As Double
+        Dim V_Result As Double
+        Dim lPos As Integer
         Dim iFileNr As Integer
-        Dim iVersion As String = "var"
+        Dim iVarType As String = "var"
         Dim Nr As String = ""
-        Dim iBase As Integer = 8
+        Dim iKeyWordLength As Integer = 8
 
 
-        GetVarNo(p_Command, Nr, iBase)
+        GetVarNo(p_Command, Nr, iKeyWordLength)
 
         'read variable in file
         'Search variable
@@ -198,11 +198,11 @@ Partial Friend Class frmMain
 
 
         'read base variable
-        ReadVariableInRAM(iFileNr, Nr, p_Value, iVersion)
+        ReadVariableInRAM(iFileNr, Nr, p_Value, iVarType)
 
         'get variable
-        lNeg = InStr(p_Command, " ")
-        If lNeg = 0 Then
+        lPos = InStr(p_Command, " ")
+        If lPos = 0 Then
             FktWinAPI.SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
             Beep()
             MsgBox(Translation.Lang(518) & Chr(13) & p_Command & Chr(13) & Chr(13) & Translation.Lang(427))
@@ -211,14 +211,14 @@ Partial Friend Class frmMain
             GlobVariable.bGLObMasterFlag = False  'prevent macro from being saved 
             Exit Sub
         Else
-            p_P1 = Val(Mid(p_Command, lNeg))
+            V_Operand = Val(Mid(p_Command, lPos))
         End If
 
-        p_P2 = Val(p_Value)
+        V_Stored = Val(p_Value)
 
-        V_Sum = p_P2 * p_P1
+        V_Result = V_Stored * V_Operand
 
-        p_Value = Trim(Str(V_Sum))
+        p_Value = Trim(Str(V_Result))
 
 
         If GlobVariable.bGLObVarFileWrittenInRAM = False Then
@@ -229,10 +229,10 @@ Partial Friend Class frmMain
         End If
 
         'TestLog
-        FktLogging.LogWrite(2, iVersion + Nr + ": " + p_Value, True)
+        FktLogging.LogWrite(2, iVarType + Nr + ": " + p_Value, True)
 
         'Write variable in RAM
-        WriteVariableInRAM(p_Command, iFileNr, Nr, p_Value, iVersion)
+        WriteVariableInRAM(p_Command, iFileNr, Nr, p_Value, iVarType)
 
     End Sub
 
@@ -242,17 +242,17 @@ Partial Friend Class frmMain
     ''' </summary>
     Public Sub DivVar(ByRef p_Command As String, ByRef p_Value As Object) Implements Eval3.iEvalFunctions.DivVar
 
-        Dim p_P1 As Double
-        Dim p_P2 As Double
-        Dim V_Sum As Double
-        Dim lNeg As Integer
+        Dim V_Operand As Double
+        Dim V_Stored As Double
+        Dim V_Result As Double
+        Dim lPos As Integer
         Dim iFileNr As Integer
-        Dim iVersion As String = "var"
+        Dim iVarType As String = "var"
         Dim Nr As String = ""
-        Dim iBase As Integer = 8
+        Dim iKeyWordLength As Integer = 8
 
 
-        GetVarNo(p_Command, Nr, iBase)
+        GetVarNo(p_Command, Nr, iKeyWordLength)
 
         'read variable in file
         'Search variable
@@ -265,11 +265,11 @@ Partial Friend Class frmMain
 
 
         'read base variable
-        ReadVariableInRAM(iFileNr, Nr, p_Value, iVersion)
+        ReadVariableInRAM(iFileNr, Nr, p_Value, iVarType)
 
         'get variable
-        lNeg = InStr(p_Command, " ")
-        If lNeg = 0 Then
+        lPos = InStr(p_Command, " ")
+        If lPos = 0 Then
             FktWinAPI.SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
             Beep()
             MsgBox(Translation.Lang(518) & Chr(13) & p_Command & Chr(13) & Chr(13) & Translation.Lang(427))
@@ -278,27 +278,27 @@ Partial Friend Class frmMain
             GlobVariable.bGLObMasterFlag = False  'prevent macro from being saved 
             Exit Sub
         Else
-            p_P1 = Val(Mid(p_Command, lNeg))
+            V_Operand = Val(Mid(p_Command, lPos))
         End If
 
         ' This also catches operand text that Val reads as 0, such as a word or "0.0".
-        If p_P1 = 0 Then
+        If V_Operand = 0 Then
             FktWinAPI.SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
             Beep()
             MsgBox(Translation.Lang(519) & Chr(13) & p_Command & Chr(13) & Chr(13) & Translation.Lang(427))
             PlacePointerInMacroWindow(1, 1, 1, 1, False)
             ' Dividing a Double by zero gives Infinity, not an exception. Forcing the divisor to 1
             ' leaves the stored value unchanged while the abort flag stops the macro.
-            p_P1 = 1
+            V_Operand = 1
             bMOdAbortFlag = True    'abort macro
             GlobVariable.bGLObMasterFlag = False  'prevent macro from being saved
         End If
 
-        p_P2 = Val(p_Value)
+        V_Stored = Val(p_Value)
 
-        V_Sum = p_P2 / p_P1
+        V_Result = V_Stored / V_Operand
 
-        p_Value = Trim(Str(V_Sum))
+        p_Value = Trim(Str(V_Result))
 
 
         If GlobVariable.bGLObVarFileWrittenInRAM = False Then
@@ -309,10 +309,10 @@ Partial Friend Class frmMain
         End If
 
         'TestLog
-        FktLogging.LogWrite(2, iVersion + Nr + ": " + p_Value, True)
+        FktLogging.LogWrite(2, iVarType + Nr + ": " + p_Value, True)
 
         'Write variable in RAM
-        WriteVariableInRAM(p_Command, iFileNr, Nr, p_Value, iVersion)
+        WriteVariableInRAM(p_Command, iFileNr, Nr, p_Value, iVarType)
 
     End Sub
 
@@ -334,11 +334,11 @@ Partial Friend Class frmMain
 
         Dim sVarLine As String
         Dim iVarType As String = "string"
-        Dim iBase As Integer = 9
+        Dim iKeyWordLength As Integer = 9
 
         sVarLine = ""
         Dim Nr As String = ""
-        GetVarNo(p_Command, Nr, iBase)
+        GetVarNo(p_Command, Nr, iKeyWordLength)
 
         OpenGlobalVarFile(iFileNr, "input")  'global variable file
 
@@ -359,11 +359,11 @@ Partial Friend Class frmMain
 
         Dim sVarLine As String
         Dim iVarType As String = "varstring"
-        Dim iBase As Integer = 15
+        Dim iKeyWordLength As Integer = 15
 
         sVarLine = ""
         Dim Nr As String = ""
-        GetVarNo(p_Command, Nr, iBase)
+        GetVarNo(p_Command, Nr, iKeyWordLength)
 
         OpenGlobalVarFile(iFileNr, "input")  'global variable file
 
@@ -382,22 +382,22 @@ Partial Friend Class frmMain
 
         Dim sCommand As String
         Dim iVarType As String = "string"
-        Dim iBase As Integer = 14
+        Dim iKeyWordLength As Integer = 14
 
         ' p_Command must contain "{{". At position 1 the whole command is used; elsewhere
-        ' everything before it is dropped. With no "{{", lNeg is 0 and Mid raises an
+        ' everything before it is dropped. With no "{{", lPos is 0 and Mid raises an
         ' ArgumentException.
-        Dim lNeg As Integer = InStr(p_Command, "{{")
-        If lNeg = 1 Then
+        Dim lPos As Integer = InStr(p_Command, "{{")
+        If lPos = 1 Then
             'GetGlobString (gelesen von Datei)
             sCommand = p_Command
         Else
             'getglobstring({{..}})
-            sCommand = Mid(p_Command, lNeg)
+            sCommand = Mid(p_Command, lPos)
         End If
 
         Dim Nr As String = ""
-        GetVarNo(sCommand, Nr, iBase)
+        GetVarNo(sCommand, Nr, iKeyWordLength)
 
         OpenGlobalVarFile(iFileNr, "input")  'global variable file
 
@@ -417,20 +417,20 @@ Partial Friend Class frmMain
 
         Dim sCommand As String
         Dim iVarType As String = "varstring"
-        Dim iBase As Integer = 12
+        Dim iKeyWordLength As Integer = 12
 
         ' Same "{{" rule as in GetAskGlobString.
-        Dim lNeg As Integer = InStr(p_Command, "{{")
-        If lNeg = 1 Then
+        Dim lPos As Integer = InStr(p_Command, "{{")
+        If lPos = 1 Then
             'GetGlobVarString (gelesen von Datei)
             sCommand = p_Command
         Else
             'globvarstring({{..}})
-            sCommand = Mid(p_Command, lNeg)
+            sCommand = Mid(p_Command, lPos)
         End If
 
         Dim Nr As String = ""
-        GetVarNo(sCommand, Nr, iBase)
+        GetVarNo(sCommand, Nr, iKeyWordLength)
 
         OpenGlobalVarFile(iFileNr, "input")  'global variable file
 
@@ -517,19 +517,19 @@ Partial Friend Class frmMain
 
         Dim sCommand As String
         Dim iVarType As String = "var"
-        Dim iBase As Integer = 9
+        Dim iKeyWordLength As Integer = 9
 
-        Dim lNeg As Integer = InStr(p_Command, "{{")
-        If lNeg = 1 Then
+        Dim lPos As Integer = InStr(p_Command, "{{")
+        If lPos = 1 Then
             'GetGlobVar (gelesen von Datei)
             sCommand = p_Command
         Else
             'getglobvar({{..}})
-            sCommand = Mid(p_Command, lNeg)
+            sCommand = Mid(p_Command, lPos)
         End If
 
         Dim Nr As String = ""
-        GetVarNo(sCommand, Nr, iBase)
+        GetVarNo(sCommand, Nr, iKeyWordLength)
 
         OpenGlobalVarFile(iFileNr, "input")  'global variable file
 
@@ -551,11 +551,11 @@ Partial Friend Class frmMain
 
         Dim iVarType As String = "var"
         Dim sVarLine As String
-        Dim iBase As Integer = 12
+        Dim iKeyWordLength As Integer = 12
 
         sVarLine = ""
         Dim Nr As String = ""
-        GetVarNo(p_Command, Nr, iBase)
+        GetVarNo(p_Command, Nr, iKeyWordLength)
 
         OpenGlobalVarFile(iFileNr, "input")  'global variable file
 
@@ -595,27 +595,27 @@ Partial Friend Class frmMain
 
         'increase globale numerical variable
 
-        Dim p_P1 As Double
-        Dim p_P2 As Double
+        Dim V_Operand As Double
+        Dim V_Stored As Double
         Dim V_Sum As Double
-        Dim lNeg As Integer
+        Dim lPos As Integer
 
         Dim iFileNr As Integer
 
-        Dim iVersion As String = "var"
-        Dim iBase As Integer = 12
+        Dim iVarType As String = "var"
+        Dim iKeyWordLength As Integer = 12
 
         Dim Nr As String = ""
-        GetVarNo(p_Command, Nr, iBase)
+        GetVarNo(p_Command, Nr, iKeyWordLength)
         OpenGlobalVarFile(iFileNr, "input")  'global variable file
         If iFileNr = -1 Then Exit Sub
 
         'read base variable
-        ReadVariable(iFileNr, Nr, p_Value, iVersion)
+        ReadVariable(iFileNr, Nr, p_Value, iVarType)
 
         'get variable
-        lNeg = InStr(p_Command, " ")
-        If lNeg = 0 Then
+        lPos = InStr(p_Command, " ")
+        If lPos = 0 Then
             FktWinAPI.SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
             Beep()
             MsgBox(Translation.Lang(518) & Chr(13) & p_Command & Chr(13) & Chr(13) & Translation.Lang(427))
@@ -623,12 +623,12 @@ Partial Friend Class frmMain
             bMOdAbortFlag = True    'abort macro
             GlobVariable.bGLObMasterFlag = False  'prevent macro from being saved 
         Else
-            p_P1 = Val(Mid(p_Command, lNeg))
+            V_Operand = Val(Mid(p_Command, lPos))
         End If
 
-        p_P2 = Val(p_Value)
+        V_Stored = Val(p_Value)
 
-        V_Sum = p_P2 + p_P1
+        V_Sum = V_Stored + V_Operand
 
         p_Value = Trim(Str(V_Sum))
 
@@ -638,9 +638,9 @@ Partial Friend Class frmMain
         If iFileNr = -1 Then Exit Sub 'Error
 
         'TestLog
-        FktLogging.LogWrite(2, "Glob" + iVersion + Nr + ": " + p_Value, True)
+        FktLogging.LogWrite(2, "Glob" + iVarType + Nr + ": " + p_Value, True)
 
-        WriteVariable(p_Command, iFileNr, Nr, p_Value, iVersion)
+        WriteVariable(p_Command, iFileNr, Nr, p_Value, iVarType)
     End Sub
 
     ''' <summary>
@@ -650,27 +650,27 @@ Partial Friend Class frmMain
 
         'decrease globale numerical variable
 
-        Dim p_P1 As Double
-        Dim p_P2 As Double
-        Dim V_Sum As Double
-        Dim lNeg As Integer
+        Dim V_Operand As Double
+        Dim V_Stored As Double
+        Dim V_Result As Double
+        Dim lPos As Integer
 
         Dim iFileNr As Integer
 
-        Dim iVersion As String = "var"
-        Dim iBase As Integer = 12
+        Dim iVarType As String = "var"
+        Dim iKeyWordLength As Integer = 12
 
         Dim Nr As String = ""
-        GetVarNo(p_Command, Nr, iBase)
+        GetVarNo(p_Command, Nr, iKeyWordLength)
         OpenGlobalVarFile(iFileNr, "input")  'global variable file
         If iFileNr = -1 Then Exit Sub
 
         'read base variable
-        ReadVariable(iFileNr, Nr, p_Value, iVersion)
+        ReadVariable(iFileNr, Nr, p_Value, iVarType)
 
         'get variable
-        lNeg = InStr(p_Command, " ")
-        If lNeg = 0 Then
+        lPos = InStr(p_Command, " ")
+        If lPos = 0 Then
             FktWinAPI.SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
             Beep()
             MsgBox(Translation.Lang(518) & Chr(13) & p_Command & Chr(13) & Chr(13) & Translation.Lang(427))
@@ -678,14 +678,14 @@ Partial Friend Class frmMain
             bMOdAbortFlag = True    'abort macro
             GlobVariable.bGLObMasterFlag = False  'prevent macro from being saved 
         Else
-            p_P1 = Val(Mid(p_Command, lNeg))
+            V_Operand = Val(Mid(p_Command, lPos))
         End If
 
-        p_P2 = Val(p_Value)
+        V_Stored = Val(p_Value)
 
-        V_Sum = p_P2 - p_P1
+        V_Result = V_Stored - V_Operand
 
-        p_Value = Trim(Str(V_Sum))
+        p_Value = Trim(Str(V_Result))
 
         'Write variable
         'Open variable file
@@ -693,9 +693,9 @@ Partial Friend Class frmMain
         If iFileNr = -1 Then Exit Sub 'Error
 
         'TestLog
-        FktLogging.LogWrite(2, "Glob" + iVersion + Nr + ": " + p_Value, True)
+        FktLogging.LogWrite(2, "Glob" + iVarType + Nr + ": " + p_Value, True)
 
-        WriteVariable(p_Command, iFileNr, Nr, p_Value, iVersion)
+        WriteVariable(p_Command, iFileNr, Nr, p_Value, iVarType)
     End Sub
 
 
