@@ -14,16 +14,14 @@ Partial Friend Class frmMain
     Dim i As Integer
     Dim Line_Renamed1 As String
     Dim bflag1 As Boolean
-    Dim bflag2, bflag3 As Boolean
+    Dim bflag3 As Boolean
     Dim bflag4 As Boolean
     Dim bflag_string As Boolean
-    Dim iAnfangslaenge As Integer
     Dim x As Integer
     Dim ierror As Integer
     Dim row As Integer
     Dim bVersion5 As Boolean
     Dim cstr_temp As String
-    Dim svEOL As String
     Dim svCommandDummy As String
     Dim iLoop As Integer
     Dim iStringLength As Integer
@@ -34,7 +32,6 @@ Partial Friend Class frmMain
     EnterCriticalSection(CS)
     On Error GoTo 0
 
-    iAnfangslaenge = 0
     svCommandDummy = ""
 
     'EOL
@@ -43,16 +40,13 @@ Partial Friend Class frmMain
     ' line of the one-line-per-variable file.
     For iLoop = 1 To iStringLength
       cstr_temp = Mid(p_Command, iLoop, 1)
-      svEOL = vbCr
-      If cstr_temp = svEOL Then
+      If cstr_temp = vbCr Then
         cstr_temp = "{{CR}"
       End If
-      svEOL = vbLf
-      If cstr_temp = svEOL Then
+      If cstr_temp = vbLf Then
         cstr_temp = "{{LF}"
       End If
-      svEOL = vbTab
-      If cstr_temp = svEOL Then
+      If cstr_temp = vbTab Then
         cstr_temp = "{{Tab}"
       End If
       svCommandDummy = svCommandDummy & cstr_temp
@@ -67,7 +61,7 @@ Partial Friend Class frmMain
     If p_svValue = "" Then
       i = InStr(p_Command, " ")
       If i = 0 Then
-        bflag2 = SetForegroundWindow(hMOdWinHdlKeyRec)
+        SetForegroundWindow(hMOdWinHdlKeyRec)
         Beep()
         MsgBox(Translation.Lang(523) & " " & p_szVarName & p_VarNo & Translation.Lang(526) & p_Command & "." & vbCr & vbCr & Translation.Lang(427), MsgBoxStyle.OkOnly)
         PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -225,7 +219,7 @@ L0:
     On Error GoTo 0
     GoTo L5
 L2:
-    bflag2 = SetForegroundWindow(hMOdWinHdlKeyRec)
+    SetForegroundWindow(hMOdWinHdlKeyRec)
     Beep()
     MsgBox(Translation.Lang(527) & MODVarFileName & vbCr & Translation.Lang(528) & vbCr & Translation.Lang(529) & vbCr & vbCr & Translation.Lang(427))
     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -238,7 +232,7 @@ L2:
     On Error GoTo 0
     GoTo L5
 L3:
-    bflag2 = SetForegroundWindow(hMOdWinHdlKeyRec)
+    SetForegroundWindow(hMOdWinHdlKeyRec)
     Beep()
     MsgBox(Translation.Lang(527) & MODVarFileName & vbCr & Translation.Lang(695) & vbCr & vbCr & Translation.Lang(427))
     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -249,7 +243,7 @@ L3:
     On Error GoTo 0
     GoTo L5
 L4:
-    bflag2 = SetForegroundWindow(hMOdWinHdlKeyRec)
+    SetForegroundWindow(hMOdWinHdlKeyRec)
     Beep()
     MsgBox(Translation.Lang(527) & MODVarFileName & vbCr & Translation.Lang(966) & vbCr & vbCr & Translation.Lang(427))
     PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -275,7 +269,6 @@ L5:
   End Sub
 
   Sub WriteVariableInRAM(ByRef p_Command As String, ByRef p_FileNo As Integer, ByRef p_VarNo As String, ByRef p_svValue As Object, ByRef p_szVarName As String)
-    Dim bflag2 As Boolean
     Dim i As Integer
     Dim j As Integer
     Dim cstr_temp As String
@@ -304,11 +297,10 @@ L5:
 
     '|SETvariable var1=2                         (new)
     '|SETvariablevalue var1= 2
-    bflag2 = False
     If p_svValue = "" Then
       i = InStr(p_Command, " ")
       If i = 0 Then
-        bflag2 = SetForegroundWindow(hMOdWinHdlKeyRec)
+        SetForegroundWindow(hMOdWinHdlKeyRec)
         Beep()
         MsgBox(Translation.Lang(523) & " " & p_szVarName & p_VarNo & Translation.Lang(526) & p_Command & "." & vbCr & vbCr & Translation.Lang(427), MsgBoxStyle.OkOnly)
         PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -362,7 +354,6 @@ L5:
     Dim svValue As String
     Dim x As Integer
     Dim i As Integer
-    Dim bflag2 As Boolean
     Dim svFilenameValue As String
     Dim lCount As Integer
     Dim svFilenameBackup As String
@@ -429,7 +420,7 @@ L5:
       i = InStr(Line_Renamed1, "=")
       ' A line without "=" aborts the macro and deletes the variable file.
       If i = 0 Then
-        bflag2 = SetForegroundWindow(hMOdWinHdlKeyRec)
+        SetForegroundWindow(hMOdWinHdlKeyRec)
         Beep()
         MsgBox(Translation.Lang(527) & svFilenameValue & vbCr & Translation.Lang(528) & vbCr & Translation.Lang(529) & vbCr & vbCr & Translation.Lang(427))
         PlacePointerInMacroWindow(1, 1, 1, 1, False)
@@ -472,7 +463,6 @@ L5:
   Sub PutRAMVariablesToFile()
 
     Dim i As Integer
-    Dim bflag2 As Boolean
 
     Dim svFilename As String
     Dim x As Integer
@@ -533,7 +523,7 @@ L0:
     Exit Sub
 
 L1:
-    bflag2 = SetForegroundWindow(hMOdWinHdlKeyRec)
+    SetForegroundWindow(hMOdWinHdlKeyRec)
     Beep()
     PlacePointerInMacroWindow(1, 1, 1, 1, False)
 
