@@ -10,19 +10,19 @@ Partial Friend Class frmMain
   Inherits System.Windows.Forms.Form
   Implements Eval3.iEvalFunctions
 
-  Sub WriteVariable(ByRef p_Command As String, ByRef p_FileNo As Integer, ByRef p_VarNo As String, ByRef p_svValue As Object, ByRef p_szVarName As String)
+  Sub WriteVariable(ByRef p_Command As String, ByRef p_FileNo As Integer, ByRef p_VarNo As String, ByRef p_svValue As Object, ByRef p_szVarType As String)
     Dim i As Integer
-    Dim Line_Renamed1 As String
-    Dim bflag1 As Boolean
-    Dim bflag3 As Boolean
-    Dim bflag4 As Boolean
-    Dim bflag_string As Boolean
-    Dim x As Integer
+    Dim svLine As String
+    Dim bFirstLine As Boolean
+    Dim bFirstLineFilled As Boolean
+    Dim bVarFound As Boolean
+    Dim bLowerCaseNames As Boolean
+    Dim iTempFileNo As Integer
     Dim ierror As Integer
-    Dim row As Integer
+    Dim iRetry As Integer
     Dim bVersion5 As Boolean
     Dim cstr_temp As String
-    Dim svCommandDummy As String
+    Dim svCommandEscaped As String
     Dim iLoop As Integer
     Dim iStringLength As Integer
 
@@ -32,7 +32,7 @@ Partial Friend Class frmMain
     EnterCriticalSection(CS)
     On Error GoTo 0
 
-    svCommandDummy = ""
+    svCommandEscaped = ""
 
     'EOL
     iStringLength = Len(p_Command)
@@ -49,11 +49,11 @@ Partial Friend Class frmMain
       If cstr_temp = vbTab Then
         cstr_temp = "{{Tab}"
       End If
-      svCommandDummy = svCommandDummy & cstr_temp
+      svCommandEscaped = svCommandEscaped & cstr_temp
     Next iLoop
-    p_Command = svCommandDummy
+    p_Command = svCommandEscaped
 
-    bflag4 = False
+    bVarFound = False
 
     '|get value
     '|SETvariable var1=2                          (new)
@@ -63,14 +63,14 @@ Partial Friend Class frmMain
       If i = 0 Then
         SetForegroundWindow(hMOdWinHdlKeyRec)
         Beep()
-        MsgBox(Translation.Lang(523) & " " & p_szVarName & p_VarNo & Translation.Lang(526) & p_Command & "." & vbCr & vbCr & Translation.Lang(427), MsgBoxStyle.OkOnly)
+        MsgBox(Translation.Lang(523) & " " & p_szVarType & p_VarNo & Translation.Lang(526) & p_Command & "." & vbCr & vbCr & Translation.Lang(427), MsgBoxStyle.OkOnly)
         PlacePointerInMacroWindow(1, 1, 1, 1, False)
         bMOdAbortFlag = True
         bGLObMasterFlag = False
         p_svValue = "0"
       Else
         '|new
-        If p_szVarName = "var" Then
+        If p_szVarType = "var" Then
           ' For "var", Val reads the leading number and ignores the rest; Str adds a sign space,
           ' so Trim is needed. For example, " 12abc" becomes "12".
           p_svValue = VB.Trim(Str(Val(Mid(p_Command, i))))
@@ -81,81 +81,81 @@ Partial Friend Class frmMain
     Else
     End If
 
-    bflag1 = True
-    bflag_string = False
-    bflag3 = False
+    bFirstLine = True
+    bLowerCaseNames = False
+    bFirstLineFilled = False
 
     Dim szTempfilename As String
     ' New contents go to this side file first and replace the original only after the whole file
     ' has been written.
     szTempfilename = MODVarFileName & "4107Kra"
-    x = FreeFile
+    iTempFileNo = FreeFile
     ' A side file that cannot be opened ends at L4 like a failed rename, so L5 is still reached.
     On Error GoTo L4
-    FileOpen(x, szTempfilename, OpenMode.Output)
+    FileOpen(iTempFileNo, szTempfilename, OpenMode.Output)
 
     On Error GoTo L2
 
     Do While Not EOF(p_FileNo)
 
-      Line_Renamed1 = LineInput(p_FileNo)
+      svLine = LineInput(p_FileNo)
 
       '|first line?
-      If bflag1 Then
-        If Line_Renamed1 <> "" Then
-          bflag3 = True
+      If bFirstLine Then
+        If svLine <> "" Then
+          bFirstLineFilled = True
         End If
-        If Line_Renamed1 = "version=v5.4" Then
+        If svLine = "version=v5.4" Then
           bVersion5 = True
         End If
         ' Names are compared case-insensitively only when the first line is empty or is exactly
         ' "version=v5.4"; any other first line makes the match case-sensitive.
-        If (bflag3 = False) Or (bVersion5 = True) Then
-          bflag_string = True
+        If (bFirstLineFilled = False) Or (bVersion5 = True) Then
+          bLowerCaseNames = True
         End If
-        bflag1 = False
+        bFirstLine = False
       End If
 
-      i = InStr(Line_Renamed1, "=")
+      i = InStr(svLine, "=")
       ' A line without "=" (such as an empty first line) is a name of its own, as ReadVariable
       ' takes it, and is copied as it is.
-      If i = 0 Then i = Len(Line_Renamed1) + 1
-      cstr_temp = Mid(Line_Renamed1, 1, i - 1)
+      If i = 0 Then i = Len(svLine) + 1
+      cstr_temp = Mid(svLine, 1, i - 1)
 
-      If bflag_string Then
+      If bLowerCaseNames Then
         cstr_temp = LCase(cstr_temp)
         ' p_VarNo is ByRef, so lowercasing it here also changes the caller's value.
         p_VarNo = LCase(p_VarNo)
       End If
 
       '|new var value
-      If cstr_temp = p_szVarName & p_VarNo Then
-        Line_Renamed1 = p_szVarName & p_VarNo & "=" & p_svValue
-        bflag4 = True
+      If cstr_temp = p_szVarType & p_VarNo Then
+        svLine = p_szVarType & p_VarNo & "=" & p_svValue
+        bVarFound = True
       End If
 
-      PrintLine(x, Line_Renamed1)
+      PrintLine(iTempFileNo, svLine)
     Loop
     On Error GoTo 0
 
     '|add var With value
-    If bflag4 = False Then
-      ' bflag3 is still False when the file had no lines or an empty first line, so a version line
+    If bVarFound = False Then
+      ' bFirstLineFilled is still False when the file had no lines or an empty first line, so a version line
       ' is written before the new variable.
-      If bflag3 = False Then
-        PrintLine(x, "version=v5.4")
+      If bFirstLineFilled = False Then
+        PrintLine(iTempFileNo, "version=v5.4")
       End If
-      If bflag_string Then
-        Line_Renamed1 = p_szVarName & LCase(p_VarNo) & "=" & p_svValue
+      If bLowerCaseNames Then
+        svLine = p_szVarType & LCase(p_VarNo) & "=" & p_svValue
       Else
-        Line_Renamed1 = p_szVarName & p_VarNo & "=" & p_svValue
+        svLine = p_szVarType & p_VarNo & "=" & p_svValue
       End If
-      PrintLine(x, Line_Renamed1)
+      PrintLine(iTempFileNo, svLine)
     End If
 
     '| debug ***
     If bMOdDebugOn Then
-      If p_szVarName = "varstring" Then
+      If p_szVarType = "varstring" Then
         cstr_temp = "Write_Str: "
       Else
         cstr_temp = "Write_Var: "
@@ -164,11 +164,11 @@ Partial Friend Class frmMain
     End If
 
     '|Copy var-file
-    row = 0
+    iRetry = 0
     Do
       ' Both files must be closed before the original can be deleted and the temporary file
       ' renamed over it.
-      FileClose(p_FileNo, x)
+      FileClose(p_FileNo, iTempFileNo)
 
       Application.DoEvents()
       Application.DoEvents()
@@ -182,10 +182,10 @@ Partial Friend Class frmMain
         GoTo L0
       Else
         On Error GoTo 0
-        If row >= 200 Then
+        If iRetry >= 200 Then
           Exit Do
         Else
-          row = row + 1
+          iRetry = iRetry + 1
           MySleep(10, "")
         End If
       End If
@@ -197,7 +197,7 @@ Partial Friend Class frmMain
 L0:
     On Error GoTo 0
 
-    row = 0
+    iRetry = 0
     Do
       Application.DoEvents()
       On Error Resume Next
@@ -206,10 +206,10 @@ L0:
         On Error GoTo 0
         ' After 200 failed retries the original is already deleted and only the temporary file
         ' remains.
-        If row >= 200 Then
+        If iRetry >= 200 Then
           GoTo L4
         Else
-          row = row + 1
+          iRetry = iRetry + 1
           MySleep(10, "")
         End If
       Else
@@ -226,7 +226,7 @@ L2:
     bMOdAbortFlag = True
     bGLObMasterFlag = False
     p_svValue = "0"
-    FileClose(p_FileNo, x)
+    FileClose(p_FileNo, iTempFileNo)
     Kill(MODVarFileName)
     Kill(MODVarFileName & "4107Kra")
     On Error GoTo 0
@@ -239,7 +239,7 @@ L3:
     bMOdAbortFlag = True
     bGLObMasterFlag = False
     p_svValue = "0"
-    FileClose(p_FileNo, x)
+    FileClose(p_FileNo, iTempFileNo)
     On Error GoTo 0
     GoTo L5
 L4:
@@ -250,7 +250,7 @@ L4:
     bMOdAbortFlag = True
     bGLObMasterFlag = False
     p_svValue = "0"
-    FileClose(p_FileNo, x)
+    FileClose(p_FileNo, iTempFileNo)
     On Error GoTo 0
 
 L5:
@@ -268,15 +268,15 @@ L5:
     On Error GoTo 0
   End Sub
 
-  Sub WriteVariableInRAM(ByRef p_Command As String, ByRef p_FileNo As Integer, ByRef p_VarNo As String, ByRef p_svValue As Object, ByRef p_szVarName As String)
+  Sub WriteVariableInRAM(ByRef p_Command As String, ByRef p_FileNo As Integer, ByRef p_VarNo As String, ByRef p_svValue As Object, ByRef p_szVarType As String)
     Dim i As Integer
     Dim j As Integer
     Dim cstr_temp As String
-    Dim svCommandDummy As String
+    Dim svCommandEscaped As String
     Dim iLoop As Integer
     Dim iStringLength As Integer
 
-    svCommandDummy = ""
+    svCommandEscaped = ""
 
     'EOL
     iStringLength = Len(p_Command)
@@ -291,9 +291,9 @@ L5:
       If cstr_temp = vbTab Then
         cstr_temp = "{{Tab}"
       End If
-      svCommandDummy = svCommandDummy & cstr_temp
+      svCommandEscaped = svCommandEscaped & cstr_temp
     Next iLoop
-    p_Command = svCommandDummy
+    p_Command = svCommandEscaped
 
     '|SETvariable var1=2                         (new)
     '|SETvariablevalue var1= 2
@@ -302,14 +302,14 @@ L5:
       If i = 0 Then
         SetForegroundWindow(hMOdWinHdlKeyRec)
         Beep()
-        MsgBox(Translation.Lang(523) & " " & p_szVarName & p_VarNo & Translation.Lang(526) & p_Command & "." & vbCr & vbCr & Translation.Lang(427), MsgBoxStyle.OkOnly)
+        MsgBox(Translation.Lang(523) & " " & p_szVarType & p_VarNo & Translation.Lang(526) & p_Command & "." & vbCr & vbCr & Translation.Lang(427), MsgBoxStyle.OkOnly)
         PlacePointerInMacroWindow(1, 1, 1, 1, False)
         bMOdAbortFlag = True
         bGLObMasterFlag = False
         p_svValue = "0"
       Else
         '|new
-        If p_szVarName = "var" Then
+        If p_szVarType = "var" Then
           p_svValue = VB.Trim(Str(Val(Mid(p_Command, i))))
         Else
           p_svValue = Mid(p_Command, i + 1)
@@ -319,7 +319,7 @@ L5:
     End If
 
     'write var/varstring
-    j = ImaBinarySearchINT(arrGLObVarInRAMArray, LCase(p_szVarName) & LCase(p_VarNo), 2, lGLObVarInRAMArrayCount, 2)
+    j = ImaBinarySearchINT(arrGLObVarInRAMArray, LCase(p_szVarType) & LCase(p_VarNo), 2, lGLObVarInRAMArrayCount, 2)
 
     If (j <> 0) Then
       arrGLObVarInRAMArray(2, j) = p_svValue
@@ -328,7 +328,7 @@ L5:
       ReDim Preserve arrGLObVarInRAMArray(2, lGLObVarInRAMArrayCount)
 
       ' Row 1 holds the key and row 2 the value; columns run from 1 to lGLObVarInRAMArrayCount.
-      arrGLObVarInRAMArray(1, lGLObVarInRAMArrayCount) = LCase(p_szVarName & p_VarNo)
+      arrGLObVarInRAMArray(1, lGLObVarInRAMArrayCount) = LCase(p_szVarType & p_VarNo)
       arrGLObVarInRAMArray(2, lGLObVarInRAMArrayCount) = p_svValue
 
       ' The array is sorted again after each append so that the binary search above stays valid.
@@ -337,7 +337,7 @@ L5:
 
     '| debug ***
     If bMOdDebugOn Then
-      If p_szVarName = "varstring" Then
+      If p_szVarType = "varstring" Then
         cstr_temp = "Write_Str: "
       Else
         cstr_temp = "Write_Var: "
@@ -349,60 +349,60 @@ L5:
 
   Sub PutFileVariablesToRAM(ByRef p_FileNo As Integer)
 
-    Dim Line_Renamed1 As String
+    Dim svLine As String
     Dim svName As String
     Dim svValue As String
     Dim x As Integer
     Dim i As Integer
-    Dim svFilenameValue As String
-    Dim lCount As Integer
+    Dim svVarFilename As String
+    Dim lFileNo As Integer
     Dim svFilenameBackup As String
 
     'get filename without extension
-    svFilenameValue = ""
+    svVarFilename = ""
     For x = Len(svGLObFilename) To 1 Step -1
       If Mid(svGLObFilename, x, 1) = "." Then
         ' The prefix keeps the dot. For example, "macro.mac" becomes "macro.", then "macro.var"
         ' and "macro_backup.var".
-        svFilenameValue = Mid(svGLObFilename, 1, x)
+        svVarFilename = Mid(svGLObFilename, 1, x)
         Exit For
       End If
     Next x
 
     'backup filename
-    svFilenameBackup = VB.Left(svFilenameValue, Len(svFilenameValue) - 1) & "_backup.var"
+    svFilenameBackup = VB.Left(svVarFilename, Len(svVarFilename) - 1) & "_backup.var"
 
     'set filename with extension
-    svFilenameValue = svFilenameValue & "var"
+    svVarFilename = svVarFilename & "var"
 
     lGLObVarInRAMArrayCount = 0
     ReDim arrGLObVarInRAMArray(2, 1)
     Do While Not EOF(p_FileNo)
 
-      Line_Renamed1 = LineInput(p_FileNo)
+      svLine = LineInput(p_FileNo)
       '|first line must be "version..."
-      If (lGLObVarInRAMArrayCount = 0) And (InStr(UCase(Line_Renamed1), "VERSION") <> 1) Then
-        MsgBox(Translation.Lang(527) & svFilenameValue & vbCr & Translation.Lang(967) & vbCr & svFilenameBackup & vbCr & vbCr & Translation.Lang(427))
+      If (lGLObVarInRAMArrayCount = 0) And (InStr(UCase(svLine), "VERSION") <> 1) Then
+        MsgBox(Translation.Lang(527) & svVarFilename & vbCr & Translation.Lang(967) & vbCr & svFilenameBackup & vbCr & vbCr & Translation.Lang(427))
         FileClose(p_FileNo)
 
         ' Errors during recovery are ignored; the file is rebuilt with only a version line and the
         ' macro is aborted.
         On Error Resume Next
         'backup filename
-        FileCopy(svFilenameValue, svFilenameBackup)
+        FileCopy(svVarFilename, svFilenameBackup)
 
         Application.DoEvents()
 
-        Kill(svFilenameValue)
+        Kill(svVarFilename)
 
         Application.DoEvents()
 
-        lCount = FreeFile()
-        FileOpen(lCount, svFilenameValue, OpenMode.Output)
+        lFileNo = FreeFile()
+        FileOpen(lFileNo, svVarFilename, OpenMode.Output)
 
-        PrintLine(lCount, "version=v5.4")
+        PrintLine(lFileNo, "version=v5.4")
 
-        FileClose(lCount)
+        FileClose(lFileNo)
         On Error GoTo 0
 
         lGLObVarInRAMArrayCount = 1
@@ -417,25 +417,25 @@ L5:
       End If
 
       '|name
-      i = InStr(Line_Renamed1, "=")
+      i = InStr(svLine, "=")
       ' A line without "=" aborts the macro and deletes the variable file.
       If i = 0 Then
         SetForegroundWindow(hMOdWinHdlKeyRec)
         Beep()
-        MsgBox(Translation.Lang(527) & svFilenameValue & vbCr & Translation.Lang(528) & vbCr & Translation.Lang(529) & vbCr & vbCr & Translation.Lang(427))
+        MsgBox(Translation.Lang(527) & svVarFilename & vbCr & Translation.Lang(528) & vbCr & Translation.Lang(529) & vbCr & vbCr & Translation.Lang(427))
         PlacePointerInMacroWindow(1, 1, 1, 1, False)
         bMOdAbortFlag = True
         bGLObMasterFlag = False
         FileClose(p_FileNo)
         On Error Resume Next
-        Kill(svFilenameValue)
+        Kill(svVarFilename)
         On Error GoTo 0
         Exit Sub
       End If
 
-      svName = Mid(Line_Renamed1, 1, i - 1)
+      svName = Mid(svLine, 1, i - 1)
       '|value
-      svValue = Mid(Line_Renamed1, i + 1)
+      svValue = Mid(svLine, i + 1)
 
       lGLObVarInRAMArrayCount = lGLObVarInRAMArrayCount + 1
       ReDim Preserve arrGLObVarInRAMArray(2, lGLObVarInRAMArrayCount)
@@ -467,7 +467,7 @@ L5:
     Dim svFilename As String
     Dim x As Integer
     Dim ierror As Integer
-    Dim iRow As Integer
+    Dim iRetry As Integer
 
     svFilename = ""
 
@@ -490,7 +490,7 @@ L5:
     '|Open file
     x = FreeFile()
 
-    iRow = 0
+    iRetry = 0
     Do
       On Error Resume Next
       ' Output mode truncates the file; up to 5 failed opens are retried before the error message
@@ -498,8 +498,8 @@ L5:
       FileOpen(x, svFilename, OpenMode.Output)
       ierror = Err.Number
       If ierror <> 0 Then
-        iRow = iRow + 1
-        If iRow <= 5 Then
+        iRetry = iRetry + 1
+        If iRetry <= 5 Then
           Sleep(300)
         Else
           Exit Do
