@@ -27,7 +27,6 @@ Partial Friend Class frmMain
 		
 		' Multiplies a stored numbered variable by the number after the first space in the command
 		' and writes the result back.
-		Dim x As Boolean
 		Dim v As Integer
 		Dim nOperand As Double
 		Dim p_Operator As String
@@ -49,7 +48,7 @@ Partial Friend Class frmMain
 		Dim r As Integer
 		r = InStr(p_Command, " ")
 		If r = 0 Then
-			x = SetForegroundWindow(hMOdWinHdlKeyRec)
+			SetForegroundWindow(hMOdWinHdlKeyRec)
 			Beep()
 			ReDim Preserve Lang(1)
 			Lang(0) = Translation.Lang(518)
@@ -88,7 +87,6 @@ Partial Friend Class frmMain
 	Public Sub DivGlobVar(ByRef p_Command As String, ByRef p_Value As Object)
 		
 		' Works like MultGlobVar but divides. A zero operand is reported and aborts the macro.
-		Dim x As Boolean
 		Dim v As Integer
 		Dim nOperand As Double
 		Dim p_Operator As String
@@ -109,7 +107,7 @@ Partial Friend Class frmMain
 		Dim r As Integer
 		r = InStr(p_Command, " ")
 		If r = 0 Then
-			x = SetForegroundWindow(hMOdWinHdlKeyRec)
+			SetForegroundWindow(hMOdWinHdlKeyRec)
 			Beep()
 			' keine Zahl als Operator angegeben
 			ReDim Preserve Lang(1)
@@ -128,7 +126,7 @@ Partial Friend Class frmMain
 		
 		' check for zero, to catch division by zero.
 		If nOperand = 0 Then
-			x = SetForegroundWindow(hMOdWinHdlKeyRec)
+			SetForegroundWindow(hMOdWinHdlKeyRec)
 			Beep()
 			ReDim Preserve Lang(1)
 			Lang(0) = Translation.Lang(519)
@@ -212,11 +210,7 @@ Partial Friend Class frmMain
 		Dim i As Integer
 		Dim Lang(0) As String
 		Dim filepath As String
-		Dim RetVal As Integer
-		Dim sVarName As String
-		Dim nFileHandle As Short
 		Dim lRetry As Integer
-		Dim x As Boolean
 		
 		filepath = ""
 		
@@ -308,8 +302,7 @@ Ca2:
         Exit Sub
 
 Ca1:
-		' UPGRADE_WARNING: Objekt x kann (durch ByRef) eine neue Standardeigenschaft zurückgeben. Klicken Sie hier für weitere Informationen: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6BA9B8D2-2A32-4B6E-8D36-44949974A5B4"'
-		x = SetForegroundWindow(hMOdWinHdlKeyRec)
+		SetForegroundWindow(hMOdWinHdlKeyRec)
 		Beep()
 		PlacePointerInMacroWindow(1, 1, 1, 1, False)
 		ReDim Preserve Lang(1)
@@ -333,10 +326,8 @@ Ca1:
         Dim line, var As String
         Dim v As Integer
         Dim Lang(0) As String
-        Dim x As Integer
 
         Dim sKey, sName, sValue As String
-        Dim lBuf As System.Int64
 
         var = ""
         While Not EOF(p_FileNo)
@@ -366,7 +357,7 @@ Ca1:
             v = InStr(var, "=")
             If v = 0 Then
                 ' unzulaessiges Zeichen
-                x = SetForegroundWindow(hMOdWinHdlKeyRec)
+                SetForegroundWindow(hMOdWinHdlKeyRec)
                 Beep()
                 PlacePointerInMacroWindow(1, 1, 1, 1, False)
                 ReDim Preserve Lang(9)
