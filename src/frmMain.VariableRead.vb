@@ -29,32 +29,32 @@ Partial Friend Class frmMain
 		' and writes the result back.
 		Dim v As Integer
 		Dim nOperand As Double
-		Dim p_Operator As String
-		Dim Lang(0) As String
+		Dim sVarType As String
+		Dim sMsg(0) As String
 		Dim p_nvKeyWordLength As Integer
 		Dim p_svVarNo As String
         Dim i As Double
         ' This is the length of the command keyword; the variable number starts right after it.
         p_nvKeyWordLength = 12
 		
-		p_Operator = "var"
+		sVarType = "var"
 		p_svVarNo = ""
 		GetVarNo(p_Command, p_svVarNo, p_nvKeyWordLength)
 		OpenGlobalVarFile(v, "input")
 		If v = - 1 Then Exit Sub
 		
-        ReadVariable(v, p_svVarNo, p_Value, p_Operator)
+        ReadVariable(v, p_svVarNo, p_Value, sVarType)
 		
 		Dim r As Integer
 		r = InStr(p_Command, " ")
 		If r = 0 Then
 			SetForegroundWindow(hMOdWinHdlKeyRec)
 			Beep()
-			ReDim Preserve Lang(1)
-			Lang(0) = Translation.Lang(518)
-			Lang(1) = vbCr & p_Command
-			Lang(1) = Lang(1) & vbCr & vbCr & Translation.Lang(427)
-            MsgBox(Lang(0) & Lang(1))
+			ReDim Preserve sMsg(1)
+			sMsg(0) = Translation.Lang(518)
+			sMsg(1) = vbCr & p_Command
+			sMsg(1) = sMsg(1) & vbCr & vbCr & Translation.Lang(427)
+            MsgBox(sMsg(0) & sMsg(1))
 
             PlacePointerInMacroWindow(1, 1, 1, 1, False)
 			bMOdAbortFlag = True
@@ -79,8 +79,8 @@ Partial Friend Class frmMain
         OpenGlobalVarFile(v, "input")
 		If v = - 1 Then Exit Sub
 		
-        Call LogWrite(2, "Glob" & p_Operator & p_svVarNo & ": " & p_Value, True)
-        WriteVariable(p_Command, v, p_svVarNo, p_Value, p_Operator)
+        Call LogWrite(2, "Glob" & sVarType & p_svVarNo & ": " & p_Value, True)
+        WriteVariable(p_Command, v, p_svVarNo, p_Value, sVarType)
 		
 	End Sub
 	
@@ -89,20 +89,20 @@ Partial Friend Class frmMain
 		' Works like MultGlobVar but divides. A zero operand is reported and aborts the macro.
 		Dim v As Integer
 		Dim nOperand As Double
-		Dim p_Operator As String
-		Dim Lang(0) As String
+		Dim sVarType As String
+		Dim sMsg(0) As String
 		Dim p_nvKeyWordLength As Integer
 		Dim p_svVarNo As String
         Dim i As Double
         p_nvKeyWordLength = 12
 		
-		p_Operator = "var"
+		sVarType = "var"
 		p_svVarNo = ""
 		GetVarNo(p_Command, p_svVarNo, p_nvKeyWordLength)
 		OpenGlobalVarFile(v, "input")
 		If v = - 1 Then Exit Sub
 		
-        ReadVariable(v, p_svVarNo, p_Value, p_Operator)
+        ReadVariable(v, p_svVarNo, p_Value, sVarType)
 		
 		Dim r As Integer
 		r = InStr(p_Command, " ")
@@ -110,11 +110,11 @@ Partial Friend Class frmMain
 			SetForegroundWindow(hMOdWinHdlKeyRec)
 			Beep()
 			' keine Zahl als Operator angegeben
-			ReDim Preserve Lang(1)
-			Lang(0) = Translation.Lang(518)
-			Lang(1) = vbCr & p_Command
-			Lang(1) = Lang(1) & vbCr & vbCr & Translation.Lang(427)
-            MsgBox(Lang(0) & Lang(1))
+			ReDim Preserve sMsg(1)
+			sMsg(0) = Translation.Lang(518)
+			sMsg(1) = vbCr & p_Command
+			sMsg(1) = sMsg(1) & vbCr & vbCr & Translation.Lang(427)
+            MsgBox(sMsg(0) & sMsg(1))
 
             PlacePointerInMacroWindow(1, 1, 1, 1, False)
 			bMOdAbortFlag = True
@@ -128,11 +128,11 @@ Partial Friend Class frmMain
 		If nOperand = 0 Then
 			SetForegroundWindow(hMOdWinHdlKeyRec)
 			Beep()
-			ReDim Preserve Lang(1)
-			Lang(0) = Translation.Lang(519)
-			Lang(1) = vbCr & p_Command
-			Lang(1) = Lang(1) & vbCr & vbCr & Translation.Lang(427)
-            MsgBox(Lang(0) & Lang(1))
+			ReDim Preserve sMsg(1)
+			sMsg(0) = Translation.Lang(519)
+			sMsg(1) = vbCr & p_Command
+			sMsg(1) = sMsg(1) & vbCr & vbCr & Translation.Lang(427)
+            MsgBox(sMsg(0) & sMsg(1))
 
             PlacePointerInMacroWindow(1, 1, 1, 1, False)
 			' Dividing a Double by zero gives Infinity or NaN rather than an error, so 1 is used
@@ -150,8 +150,8 @@ Partial Friend Class frmMain
         OpenGlobalVarFile(v, "input")
 		If v = - 1 Then Exit Sub
 		
-        Call LogWrite(2, "Glob" & p_Operator & p_svVarNo & ": " & p_Value, True)
-        WriteVariable(p_Command, v, p_svVarNo, p_Value, p_Operator)
+        Call LogWrite(2, "Glob" & sVarType & p_svVarNo & ": " & p_Value, True)
+        WriteVariable(p_Command, v, p_svVarNo, p_Value, sVarType)
 		
 	End Sub
 	
@@ -208,7 +208,7 @@ Partial Friend Class frmMain
 		' Opens the .var file beside the macro, creating it if needed. p_svFileHandle receives the
 		' handle, or -1 on failure.
 		Dim i As Integer
-		Dim Lang(0) As String
+		Dim sMsg(0) As String
 		Dim filepath As String
 		Dim lRetry As Integer
 		
@@ -305,10 +305,10 @@ Ca1:
 		SetForegroundWindow(hMOdWinHdlKeyRec)
 		Beep()
 		PlacePointerInMacroWindow(1, 1, 1, 1, False)
-		ReDim Preserve Lang(1)
-		Lang(0) = MODVarFileName & vbCrLf & Translation.Lang(880)
-		Lang(1) = vbCr & vbCr & Translation.Lang(427)
-		MsgBox(Lang(0) & Lang(1))
+		ReDim Preserve sMsg(1)
+		sMsg(0) = MODVarFileName & vbCrLf & Translation.Lang(880)
+		sMsg(1) = vbCr & vbCr & Translation.Lang(427)
+		MsgBox(sMsg(0) & sMsg(1))
 
         PlacePointerInMacroWindow(1, 1, 1, 1, False)
 		bMOdAbortFlag = True
@@ -318,14 +318,14 @@ Ca1:
 	End Sub
 	
 	' --------------------------------------------------------------------------------
-    Public Sub ReadVariable(ByRef p_FileNo As Integer, ByRef p_VarNo As String, ByRef p_svValue As Object, ByRef p_szVarName As String)
+    Public Sub ReadVariable(ByRef p_FileNo As Integer, ByRef p_VarNo As String, ByRef p_svValue As Object, ByRef p_szVarType As String)
 
         ' Looks up the named variable line, closes the file and returns the text after the first
         ' "=".
         Dim sVarname As String
         Dim line, var As String
         Dim v As Integer
-        Dim Lang(0) As String
+        Dim sMsg(0) As String
 
         Dim sKey, sName, sValue As String
 
@@ -343,7 +343,7 @@ Ca1:
             End If
             ' The name part keeps its "=", so "var3" matches "VAR3=12" but not "VAR31=12".
             ' Matching ignores case, and the first matching line wins.
-            If InStr(UCase(sVarname), UCase(p_szVarName) & UCase(p_VarNo) & "=") = 1 Then
+            If InStr(UCase(sVarname), UCase(p_szVarType) & UCase(p_VarNo) & "=") = 1 Then
                 var = line
                 Exit While
             End If
@@ -360,10 +360,10 @@ Ca1:
                 SetForegroundWindow(hMOdWinHdlKeyRec)
                 Beep()
                 PlacePointerInMacroWindow(1, 1, 1, 1, False)
-                ReDim Preserve Lang(9)
-                Lang(0) = Translation.Lang(523) & " " & p_szVarName & p_VarNo & Translation.Lang(524) & MODVarFileName & vbCrLf & Translation.Lang(525)
-                Lang(1) = vbCr & vbCr & Translation.Lang(427)
-                MsgBox(Lang(0) & Lang(1))
+                ReDim Preserve sMsg(9)
+                sMsg(0) = Translation.Lang(523) & " " & p_szVarType & p_VarNo & Translation.Lang(524) & MODVarFileName & vbCrLf & Translation.Lang(525)
+                sMsg(1) = vbCr & vbCr & Translation.Lang(427)
+                MsgBox(sMsg(0) & sMsg(1))
 
                 PlacePointerInMacroWindow(1, 1, 1, 1, False)
                 p_svValue = "0"
@@ -374,7 +374,7 @@ Ca1:
             End If
         End If
         If bMOdDebugOn Then
-            If p_szVarName = "varstring" Then
+            If p_szVarType = "varstring" Then
                 sName = "Read-Str: "
             Else
                 sName = "Read-Var: "
@@ -398,21 +398,21 @@ Ca1:
 
     End Sub
 
-    Public Sub ReadVariableInRAM(ByRef p_FileNo As Integer, ByRef p_VarNo As String, ByRef p_svValue As Object, ByRef p_szVarName As String)
+    Public Sub ReadVariableInRAM(ByRef p_FileNo As Integer, ByRef p_VarNo As String, ByRef p_svValue As Object, ByRef p_szVarType As String)
 
         Dim nRow As Integer
         Dim sName As String
 
         ' The key is the name plus the number in lower case, for example "var3". Row 0 means not
         ' found, so the value falls back to "0".
-        nRow = GlobFunktionen.ImaBinarySearchINT(arrGLObVarInRAMArray, LCase(p_szVarName) & LCase(p_VarNo), 2, lGLObVarInRAMArrayCount, 2)
+        nRow = GlobFunktionen.ImaBinarySearchINT(arrGLObVarInRAMArray, LCase(p_szVarType) & LCase(p_VarNo), 2, lGLObVarInRAMArrayCount, 2)
         If nRow <> 0 Then
             p_svValue = arrGLObVarInRAMArray(2, nRow)
         Else
             p_svValue = "0"
         End If
         If bMOdDebugOn Then
-            If p_szVarName = "varstring" Then
+            If p_szVarType = "varstring" Then
                 sName = "Read-Str: "
             Else
                 sName = "Read-Var: "
