@@ -184,36 +184,36 @@ PROC_ERR:
         ' was successful or not.
         Dim f_ReturnValue As Boolean
         Dim f_VarString1 As String
-        Dim f_VarString2 As String
-        Dim f_VarString3 As String
-        Dim f_VarString4 As String
-        Dim f_VarString5 As String
-        Dim f_VarString6 As String
-        Dim f_VarString7 As String
-        Dim f_VarString8 As String
-        Dim f_VarString9 As String
-        Dim f_VarString11 As String
+        Dim f_Description As String
+        Dim f_DelayDay As String
+        Dim f_DelayHour As String
+        Dim f_DelayMin As String
+        Dim f_SwitchWindowFlag As String
+        Dim f_Delay As String
+        Dim f_StartAppOrWindow As String
+        Dim f_StartCheckState As String
+        Dim f_LoopCount As String
         Dim f_No As Short
         Dim f_ErrMsg As String
         Dim f_MsgButtonPressed As Microsoft.VisualBasic.MsgBoxResult
         Dim f_bForeground As Boolean
-        Dim f_DummyString As String
+        Dim f_MacroCode As String
         Dim f_RunOnlyCode As String
         Dim f_ReadMeFirstCode As Integer
         Dim f_ReadMeFirstCommand As String
 
-        f_DummyString = ""
+        f_MacroCode = ""
         f_RunOnlyCode = ""
         f_VarString1 = ""
-        f_VarString2 = ""
-        f_VarString3 = ""
-        f_VarString4 = ""
-        f_VarString5 = ""
-        f_VarString6 = ""
-        f_VarString7 = ""
-        f_VarString8 = ""
-        f_VarString9 = ""
-        f_VarString11 = ""
+        f_Description = ""
+        f_DelayDay = ""
+        f_DelayHour = ""
+        f_DelayMin = ""
+        f_SwitchWindowFlag = ""
+        f_Delay = ""
+        f_StartAppOrWindow = ""
+        f_StartCheckState = ""
+        f_LoopCount = ""
 
         ' Issue warning when new file is being loaded while the current file is dirty
         If p_bHotkeyOrTemporaryFile And bGLObDirty Then
@@ -249,16 +249,16 @@ PROC_ERR:
         FileOpen(f_No, p_Filename, OpenMode.Input)
 
         ' The read order must match the WriteLine field order in StoreFile.
-        Input(f_No, f_DummyString) ' Code
-        Input(f_No, f_VarString8) ' Start app/switch window
-        Input(f_No, f_VarString2) ' Description
-        Input(f_No, f_VarString7) ' Delay
-        Input(f_No, f_VarString3) ' DelayDay
-        Input(f_No, f_VarString4) ' DelayHour
-        Input(f_No, f_VarString5) ' DelayMin
-        Input(f_No, f_VarString6) ' Switch window flag
-        Input(f_No, f_VarString9) ' Checkbox start app
-        Input(f_No, f_VarString11) ' Loop counter
+        Input(f_No, f_MacroCode) ' Code
+        Input(f_No, f_StartAppOrWindow) ' Start app/switch window
+        Input(f_No, f_Description) ' Description
+        Input(f_No, f_Delay) ' Delay
+        Input(f_No, f_DelayDay) ' DelayDay
+        Input(f_No, f_DelayHour) ' DelayHour
+        Input(f_No, f_DelayMin) ' DelayMin
+        Input(f_No, f_SwitchWindowFlag) ' Switch window flag
+        Input(f_No, f_StartCheckState) ' Checkbox start app
+        Input(f_No, f_LoopCount) ' Loop counter
 
         ' Protected files carry four more fields after the loop counter. The first three all go
         ' into f_VarString1, so only the lock status is kept.
@@ -277,7 +277,7 @@ PROC_ERR:
             ' The lock status must equal the hex text of the CRC32 of the macro code as read. For
             ' example, a CRC of &H0000ABCD must be stored as "ABCD", since Hex drops leading
             ' zeros. A mismatch rejects the file before any editor field changes.
-            f_ReadMeFirstCode = CRC32(f_DummyString) ' Forces to use DWORD
+            f_ReadMeFirstCode = CRC32(f_MacroCode) ' Forces to use DWORD
             If f_RunOnlyCode <> VB.Hex(f_ReadMeFirstCode) Then
                 ' (at least) one macro file has been changed or is corrupted
                 f_ErrMsg = Lang(585)
@@ -290,30 +290,30 @@ PROC_ERR:
         ' stays one break. The paired patterns come before the single-character ones, so this
         ' order decides how many breaks remain. For example "a" CR LF "b" LF "c" becomes "a" LF
         ' "b" LF "c".
-        ReplaceText(f_DummyString, vbCrLf, "#Tmp15mark7o#", True)
-        ReplaceText(f_DummyString, vbCr & vbCrLf, "#Tmp15mark7o#", True)
-        ReplaceText(f_DummyString, vbCr & vbCr, "#Tmp15mark7o#", True)
-        ReplaceText(f_DummyString, vbLf & vbLf, "#Tmp15mark7o#", True)
-        ReplaceText(f_DummyString, vbCr & vbCrLf, "#Tmp15mark7o#", True)
-        ReplaceText(f_DummyString, vbCrLf & vbLf, "#Tmp15mark7o#", True)
-        ReplaceText(f_DummyString, vbLf, "#Tmp15mark7o#", True)
-        ReplaceText(f_DummyString, vbCr, "#Tmp15mark7o#", True)
-        ReplaceText(f_DummyString, "#Tmp15mark7o#", vbLf, True)
+        ReplaceText(f_MacroCode, vbCrLf, "#Tmp15mark7o#", True)
+        ReplaceText(f_MacroCode, vbCr & vbCrLf, "#Tmp15mark7o#", True)
+        ReplaceText(f_MacroCode, vbCr & vbCr, "#Tmp15mark7o#", True)
+        ReplaceText(f_MacroCode, vbLf & vbLf, "#Tmp15mark7o#", True)
+        ReplaceText(f_MacroCode, vbCr & vbCrLf, "#Tmp15mark7o#", True)
+        ReplaceText(f_MacroCode, vbCrLf & vbLf, "#Tmp15mark7o#", True)
+        ReplaceText(f_MacroCode, vbLf, "#Tmp15mark7o#", True)
+        ReplaceText(f_MacroCode, vbCr, "#Tmp15mark7o#", True)
+        ReplaceText(f_MacroCode, "#Tmp15mark7o#", vbLf, True)
 
         ' The delay must be a non-empty number. Otherwise the file is reported as invalid and the
         ' editor fields are left as they were.
-        If f_VarString7 = "" Then GoTo Invalid
-        If Not IsNumeric(f_VarString7) Then GoTo Invalid
+        If f_Delay = "" Then GoTo Invalid
+        If Not IsNumeric(f_Delay) Then GoTo Invalid
 
         ' From here on, errors are no longer caught and go to the caller.
         On Error GoTo 0
 
-        If f_VarString9 = "#TRUE#" Or f_VarString9 = "1" Then
-            f_VarString9 = "1"
+        If f_StartCheckState = "#TRUE#" Or f_StartCheckState = "1" Then
+            f_StartCheckState = "1"
         Else
-            f_VarString9 = "0"
+            f_StartCheckState = "0"
         End If
-        If CBool(f_VarString9) = True Then
+        If CBool(f_StartCheckState) = True Then
             chkStart.CheckState = System.Windows.Forms.CheckState.Checked
         Else
             chkStart.CheckState = System.Windows.Forms.CheckState.Unchecked
@@ -324,37 +324,37 @@ PROC_ERR:
 
         ' If there is a quotation mark ( " ) in the description or sc,
         ' then replace it by its internal representation.
-        ReplaceText(f_VarString8, svGLObQuotationMark, """", True)
+        ReplaceText(f_StartAppOrWindow, svGLObQuotationMark, """", True)
 
         ' The switch window flag was written from optSwitchWindow.Checked, a Boolean, so it reads
         ' back as #TRUE# or #FALSE#.
-        If f_VarString6 = "#TRUE#" Then
+        If f_SwitchWindowFlag = "#TRUE#" Then
             txtStartApp.Text = ""
-            txtSwitchWindow.Text = f_VarString8
+            txtSwitchWindow.Text = f_StartAppOrWindow
             optSwitchWindow.Checked = True
         Else
-            txtStartApp.Text = f_VarString8
+            txtStartApp.Text = f_StartAppOrWindow
             txtSwitchWindow.Text = ""
             optStartApp.Checked = True
         End If
 
-        ReplaceText(f_VarString2, svGLObQuotationMark, """", True)
-        txtDescription.Text = f_VarString2
+        ReplaceText(f_Description, svGLObQuotationMark, """", True)
+        txtDescription.Text = f_Description
 
-        txtGenDelay.Text = f_VarString7
-        If f_VarString6 = "#TRUE#" Then
+        txtGenDelay.Text = f_Delay
+        If f_SwitchWindowFlag = "#TRUE#" Then
             optSwitchWindow.Checked = True
         Else
             optSwitchWindow.Checked = False
         End If
 
-        txtLoop.Text = f_VarString11
-        txtMacroCode.Text = f_DummyString
+        txtLoop.Text = f_LoopCount
+        txtMacroCode.Text = f_MacroCode
         txtMacroCode.ClearUndo()
-        MOdText = f_DummyString
-        txtStartDay.Text = f_VarString3
-        txtStartHour.Text = f_VarString4
-        txtStartMin.Text = f_VarString5
+        MOdText = f_MacroCode
+        txtStartDay.Text = f_DelayDay
+        txtStartHour.Text = f_DelayHour
+        txtStartMin.Text = f_DelayMin
 
         ' Update status of counter and line field
         SetStatusTextInfo(Lang(509))
@@ -418,13 +418,13 @@ Invalid:
         ' This function is called whenever the application has to set into
         ' a var_string type variable. 
         Dim f_VarNo As Integer
-        Dim f_VarNoMaxLenght As Integer = 5
-        Dim f_Command As String
+        Dim f_KeyWordLength As Integer = 5
+        Dim f_Value As String
         Dim f_VarType As String = "string"
 
-        f_Command = ""
+        f_Value = ""
         Dim f_VarName As String = ""
-        GetVarNo(p_Command, f_VarName, f_VarNoMaxLenght)
+        GetVarNo(p_Command, f_VarName, f_KeyWordLength)
         ' The same one-time load from file into RAM is done before writing.
         If Not bGLObVarFileWrittenInRAM Then
             Me.OpenVarFile(f_VarNo, "input")
@@ -433,7 +433,7 @@ Invalid:
             PutFileVariablesToRAM(f_VarNo)
             If bMOdAbortFlag Then Exit Sub
         End If
-        Me.WriteVariableInRAM(p_Command, f_VarNo, f_VarName, f_Command, f_VarType)
+        Me.WriteVariableInRAM(p_Command, f_VarNo, f_VarName, f_Value, f_VarType)
     End Sub
 
     Public Sub SetVarString(ByRef p_Command As String, ByRef p_Value As Object) Implements Eval3.iEvalFunctions.SetVarString
@@ -441,19 +441,19 @@ Invalid:
         ' a varstring variable. 
         Dim f_VarNo As Integer
         Dim f_VarName As String = ""
-        Dim f_VarNoMaxLenght As Integer = 11
-        Dim f_Command As String
+        Dim f_KeyWordLength As Integer = 11
+        Dim f_Value As String
         Dim f_VarType As String = "varstring"
 
-        f_Command = ""
-        GetVarNo(p_Command, f_VarName, f_VarNoMaxLenght)
+        f_Value = ""
+        GetVarNo(p_Command, f_VarName, f_KeyWordLength)
         If Not bGLObVarFileWrittenInRAM Then
             Me.OpenVarFile(f_VarNo, "input")
             If f_VarNo = -1 Then Exit Sub ' At least one var file could not be found
             PutFileVariablesToRAM(f_VarNo)
             If bMOdAbortFlag Then Exit Sub
         End If
-        Me.WriteVariableInRAM(p_Command, f_VarNo, f_VarName, f_Command, f_VarType)
+        Me.WriteVariableInRAM(p_Command, f_VarNo, f_VarName, f_Value, f_VarType)
     End Sub
 
     Public Sub GetAskString(ByRef p_Command As String, ByRef p_Value As Object) Implements Eval3.iEvalFunctions.GetAskString
@@ -464,7 +464,7 @@ Invalid:
         ' copying the data in an out again. If you write VB6 style code then
         ' this won't harm.
         Dim f_VarNo As Integer
-        Dim f_VarNoMaxLenght As Integer = 10
+        Dim f_KeyWordLength As Integer = 10
         Dim f_VarType As String = "string"
         Dim f_VarName As String = ""
 
@@ -480,7 +480,7 @@ Invalid:
         Else
             f_Input = p_Command
         End If
-        GetVarNo(f_Input, f_VarName, f_VarNoMaxLenght)
+        GetVarNo(f_Input, f_VarName, f_KeyWordLength)
 
         ' Stored variables are loaded from the var file into RAM only once. Later calls work on
         ' the RAM copy.
@@ -499,7 +499,7 @@ Invalid:
         ' This function is called whenever the application has to read from
         ' a varstring variable. 
         Dim f_VarNo As Integer = 0
-        Dim f_VarNoMaxLenght As Integer
+        Dim f_KeyWordLength As Integer
         Dim f_VarType As String
         Dim f_VarName As String = ""
 
@@ -507,7 +507,7 @@ Invalid:
         Dim f_Input As String
         Dim f_crpo As Integer
 
-        f_VarNoMaxLenght = 8
+        f_KeyWordLength = 8
         f_VarType = "varstring"
 
         ' Analyze incoming string here
@@ -519,7 +519,7 @@ Invalid:
         End If
 
         ' Varname in {{var_NNNNN}
-        GetVarNo(f_Input, f_VarName, f_VarNoMaxLenght)
+        GetVarNo(f_Input, f_VarName, f_KeyWordLength)
 
         If Not bGLObVarFileWrittenInRAM Then ' When bGLObVarFileWrittenInRAM = True then var_file have been written from RAM
             Me.OpenVarFile(f_VarNo, "input")
@@ -583,7 +583,7 @@ Invalid:
         ' the function must supply the value of the variable.
         Dim f_VarNo As Integer
         Dim f_VarName As String = ""
-        Dim f_VarNoMaxLenght As Integer = 5
+        Dim f_KeyWordLength As Integer = 5
         Dim f_VarType As String = "var"
 
         ' Here all detailed interpretation follows now
@@ -597,7 +597,7 @@ Invalid:
         Else
             f_Input = p_Command
         End If
-        GetVarNo(f_Input, f_VarName, f_VarNoMaxLenght)
+        GetVarNo(f_Input, f_VarName, f_KeyWordLength)
 
         If Not bGLObVarFileWrittenInRAM Then ' When bGLObVarFileWrittenInRAM = True then var_file have been written from RAM
             Me.OpenVarFile(f_VarNo, "input")
@@ -613,20 +613,20 @@ Invalid:
         ' a var variable. 
         Dim f_VarNo As Integer
         Dim f_VarName As String = ""
-        Dim f_VarNoMaxLenght As Integer = 8
-        Dim f_Command As String
+        Dim f_KeyWordLength As Integer = 8
+        Dim f_Value As String
         Dim f_VarType As String = "var"
 
-        f_Command = ""
+        f_Value = ""
         ' The whole command is passed to GetVarNo here, without cutting at "{{".
-        GetVarNo(p_Command, f_VarName, f_VarNoMaxLenght)
+        GetVarNo(p_Command, f_VarName, f_KeyWordLength)
         If Not bGLObVarFileWrittenInRAM Then
             Me.OpenVarFile(f_VarNo, "input")
             If f_VarNo = -1 Then Exit Sub ' At least one var file could not be found
             PutFileVariablesToRAM(f_VarNo)
             If bMOdAbortFlag Then Exit Sub
         End If
-        Me.WriteVariableInRAM(p_Command, f_VarNo, f_VarName, f_Command, f_VarType)
+        Me.WriteVariableInRAM(p_Command, f_VarNo, f_VarName, f_Value, f_VarType)
     End Sub
 
 #End Region
