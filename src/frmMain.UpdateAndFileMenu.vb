@@ -343,7 +343,7 @@ Partial Friend Class frmMain
         ControlSetState(txtMacroCode, bLocCanEdit)
         ' The background colour follows bLocCanEdit even though Enabled is set from bGLObMacroRuns
         ' below.
-        CType(txtMacroCode, System.Windows.Forms.TextBoxBase).BackColor = System.Drawing.ColorTranslator.FromOle(IIf(bLocCanEdit, &HF6FFFF, &H8000000F))
+        txtMacroCode.BackColor = System.Drawing.ColorTranslator.FromOle(IIf(bLocCanEdit, &HF6FFFF, &H8000000F))
 
         If bGLObMacroRuns Then
             ' Enabled is set again here from bGLObMacroRuns alone, after ControlSetState. The
@@ -389,8 +389,8 @@ Partial Friend Class frmMain
 
         ' The defaults when nothing is stored are 425 x 411. The size is capped to the primary
         ' screen, not the virtual screen.
-        Dim lLoc_Width As Integer = Val(CStr(FktCommon.AppGetSettingLong("Startup", "WidthV7", CStr(425))))
-        Dim lLoc_Height As Integer = Val(CStr(FktCommon.AppGetSettingLong("Startup", "HeightV7", CStr(411))))
+        Dim lLoc_Width As Integer = FktCommon.AppGetSettingLong("Startup", "WidthV7", 425)
+        Dim lLoc_Height As Integer = FktCommon.AppGetSettingLong("Startup", "HeightV7", 411)
 
         If lLoc_Width > System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width Then lLoc_Width = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width
         If lLoc_Height > System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height Then lLoc_Height = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height
@@ -496,8 +496,8 @@ Partial Friend Class frmMain
         If bGLObWindowEnlarge Then
             bGLObWindowEnlarge = False
 
-            lLoc_Width = FktCommon.AppGetSettingLong("Startup", "WidthLargeV7", CStr(625))
-            lLoc_Height = FktCommon.AppGetSettingLong("Startup", "HeightLargeV7", CStr(511))
+            lLoc_Width = FktCommon.AppGetSettingLong("Startup", "WidthLargeV7", 625)
+            lLoc_Height = FktCommon.AppGetSettingLong("Startup", "HeightLargeV7", 511)
         End If
 
         ' A maximized window is restored to Normal first so that the size below takes effect.
