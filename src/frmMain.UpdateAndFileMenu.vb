@@ -768,7 +768,7 @@ Partial Friend Class frmMain
 
     Private Sub DoEditCut()
         Dim lLoc_OldSelStart As Integer
-        Dim lLoc_OldSelLength As Integer
+        Dim lLoc_TailStart As Integer
         '----------
         Dim lLoc_ControlText As String
         '----------
@@ -795,8 +795,8 @@ Partial Friend Class frmMain
             ' Mid is 1-based and SelectionStart is 0-based. With "abcdef", start 2 and length 3,
             ' the kept head is "ab", this gives 6, and Mid from 6 is "f", so the text becomes
             ' "abf".
-            lLoc_OldSelLength = (txtMacroCode.SelectionStart + txtMacroCode.SelectionLength + 1)
-            lLoc_ControlText = lLoc_ControlText & Mid(txtMacroCode.Text, lLoc_OldSelLength)
+            lLoc_TailStart = (txtMacroCode.SelectionStart + txtMacroCode.SelectionLength + 1)
+            lLoc_ControlText = lLoc_ControlText & Mid(txtMacroCode.Text, lLoc_TailStart)
             txtMacroCode.Text = lLoc_ControlText
             txtMacroCode.ClearUndo()
             '################################################
