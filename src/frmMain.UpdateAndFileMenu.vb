@@ -343,7 +343,7 @@ Partial Friend Class frmMain
         ControlSetState(txtMacroCode, bLocCanEdit)
         ' The background colour follows bLocCanEdit even though Enabled is set from bGLObMacroRuns
         ' below.
-        CType(txtMacroCode, System.Windows.Forms.TextBoxBase).BackColor = System.Drawing.ColorTranslator.FromOle(IIf(bLocCanEdit, &HF6FFFF, &H8000000F))
+        txtMacroCode.BackColor = System.Drawing.ColorTranslator.FromOle(IIf(bLocCanEdit, &HF6FFFF, &H8000000F))
 
         If bGLObMacroRuns Then
             ' Enabled is set again here from bGLObMacroRuns alone, after ControlSetState. The
@@ -389,8 +389,8 @@ Partial Friend Class frmMain
 
         ' The defaults when nothing is stored are 425 x 411. The size is capped to the primary
         ' screen, not the virtual screen.
-        Dim lLoc_Width As Integer = Val(CStr(FktCommon.AppGetSettingLong("Startup", "WidthV7", CStr(425))))
-        Dim lLoc_Height As Integer = Val(CStr(FktCommon.AppGetSettingLong("Startup", "HeightV7", CStr(411))))
+        Dim lLoc_Width As Integer = FktCommon.AppGetSettingLong("Startup", "WidthV7", 425)
+        Dim lLoc_Height As Integer = FktCommon.AppGetSettingLong("Startup", "HeightV7", 411)
 
         If lLoc_Width > System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width Then lLoc_Width = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width
         If lLoc_Height > System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height Then lLoc_Height = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height
@@ -496,8 +496,8 @@ Partial Friend Class frmMain
         If bGLObWindowEnlarge Then
             bGLObWindowEnlarge = False
 
-            lLoc_Width = FktCommon.AppGetSettingLong("Startup", "WidthLargeV7", CStr(625))
-            lLoc_Height = FktCommon.AppGetSettingLong("Startup", "HeightLargeV7", CStr(511))
+            lLoc_Width = FktCommon.AppGetSettingLong("Startup", "WidthLargeV7", 625)
+            lLoc_Height = FktCommon.AppGetSettingLong("Startup", "HeightLargeV7", 511)
         End If
 
         ' A maximized window is restored to Normal first so that the size below takes effect.
@@ -768,7 +768,7 @@ Partial Friend Class frmMain
 
     Private Sub DoEditCut()
         Dim lLoc_OldSelStart As Integer
-        Dim lLoc_OldSelLength As Integer
+        Dim lLoc_TailStart As Integer
         '----------
         Dim lLoc_ControlText As String
         '----------
@@ -795,8 +795,8 @@ Partial Friend Class frmMain
             ' Mid is 1-based and SelectionStart is 0-based. With "abcdef", start 2 and length 3,
             ' the kept head is "ab", this gives 6, and Mid from 6 is "f", so the text becomes
             ' "abf".
-            lLoc_OldSelLength = (txtMacroCode.SelectionStart + txtMacroCode.SelectionLength + 1)
-            lLoc_ControlText = lLoc_ControlText & Mid(txtMacroCode.Text, lLoc_OldSelLength)
+            lLoc_TailStart = (txtMacroCode.SelectionStart + txtMacroCode.SelectionLength + 1)
+            lLoc_ControlText = lLoc_ControlText & Mid(txtMacroCode.Text, lLoc_TailStart)
             txtMacroCode.Text = lLoc_ControlText
             txtMacroCode.ClearUndo()
             '################################################
