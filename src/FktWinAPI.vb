@@ -11,9 +11,9 @@ Partial Friend Module FktWinAPI
 
     <StructLayout(LayoutKind.Sequential)>
     Public Structure RECT
-        Dim Left_Renamed As Integer
+        Dim Left As Integer
         Dim Top As Integer
-        Dim Right_Renamed As Integer
+        Dim Right As Integer
         Dim Bottom As Integer
     End Structure
 

@@ -24,7 +24,7 @@ Module GlobFunktionen
 
     End Function
     Public Sub OpenFileInMSWrite(ByRef p_Filename As String)
-        'This procedure opens an MacroX QMA file in MS Write, could be menaingful for analyzing
+        'This procedure opens a macro file in MS Write, could be menaingful for analyzing
 
         Dim svShell As String
 

@@ -313,10 +313,10 @@ TagErrorFlag:
         ' parent's border and caption are included. For example, child top 230 and parent top 200
         ' give 30.
         nMOdTopReal = rMOdWindowsChildRect.Top - rMOdWindowsParentRect.Top
-        nMOdLeftReal = rMOdWindowsChildRect.Left_Renamed - rMOdWindowsParentRect.Left_Renamed
+        nMOdLeftReal = rMOdWindowsChildRect.Left - rMOdWindowsParentRect.Left
         ' The client rectangle always starts at 0,0, so Right and Bottom are the inner width and
         ' height, without the child's border.
-        nMOdWidthReal = rMOdClientChildRect.Right_Renamed
+        nMOdWidthReal = rMOdClientChildRect.Right
         nMOdHeightReal = rMOdClientChildRect.Bottom
 
         ' Detach only when the attach succeeded, so input queues are not left joined.
@@ -418,8 +418,8 @@ TagErrorFlag:
             bRetc = GetClientRect(lParentHandle, rMOdClientParentRect)
 
             nMOdTopReal = rMOdWindowsChildRect.Top - rMOdWindowsParentRect.Top
-            nMOdLeftReal = rMOdWindowsChildRect.Left_Renamed - rMOdWindowsParentRect.Left_Renamed
-            nMOdWidthReal = rMOdClientChildRect.Right_Renamed
+            nMOdLeftReal = rMOdWindowsChildRect.Left - rMOdWindowsParentRect.Left
+            nMOdWidthReal = rMOdClientChildRect.Right
             nMOdHeightReal = rMOdClientChildRect.Bottom
 
             If Not CInt(bAttached) = 0 Then bRetc = AttachThreadInput(lNewWinHdlKeyPressedThreadId, lNewWinHdlKeyRecThreadId, False)

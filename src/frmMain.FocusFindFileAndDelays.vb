@@ -116,8 +116,8 @@ EndOfArgs:
 
 			'Calculations of hwnd field
 			nMOdTopReal = rMOdWindowsChildRect.Top - rMOdWindowsParentRect.Top
-			nMOdLeftReal = rMOdWindowsChildRect.Left_Renamed - rMOdWindowsParentRect.Left_Renamed
-			nMOdWidthReal = rMOdClientChildRect.Right_Renamed
+			nMOdLeftReal = rMOdWindowsChildRect.Left - rMOdWindowsParentRect.Left
+			nMOdWidthReal = rMOdClientChildRect.Right
 			nMOdHeightReal = rMOdClientChildRect.Bottom
 
 			'Detach the Thread inputs if necessary

@@ -688,11 +688,11 @@ EndSub:
 
 	End Function
 
-	Private Function ByteAlignOnWord(ByVal bitDepth As Byte, ByVal Width_Renamed As Integer) As Integer
+	Private Function ByteAlignOnWord(ByVal bitDepth As Byte, ByVal Width As Integer) As Integer
 
 		' Rounds the bit count up to a multiple of 32 and returns bytes; e.g. 1366 pixels at 24
 		' bits is 32784 bits, which rounds to 32800, or 4100 bytes.
-		ByteAlignOnWord = ((Width_Renamed * bitDepth + 31) And Not 31) \ 8
+		ByteAlignOnWord = ((Width * bitDepth + 31) And Not 31) \ 8
 
 	End Function
 

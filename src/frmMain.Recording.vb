@@ -284,7 +284,7 @@ Partial Friend Class frmMain
     ' A recorded mouse line, relative to the window of the last {{Switch when that option is on
     Private Function MouseLine(ByVal p_Action As String, ByVal p_Point As Point) As String
         If frmOptions.bMOdEnableMouseRelativeRec And Not bMOdRelativeMouseRecBlocked Then
-            Return "{{Mouse" & p_Action & " " & (p_Point.X - rMOdRelativeWindowsRect.Left_Renamed) & "," & (p_Point.Y - rMOdRelativeWindowsRect.Top) & ",R}"
+            Return "{{Mouse" & p_Action & " " & (p_Point.X - rMOdRelativeWindowsRect.Left) & "," & (p_Point.Y - rMOdRelativeWindowsRect.Top) & ",R}"
         End If
         Return "{{Mouse" & p_Action & " " & p_Point.X & "," & p_Point.Y & "}"
     End Function
@@ -343,7 +343,7 @@ Partial Friend Class frmMain
         y = Val(svArgs(1))
         If UBound(svArgs) >= 2 AndAlso UCase(Trim(svArgs(2))) = "R" Then
             GetWindowRect(GetForegroundWindow(), rWin)
-            x = x + rWin.Left_Renamed
+            x = x + rWin.Left
             y = y + rWin.Top
         End If
         If frmOptions.bMOdLeftHandedMouse And (nDown = &H2 Or nDown = &H8) Then nDown = nDown Xor &HA

@@ -81,9 +81,9 @@ Partial Friend Class frmMain
         lLOcRetVal = FktWinAPI.GetWindowRect(lhWndForeground, WindowPosition) 'Abmessungen ermitteln
 
         'Rückgabewerte
-        PixelX = WindowPosition.Left_Renamed
+        PixelX = WindowPosition.Left
         PixelY = WindowPosition.Top
-        PixelX2 = WindowPosition.Right_Renamed
+        PixelX2 = WindowPosition.Right
         PixelY2 = WindowPosition.Bottom
 
 
