@@ -668,8 +668,9 @@ bVariableHasValueLabel:
             End If
 
             LogWrite(2, p_svCmd, True)
-            ' "{{sort" is 6 characters. The arguments are five comma fields: two names, two
-            ' numbers and a flag. For example, "A,B,1,10,1" gives "A", "B", 1, 10 and bRemoveDoubleEntries = True.
+            ' "{{sort" is 6 characters. The arguments are five comma fields: the kind (VAR or
+            ' STRING), a name, two numbers and a flag. For example, "VAR,B,1,10,1" gives "VAR", "B",
+            ' 1, 10 and bRemoveDoubleEntries = True.
             ' Val stops at the next comma, so each number is read from the rest of the string.
             svSortArgs = Trim(Mid(p_svCmd, 7))
 

@@ -9,22 +9,22 @@ Partial Friend Class frmOptions
     ' -----------------------------------------------------------------------------
     Private Sub UpdateControlsFromGlobals()
 
-        ' Copies the stored preferences into the controls. Each Boolean becomes a check state of 1
-        ' or 0 through IIf.
+        ' Copies the stored preferences into the controls. Each Boolean becomes a check state of
+        ' Checked or Unchecked through IIf.
         Dim Idx As Integer
 
-        chkWindowPos.CheckState = VB.IIf(bMOdRememberWindowPos, 1, 0)
-        chkUseRelWinFilter.CheckState = VB.IIf(bMOdEnableRelativeWinFilter, 1, 0)
+        chkWindowPos.CheckState = VB.IIf(bMOdRememberWindowPos, CheckState.Checked, CheckState.Unchecked)
+        chkUseRelWinFilter.CheckState = VB.IIf(bMOdEnableRelativeWinFilter, CheckState.Checked, CheckState.Unchecked)
 
-        chkAlwaysOnTop.CheckState = VB.IIf(GlobVariable.bGLObAlwaysOnTop, 1, 0)
-        chkStartWithTabMacro.CheckState = VB.IIf(GlobVariable.bGLObStartWithTabMacro, 1, 0)
+        chkAlwaysOnTop.CheckState = VB.IIf(GlobVariable.bGLObAlwaysOnTop, CheckState.Checked, CheckState.Unchecked)
+        chkStartWithTabMacro.CheckState = VB.IIf(GlobVariable.bGLObStartWithTabMacro, CheckState.Checked, CheckState.Unchecked)
 
         '# Replay -----------
         txtDelay.Text = ""
-        chkReplayMinimizeWindow.CheckState = VB.IIf(bMOdReplayMinimizeWindow, 1, 0)
-        chkReplayShowToolBar.CheckState = VB.IIf(bMOdReplayShowToolbar, 1, 0)
-        chkReplayShowStatusBar.CheckState = VB.IIf(bMOdReplayShowStatusbar, 1, 0)
-        chkReplayMoveWindow.CheckState = VB.IIf(bMOdReplayMoveWindow, 1, 0)
+        chkReplayMinimizeWindow.CheckState = VB.IIf(bMOdReplayMinimizeWindow, CheckState.Checked, CheckState.Unchecked)
+        chkReplayShowToolBar.CheckState = VB.IIf(bMOdReplayShowToolbar, CheckState.Checked, CheckState.Unchecked)
+        chkReplayShowStatusBar.CheckState = VB.IIf(bMOdReplayShowStatusbar, CheckState.Checked, CheckState.Unchecked)
+        chkReplayMoveWindow.CheckState = VB.IIf(bMOdReplayMoveWindow, CheckState.Checked, CheckState.Unchecked)
 
         ' --- Dropdownbox initialize
         If svMOdReplayMoveWindowPos = "" Then
@@ -67,10 +67,10 @@ Partial Friend Class frmOptions
             cbxReplayMoveWindow.Enabled = False
         End If
 
-        chkReplaySwitchTab.CheckState = VB.IIf(bMOdReplaySwitchTab, 1, 0)
-        chkWriteLogFile.CheckState = VB.IIf(bMOdWriteLogFile, 1, 0)
+        chkReplaySwitchTab.CheckState = VB.IIf(bMOdReplaySwitchTab, CheckState.Checked, CheckState.Unchecked)
+        chkWriteLogFile.CheckState = VB.IIf(bMOdWriteLogFile, CheckState.Checked, CheckState.Unchecked)
 
-        chkLeftHandMouse.CheckState = VB.IIf(bMOdLeftHandedMouse, 1, 0)
+        chkLeftHandMouse.CheckState = VB.IIf(bMOdLeftHandedMouse, CheckState.Checked, CheckState.Unchecked)
         txtFocusTol.Text = CStr(nMOdFocusTolerance)
 
         For Idx = 0 To cbxStopKey.Items.Count - 1
@@ -92,16 +92,16 @@ Partial Friend Class frmOptions
         txtWaitForFocusTimeout.Text = CStr(nMOdF2Timeout)
 
         '# Hotkeys
-        chkUseMacroHotKeys.CheckState = VB.IIf(GlobVariable.bGLObUseMacroHotKeys, 1, 0)
+        chkUseMacroHotKeys.CheckState = VB.IIf(GlobVariable.bGLObUseMacroHotKeys, CheckState.Checked, CheckState.Unchecked)
 
-        chkUseHotKeyInsert.CheckState = VB.IIf(bMOdUseHotkeyInsertDelay, 1, 0)
-        chkAlphabetic.CheckState = VB.IIf(bMOdCommandOrder, 1, 0)
+        chkUseHotKeyInsert.CheckState = VB.IIf(bMOdUseHotkeyInsertDelay, CheckState.Checked, CheckState.Unchecked)
+        chkAlphabetic.CheckState = VB.IIf(bMOdCommandOrder, CheckState.Checked, CheckState.Unchecked)
 
         ' Modifiers are one bit mask: Shift = 1, Ctrl = 2, Alt = 4. A stored 6 checks Ctrl and Alt
         ' only. ConvertModifiersToValue builds the same mask.
-        chkInsertShift.CheckState = VB.IIf(nMOdHotKeyInsertDelayModifier And 1, 1, 0)
-        chkInsertCtrl.CheckState = VB.IIf(nMOdHotKeyInsertDelayModifier And 2, 1, 0)
-        chkInsertAlt.CheckState = VB.IIf(nMOdHotKeyInsertDelayModifier And 4, 1, 0)
+        chkInsertShift.CheckState = VB.IIf(nMOdHotKeyInsertDelayModifier And 1, CheckState.Checked, CheckState.Unchecked)
+        chkInsertCtrl.CheckState = VB.IIf(nMOdHotKeyInsertDelayModifier And 2, CheckState.Checked, CheckState.Unchecked)
+        chkInsertAlt.CheckState = VB.IIf(nMOdHotKeyInsertDelayModifier And 4, CheckState.Checked, CheckState.Unchecked)
 
 
         For Idx = 0 To cbxInsertFnKey.Items.Count - 1
@@ -119,11 +119,11 @@ Partial Friend Class frmOptions
         chkInsertCtrl.Enabled = chkUseHotKeyInsert.CheckState
         cbxInsertFnKey.Enabled = chkUseHotKeyInsert.CheckState
 
-        chkUseHotkeyRec.CheckState = VB.IIf(bMOdUseHotKeyRecording, 1, 0)
+        chkUseHotkeyRec.CheckState = VB.IIf(bMOdUseHotKeyRecording, CheckState.Checked, CheckState.Unchecked)
 
-        chkRecShift.CheckState = VB.IIf(nMOdHotKeyRecordingModifier And 1, 1, 0)
-        chkRecCtrl.CheckState = VB.IIf(nMOdHotKeyRecordingModifier And 2, 1, 0)
-        chkRecAlt.CheckState = VB.IIf(nMOdHotKeyRecordingModifier And 4, 1, 0)
+        chkRecShift.CheckState = VB.IIf(nMOdHotKeyRecordingModifier And 1, CheckState.Checked, CheckState.Unchecked)
+        chkRecCtrl.CheckState = VB.IIf(nMOdHotKeyRecordingModifier And 2, CheckState.Checked, CheckState.Unchecked)
+        chkRecAlt.CheckState = VB.IIf(nMOdHotKeyRecordingModifier And 4, CheckState.Checked, CheckState.Unchecked)
 
         For Idx = 0 To cbxRecFnKey.Items.Count - 1
             If cbxRecFnKey.Items.Item(Idx) = ConvertKeyCodeToTxt(nMOdHotKeyRecordingKeyCode) Then
@@ -138,12 +138,12 @@ Partial Friend Class frmOptions
         chkRecAlt.Enabled = chkUseHotkeyRec.CheckState
         cbxRecFnKey.Enabled = chkUseHotkeyRec.CheckState
 
-        chkMouseRecording.CheckState = VB.IIf(bMOdEnableMouseRecording, 1, 0)
-        chkMouseRelativeRecording.CheckState = VB.IIf(bMOdEnableMouseRelativeRec, 1, 0)
+        chkMouseRecording.CheckState = VB.IIf(bMOdEnableMouseRecording, CheckState.Checked, CheckState.Unchecked)
+        chkMouseRelativeRecording.CheckState = VB.IIf(bMOdEnableMouseRelativeRec, CheckState.Checked, CheckState.Unchecked)
 
         '# Record delays
-        chkRecordedDelays.CheckState = VB.IIf(bMOdRecordDelays, 1, 0)
-        chkShowIcon.CheckState = VB.IIf(bMOdShowRecIcons, 1, 0)
+        chkRecordedDelays.CheckState = VB.IIf(bMOdRecordDelays, CheckState.Checked, CheckState.Unchecked)
+        chkShowIcon.CheckState = VB.IIf(bMOdShowRecIcons, CheckState.Checked, CheckState.Unchecked)
 
         ' --- Language dialogs
         bMOdDisallowLanguageChange = True
