@@ -41,11 +41,11 @@ LogNewErr:
         GlobVariable.bGLObLogError = True
     End Sub
 
-    Public Sub LogWrite(ByRef nNumber As Short, ByRef p_Text As Object, Optional ByRef bNewLine As Boolean = True)
+    Public Sub LogWrite(ByRef nEntryKind As Short, ByRef p_Text As Object, Optional ByRef bNewLine As Boolean = True)
         If GlobVariable.bGLObLoggingDisabled Then Return
         If Not frmOptions.bMOdWriteLogFile Then Exit Sub
         ' Number 1 adds a time line with elapsed seconds, e.g. 1234 ms gives "1.234 s".
-        If nNumber = 1 Then
+        If nEntryKind = 1 Then
             On Error Resume Next
             objMOdStreamWriterLog.WriteLine(Now.ToString("dd.MMM.yyyy, HH:mm") & "   (" & (GlobVariable.stwGLObLogWatch.ElapsedMilliseconds / 1000).ToString("###,##0.000") & " s)")
             On Error GoTo 0

@@ -63,7 +63,7 @@ Friend Module GlobVariable
   Public svGLObAskText As String
   Public bGLObMacroRuns As Boolean
   Public iGlobCodeCursor As Integer
-  Public bGLObWindowResize As Boolean
+  Public bGLObWindowReduce As Boolean
   Public bGLObWindowEnlarge As Boolean
   Public kbGLObArray As FktWinAPI.KeyboardBytes
   Public nGLObOldTab As Short

@@ -26,7 +26,7 @@ Partial Friend Class frmMain
 
     ' The temporary file takes the macro without an overwrite prompt and stays out of the recent files
     Private Sub mnuSaveTemp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuSaveTemp.Click, SAVE_TEMPORARY.Click
-        StoreFile(svGLObPathAppData & "\TEMPORARY1.KRC", False, False, True)
+        StoreFile(svGLObPathAppData & "\TEMPORARY1.KRC", WARN_OVERWRITE_NO, False, True)
     End Sub
 
     ' Loaded, it counts as unsaved: File > Save then asks for a name (DoFileSave)
@@ -115,7 +115,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub mnuReduceWin_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuReduceWin.Click, WINDOW_REDUCED.Click
-        bGLObWindowResize = True
+        bGLObWindowReduce = True
         BribenorFormResize()
     End Sub
 

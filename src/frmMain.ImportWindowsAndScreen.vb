@@ -112,7 +112,7 @@ Partial Friend Class frmMain
             WritePrivateProfileString("Control", "Recording", "OFF", My.Application.Info.DirectoryPath & "\" & "RecordingIcon.txt")
         End If
 
-        Call SaveSetting("MouseAndKeyRecorder", "Replay", "GlobalHotKeyClose", "1")
+        Call SaveSetting(APP_REG_NAME, "Replay", "GlobalHotKeyClose", "1")
 
     End Sub
     Public Sub ApplyRelWinFilterIfNeeded()
@@ -215,27 +215,27 @@ Partial Friend Class frmMain
         End If
 
     End Sub
-    Public Sub mkrCheckWindow(ByRef p_ProgramName As String, ByRef p_Command As String)
+    Public Sub mkrCheckWindow(ByRef p_WindowTitle As String, ByRef p_svResult As String)
         If bGLObUseNewSwitch = True Then
-            If Not BribenorSwitchToWindowNew(p_ProgramName) Then
-                ' p_Command becomes "0" only when switching fails; otherwise the caller's value is
+            If Not BribenorSwitchToWindowNew(p_WindowTitle) Then
+                ' p_svResult becomes "0" only when switching fails; otherwise the caller's value is
                 ' kept.
-                p_Command = "0"
+                p_svResult = "0"
             End If
         Else
             On Error GoTo ErrorHandler
             ' "#MKRX5#" activates this program's own window by its title.
-            If UCase(p_ProgramName) = "#MKRX5#" Then '#MKR#
+            If UCase(p_WindowTitle) = "#MKRX5#" Then '#MKR#
                 AppActivate(Me.Text)
             Else
-                AppActivate(p_ProgramName)
+                AppActivate(p_WindowTitle)
             End If
             On Error GoTo 0
         End If
         Exit Sub
 
 ErrorHandler:
-        p_Command = "0"
+        p_svResult = "0"
         On Error GoTo 0
     End Sub
     Private Sub WinHookAltPausePart(ByVal p_KeyCode As Integer, ByVal p_nBribenorModifier As Integer, ByRef p_DiscardEvent As Boolean)
@@ -300,23 +300,23 @@ ErrorHandler:
 
             ' Win32 virtual keys 160 to 164 are left and right Shift, left and right Ctrl and left
             ' Alt.
-            If (p_KeyCode = 160) Then
+            If (p_KeyCode = Keys.LShiftKey) Then
                 v_KeyText = "SHIFT"
             End If
 
-            If (p_KeyCode = 161) Then
+            If (p_KeyCode = Keys.RShiftKey) Then
                 v_KeyText = "SHIFT"
             End If
 
-            If (p_KeyCode = 162) Then
+            If (p_KeyCode = Keys.LControlKey) Then
                 v_KeyText = "CTRL"
             End If
 
-            If (p_KeyCode = 163) Then
+            If (p_KeyCode = Keys.RControlKey) Then
                 v_KeyText = "CTRL"
             End If
 
-            If (p_KeyCode = 164) Then
+            If (p_KeyCode = Keys.LMenu) Then
                 v_KeyText = "ALT"
             End If
 
@@ -611,7 +611,7 @@ LabelEndX5:
             ' The file is closed first so FreeFile may hand back the same number.
             MOdImportFile = CShort(FreeFile())
 
-            On Error GoTo L1
+            On Error GoTo OpenFailed
             FileOpen(MOdImportFile, MOdImportProgramName, OpenMode.Input)
             On Error GoTo 0
 
@@ -622,7 +622,7 @@ LabelEndX5:
                 ' Skips nTargetLine - 1 lines so the read below returns line nTargetLine; e.g. 3
                 ' skips two lines.
                 For nNext4Loop = 1 To nTargetLine - 1
-                    On Error GoTo L2
+                    On Error GoTo ReadFailed
                     MOdImportText = LineInput(MOdImportFile)
                     On Error GoTo 0
                 Next
@@ -630,8 +630,8 @@ LabelEndX5:
         End If
 
 LXReadFurtherX5:
-        On Error GoTo L2
-        ' LineInput raises an error past the end of the file, so end of file also leads to L2 with
+        On Error GoTo ReadFailed
+        ' LineInput raises an error past the end of the file, so end of file also leads to ReadFailed with
         ' "0".
         MOdImportText = LineInput(MOdImportFile)
         On Error GoTo 0
@@ -653,7 +653,7 @@ LXReadFurtherX5:
         Exit Sub
 
 ' An open failure always shows a message and aborts, whatever p_svAnswer held.
-L1:
+OpenFailed:
         Beep()
         SetForegroundWindow(hMOdWinHdlKeyRec)
         MsgBox(Lang(973), MsgBoxStyle.Exclamation, Lang(376))
@@ -662,7 +662,7 @@ L1:
 
         Exit Sub
 
-L2: 'On Error
+ReadFailed: 'On Error
         ' On input "ShowError" asks for a message and abort on read failure; on output the
         ' argument holds "1" or "0".
         If p_svAnswer = "ShowError" Then

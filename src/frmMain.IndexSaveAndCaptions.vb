@@ -12,7 +12,7 @@ Partial Friend Class frmMain
 
 #Region "frmMain - AuslagerungIndex"
     Public Sub AuslagerungIndex(ByRef svCmd As String, ByRef svCmdSmall As String, ByRef KeyFlag As Boolean, ByRef p_bGotoEnde As Boolean)
-        Dim KeyOut, svIndexName, buf2 As String
+        Dim KeyOut, svIndexCmd, buf2 As String
 
         Dim lSpace As Integer
 
@@ -45,13 +45,13 @@ Partial Friend Class frmMain
             ' Loggen fertig
 
             'werte aufzeichnen
-            svIndexName = Trim(Mid(svCmdSmall, 1, 12))
+            svIndexCmd = Trim(Mid(svCmdSmall, 1, 12))
             ' The value is taken from svCmd, while the slot name comes from svCmdSmall. It is
             ' everything after the 12-character "{{setindexN}" prefix, trimmed. Example:
             ' "{{setindex3} abc" stores "abc" in slot 3.
             svMOdIndexValue = Trim(Mid(svCmd, 13))
 
-            Select Case svIndexName
+            Select Case svIndexCmd
                 Case "{{setindex0}"
                     svMOdIndexValue0 = svMOdIndexValue
                 Case "{{setindex1}"
@@ -113,9 +113,9 @@ Partial Friend Class frmMain
 
             ' Only the first 8 characters are compared ("{{index" plus one digit). Whatever
             ' follows the digit up to the first space is not examined.
-            svIndexName = Trim(Mid(svCmdSmall, 1, 8))
+            svIndexCmd = Trim(Mid(svCmdSmall, 1, 8))
 
-            Select Case svIndexName
+            Select Case svIndexCmd
                 Case "{{index0"
                     svMOdIndexValue = svMOdIndexValue0
                 Case "{{index1"
@@ -152,7 +152,7 @@ Partial Friend Class frmMain
                 'Errorhandling
                 FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
                 Beep()
-                MsgBox(svIndexName & Translation.Lang(444) & vbCr & vbCr & Translation.Lang(427), vbOKOnly, Translation.Lang(445) & " {{Index..")
+                MsgBox(svIndexCmd & Translation.Lang(444) & vbCr & vbCr & Translation.Lang(427), vbOKOnly, Translation.Lang(445) & " {{Index..")
 
                 PlacePointerInMacroWindow(1, 1, 1, 1, False)
                 'End of errorhandling
@@ -183,7 +183,7 @@ EndLoop:
         ' A name ending in TEMPORARY1.KRC under the app data path counts as unsaved and goes to
         ' Save As. The comparison ignores case.
         If GlobVariable.svGLObFilename <> "" And UCase(GlobVariable.svGLObFilename) <> UCase(GlobVariable.svGLObPathAppData) & "\TEMPORARY1.KRC" Then
-            bSavedOK = StoreFile(GlobVariable.svGLObFilename, False, True, False)
+            bSavedOK = StoreFile(GlobVariable.svGLObFilename, WARN_OVERWRITE_NO, True, False)
             ' The dirty state is cleared only if StoreFile reports success.
             If bSavedOK Then SetFormUnDirty()
         Else
@@ -215,7 +215,7 @@ EndLoop:
 
             svFilename = FktFile.FileAddExtensionIfNeeded(svFilename, ".krc")
 
-            If StoreFile(svFilename, False, False, False) Then
+            If StoreFile(svFilename, WARN_OVERWRITE_NO, False, False) Then
                 ' The block must stay set while txtFilename changes; otherwise the text change
                 ' marks the form dirty again before SetFormUnDirty runs.
                 bMOdDirtyFlagBlocked = True ' block flag so SetFormDirty doesn't fire when text changes
@@ -266,10 +266,10 @@ EndLoop:
         ' Letzte Größe einlesen
         svSection = "Startup"
         svKey = "WidthLargeCmdFormV7"
-        svDefault = CStr(445)
+        svDefault = CStr(MINIMAL_DEFAULT_CMD_WINDOW_WIDTH)
         nCmdFormWidth = FktCommon.AppGetSettingLong(svSection, svKey, svDefault)
         svKey = "HeightLargeCmdFormV7"
-        svDefault = CStr(495)
+        svDefault = CStr(MINIMAL_DEFAULT_CMD_WINDOW_HEIGHT)
         nCmdFormHeight = FktCommon.AppGetSettingLong(svSection, svKey, svDefault)
 
         ' Letzte Größe noch passend ?
@@ -417,11 +417,12 @@ EndLoop:
         lblMacroFile.Text = Translation.Lang(37) 'Macro Datei:
         theTab.TabPages(0).Text = Translation.Lang(36) 'Macro Code
         ' If TabPages(1) or TabPages(2) does not exist, the remaining tab captions are skipped.
-        ' Error trapping is switched off again at L0, so later errors are raised normally.
-        On Error GoTo L0
+        ' Error trapping is switched off again at TabCaptionsDone, so later errors are raised
+        ' normally.
+        On Error GoTo TabCaptionsDone
         theTab.TabPages(1).Text = Translation.Lang(35) 'Task Scheduler (Aufgaben)
         theTab.TabPages(2).Text = Translation.Lang(34) 'License
-L0:
+TabCaptionsDone:
         On Error GoTo 0
         ' True selects the second tab (index 1), False the first.
         If GlobVariable.bGLObStartWithTabMacro Then

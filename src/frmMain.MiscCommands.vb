@@ -297,7 +297,7 @@ Fehler1:
             Exit Sub
         End If
 
-        On Error GoTo Label1
+        On Error GoTo StartFailed
         ' The whole text after "|" is passed to Shell. If it cannot be started, the macro ends
         ' with a message.
         nProcessId = Shell(FileName, AppWinStyle.NormalFocus)
@@ -308,7 +308,7 @@ Fehler1:
         ' Resume Next continues after the failed AppActivate, so the program is started below
         ' instead.
         Resume Next
-Label1:
+StartFailed:
         Beep()
         bReturn = FktWinAPI.SetForegroundWindow(hMOdWinHdlKeyRec)
         MsgBox(Lang(469) & "'" & FileName & Lang(532) & vbCr & Lang(446) & vbCr & "{{SwitchOrStart " & p_Command & vbCr & vbCr & Lang(427))

@@ -116,9 +116,9 @@ Partial Friend Class frmMain
         ' The X mode is only reachable with four fields, because with fewer strDays stays "0".
         If strDays.ToUpper = "X" Then
 
-            On Error GoTo L0
+            On Error GoTo BadTime
             ' strHour, strMinute and strSecond hold hour, minute and second in that order. A
-            ' string TimeValue cannot parse jumps to L0.
+            ' string TimeValue cannot parse jumps to BadTime.
             IStartDayTime = TimeValue(strHour & ":" & strMinute & ":" & strSecond)
             On Error GoTo 0
 
@@ -161,7 +161,7 @@ Partial Friend Class frmMain
             Loop Until lActHour = lStartHour And lActMinute = lStartMinute And lActSekunde = lStartSekunde
         Else
 
-            On Error GoTo L0
+            On Error GoTo BadTime
             IStartDayTime = TimeValue(strHour & ":" & strMinute & ":" & strSecond)
 
             lActDay = DateAndTime.Day(Today)
@@ -221,7 +221,7 @@ Partial Friend Class frmMain
 
         Exit Sub
 
-L0:
+BadTime:
 
         bOk = SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
 
@@ -335,15 +335,15 @@ L0:
         ' FileCopyWildCard, which signals failure through bErrorsub.
         If strOverWriteField <> "0" Then
             Call FileCopyWildCard(FileGetPath(strSource), FileGetName(strSource), FileGetPath(strDestination), FileGetName(strDestination), bErrorsub)
-            If bErrorsub = True Then GoTo L1
+            If bErrorsub = True Then GoTo CopyFailed
         Else
-            On Error GoTo L1
+            On Error GoTo CopyFailed
             FileCopy(strSource, strDestination)
             On Error GoTo 0
         End If
 
         Exit Sub
-L1:
+CopyFailed:
 
         On Error GoTo 0  ' fuer Exit Sub !
 
@@ -447,8 +447,8 @@ L1:
     ''' Set by BribenorCopyDir: the first holds the failing path, the second the error text. A later
     ''' failure overwrites an earlier one.
     ''' </summary>
-    Dim svMOdBribenorCopyDirError As String
-    Dim svMOdBribenorCopyDirError2 As String
+    Dim svMOdBribenorCopyDirErrorPath As String
+    Dim svMOdBribenorCopyDirErrorText As String
 
     Public Sub BribenorCopyDirStart(ByRef p_Command As String, ByRef p_bEndeFlag As Boolean)
 
@@ -510,15 +510,15 @@ L1:
         End If
 
         ' Cleared before each run because the recursive copy only ever sets it.
-        svMOdBribenorCopyDirError = ""
+        svMOdBribenorCopyDirErrorPath = ""
 
         BribenorCopyDir(strSource, strDestination, bOverwrite)
 
-        If svMOdBribenorCopyDirError <> "" Then
+        If svMOdBribenorCopyDirErrorPath <> "" Then
 
             bOk = SetForegroundWindow(CType(hMOdWinHdlKeyRec, IntPtr))
             Beep()
-            MsgBox(svMOdBribenorCopyDirError & Lang(999) & vbCr & vbCr & Lang(1000) & svMOdBribenorCopyDirError2 & vbCr & vbCr & Lang(427))
+            MsgBox(svMOdBribenorCopyDirErrorPath & Lang(999) & vbCr & vbCr & Lang(1000) & svMOdBribenorCopyDirErrorText & vbCr & vbCr & Lang(427))
             PlacePointerInMacroWindow(1, 1, 1, 1, False)
             GlobVariable.bGLObMasterFlag = False
             p_bEndeFlag = True
@@ -535,8 +535,8 @@ L1:
         End If
 
         If Err.Number <> 0 Then
-            svMOdBribenorCopyDirError = NewPath
-            svMOdBribenorCopyDirError2 = Err.Description
+            svMOdBribenorCopyDirErrorPath = NewPath
+            svMOdBribenorCopyDirErrorText = Err.Description
         End If
 
         On Error GoTo 0
@@ -560,8 +560,8 @@ L1:
                     System.IO.File.Delete(NewPath & "\" & IO.Path.GetFileName(OldFiles(i)))
 
                     If Err.Number <> 0 Then
-                        svMOdBribenorCopyDirError = NewPath & "\" & IO.Path.GetFileName(OldFiles(i))
-                        svMOdBribenorCopyDirError2 = Err.Description
+                        svMOdBribenorCopyDirErrorPath = NewPath & "\" & IO.Path.GetFileName(OldFiles(i))
+                        svMOdBribenorCopyDirErrorText = Err.Description
                     End If
                     On Error GoTo 0
                 End If
@@ -573,8 +573,8 @@ L1:
             System.IO.File.Copy(OldFiles(i), NewPath & "\" & IO.Path.GetFileName(OldFiles(i)), OverWrite)
 
             If Err.Number <> 0 And (OverWrite Or Not System.IO.File.Exists(NewPath & "\" & IO.Path.GetFileName(OldFiles(i)))) Then
-                svMOdBribenorCopyDirError = NewPath & "\" & IO.Path.GetFileName(OldFiles(i))
-                svMOdBribenorCopyDirError2 = Err.Description
+                svMOdBribenorCopyDirErrorPath = NewPath & "\" & IO.Path.GetFileName(OldFiles(i))
+                svMOdBribenorCopyDirErrorText = Err.Description
             End If
             On Error GoTo 0
         Next

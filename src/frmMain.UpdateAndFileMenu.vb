@@ -389,8 +389,8 @@ Partial Friend Class frmMain
 
         ' The defaults when nothing is stored are 425 x 411. The size is capped to the primary
         ' screen, not the virtual screen.
-        Dim lLoc_Width As Integer = FktCommon.AppGetSettingLong("Startup", "WidthV7", 425)
-        Dim lLoc_Height As Integer = FktCommon.AppGetSettingLong("Startup", "HeightV7", 411)
+        Dim lLoc_Width As Integer = FktCommon.AppGetSettingLong("Startup", "WidthV7", APP_STD_WIDTH)
+        Dim lLoc_Height As Integer = FktCommon.AppGetSettingLong("Startup", "HeightV7", APP_STD_HEIGHT)
 
         If lLoc_Width > System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width Then lLoc_Width = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width
         If lLoc_Height > System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height Then lLoc_Height = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height
@@ -474,8 +474,8 @@ Partial Friend Class frmMain
         Dim lLoc_Height As Integer
 
         ' Shrinking stores the current size as the large size, then targets the fixed 425 x 411.
-        If bGLObWindowResize Then
-            bGLObWindowResize = False
+        If bGLObWindowReduce Then
+            bGLObWindowReduce = False
 
             Dim pLocString As String
 
@@ -487,8 +487,8 @@ Partial Friend Class frmMain
             FktCommon.AppSaveSetting("Startup", "HeightLargeV7", pLocString)
             Me.Height = CInt(pLocString)
             '==========
-            lLoc_Width = 425
-            lLoc_Height = 411
+            lLoc_Width = APP_STD_WIDTH
+            lLoc_Height = APP_STD_HEIGHT
         End If
 
         ' If both flags are set, this branch runs second and its size wins. Each flag is reset as

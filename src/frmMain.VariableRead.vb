@@ -250,7 +250,7 @@ Partial Friend Class frmMain
         ' Opening for output creates an empty file, so the input open below can succeed on first
         ' use.
         If Not File.Exists(MODVarFileName) Then
-            On Error GoTo Ca1
+            On Error GoTo OpenFailed
             FileOpen(p_svFileHandle, MODVarFileName, OpenMode.Output)
             FileClose(p_svFileHandle)
             On Error GoTo 0
@@ -282,26 +282,26 @@ Partial Friend Class frmMain
                         Exit While
                     End If
                 Else
-                    GoTo Ca2
+                    GoTo Opened
                 End If
             Else
                 ' Any mode other than "input" opens the file for output, which empties it.
-                GoTo Ca3
+                GoTo OpenForOutput
             End If
         End While
 
         FileClose(p_svFileHandle)
-        GoTo Ca1
+        GoTo OpenFailed
 
-Ca3:
+OpenForOutput:
         ' Wegen obiger Bemerkung
         FileOpen(p_svFileHandle, MODVarFileName, OpenMode.Output)
 ' On success the handle stays open, and the caller is responsible for closing it.
-Ca2:
+Opened:
         On Error GoTo 0
         Exit Sub
 
-Ca1:
+OpenFailed:
 		SetForegroundWindow(hMOdWinHdlKeyRec)
 		Beep()
 		PlacePointerInMacroWindow(1, 1, 1, 1, False)

@@ -27,8 +27,8 @@ Partial Friend Class frmMain
     Dim iStringLength As Integer
 
     On Error Resume Next
-    ' The critical section entered here is left only at L5, so every exit path, including the L2,
-    ' L3 and L4 error branches, has to fall through to L5.
+    ' The critical section entered here is left only at LeaveLock, so every exit path, including the SyntaxError,
+    ' DeleteFailed and RenameFailed error branches, has to fall through to LeaveLock.
     EnterCriticalSection(CS)
     On Error GoTo 0
 
@@ -90,11 +90,11 @@ Partial Friend Class frmMain
     ' has been written.
     szTempfilename = MODVarFileName & "4107Kra"
     iTempFileNo = FreeFile
-    ' A side file that cannot be opened ends at L4 like a failed rename, so L5 is still reached.
-    On Error GoTo L4
+    ' A side file that cannot be opened ends at RenameFailed like a failed rename, so LeaveLock is still reached.
+    On Error GoTo RenameFailed
     FileOpen(iTempFileNo, szTempfilename, OpenMode.Output)
 
-    On Error GoTo L2
+    On Error GoTo SyntaxError
 
     Do While Not EOF(p_FileNo)
 
@@ -177,9 +177,9 @@ Partial Friend Class frmMain
       Kill(MODVarFileName)
       ierror = Err.Number
       ' Error 53 means the file is already gone, which counts as success here. Any other error
-      ' retries up to 200 times, then goes to L3.
+      ' retries up to 200 times, then goes to DeleteFailed.
       If (ierror = 0) Or (ierror = 53) Then
-        GoTo L0
+        GoTo RenameTempFile
       Else
         On Error GoTo 0
         If iRetry >= 200 Then
@@ -192,9 +192,9 @@ Partial Friend Class frmMain
 
     Loop
     On Error GoTo 0
-    GoTo L3
+    GoTo DeleteFailed
 
-L0:
+RenameTempFile:
     On Error GoTo 0
 
     iRetry = 0
@@ -207,7 +207,7 @@ L0:
         ' After 200 failed retries the original is already deleted and only the temporary file
         ' remains.
         If iRetry >= 200 Then
-          GoTo L4
+          GoTo RenameFailed
         Else
           iRetry = iRetry + 1
           MySleep(10, "")
@@ -217,8 +217,8 @@ L0:
       End If
     Loop
     On Error GoTo 0
-    GoTo L5
-L2:
+    GoTo LeaveLock
+SyntaxError:
     SetForegroundWindow(hMOdWinHdlKeyRec)
     Beep()
     MsgBox(Translation.Lang(527) & MODVarFileName & vbCr & Translation.Lang(528) & vbCr & Translation.Lang(529) & vbCr & vbCr & Translation.Lang(427))
@@ -230,8 +230,8 @@ L2:
     Kill(MODVarFileName)
     Kill(MODVarFileName & "4107Kra")
     On Error GoTo 0
-    GoTo L5
-L3:
+    GoTo LeaveLock
+DeleteFailed:
     SetForegroundWindow(hMOdWinHdlKeyRec)
     Beep()
     MsgBox(Translation.Lang(527) & MODVarFileName & vbCr & Translation.Lang(695) & vbCr & vbCr & Translation.Lang(427))
@@ -241,8 +241,8 @@ L3:
     p_svValue = "0"
     FileClose(p_FileNo, iTempFileNo)
     On Error GoTo 0
-    GoTo L5
-L4:
+    GoTo LeaveLock
+RenameFailed:
     SetForegroundWindow(hMOdWinHdlKeyRec)
     Beep()
     MsgBox(Translation.Lang(527) & MODVarFileName & vbCr & Translation.Lang(966) & vbCr & vbCr & Translation.Lang(427))
@@ -253,7 +253,7 @@ L4:
     FileClose(p_FileNo, iTempFileNo)
     On Error GoTo 0
 
-L5:
+LeaveLock:
 
     ' Clears the stored VariableLock setting so that it is reset on every exit path that sets the
     ' flag.
@@ -505,13 +505,13 @@ L5:
           Exit Do
         End If
       Else
-        GoTo L0
+        GoTo WriteLines
       End If
     Loop
     FileClose(x)
-    GoTo L1
+    GoTo OpenFailed
 
-L0:
+WriteLines:
     On Error GoTo 0
 
     For i = 1 To lGLObVarInRAMArrayCount
@@ -522,7 +522,7 @@ L0:
     FileClose(x)
     Exit Sub
 
-L1:
+OpenFailed:
     SetForegroundWindow(hMOdWinHdlKeyRec)
     Beep()
     PlacePointerInMacroWindow(1, 1, 1, 1, False)
