@@ -631,8 +631,8 @@ LabelEndX5:
 
 LXReadFurtherX5:
         On Error GoTo ReadFailed
-        ' LineInput raises an error past the end of the file, so end of file also leads to ReadFailed with
-        ' "0".
+        ' LineInput raises an error past the end of the file, so end of file also leads to
+        ' ReadFailed with "0".
         MOdImportText = LineInput(MOdImportFile)
         On Error GoTo 0
 

@@ -27,8 +27,9 @@ Partial Friend Class frmMain
     Dim iStringLength As Integer
 
     On Error Resume Next
-    ' The critical section entered here is left only at LeaveLock, so every exit path, including the SyntaxError,
-    ' DeleteFailed and RenameFailed error branches, has to fall through to LeaveLock.
+    ' The critical section entered here is left only at LeaveLock, so every exit path, including
+    ' the SyntaxError, DeleteFailed and RenameFailed error branches, has to fall through to
+    ' LeaveLock.
     EnterCriticalSection(CS)
     On Error GoTo 0
 
@@ -90,7 +91,8 @@ Partial Friend Class frmMain
     ' has been written.
     szTempfilename = MODVarFileName & "4107Kra"
     iTempFileNo = FreeFile
-    ' A side file that cannot be opened ends at RenameFailed like a failed rename, so LeaveLock is still reached.
+    ' A side file that cannot be opened ends at RenameFailed like a failed rename, so LeaveLock
+    ' is still reached.
     On Error GoTo RenameFailed
     FileOpen(iTempFileNo, szTempfilename, OpenMode.Output)
 
@@ -140,8 +142,8 @@ Partial Friend Class frmMain
 
     '|add var With value
     If bVarFound = False Then
-      ' bFirstLineFilled is still False when the file had no lines or an empty first line, so a version line
-      ' is written before the new variable.
+      ' bFirstLineFilled is still False when the file had no lines or an empty first line, so a
+      ' version line is written before the new variable.
       If bFirstLineFilled = False Then
         PrintLine(iTempFileNo, "version=v5.4")
       End If

@@ -433,7 +433,8 @@ Public Class CommandTests
         Assert.Equal(W("cmd.krc").Replace("cmd.krc", ""), Parse("{{MacroPath}"))
     End Sub
 
-    ' The answers of {{GetCursorPos, {{PCIdle} and {{GetWindowName} come from the real pointer, window and input
+    ' The answers of {{GetCursorPos, {{PCIdle} and {{GetWindowName} come from the real pointer,
+    ' window and input
     <Fact>
     Public Sub CursorAndIdleAnswersComeFromTheScreen()
         Dim p As Drawing.Point = OnUI(Function() MainForm.PointToScreen(New Drawing.Point(30, 30)))
