@@ -467,7 +467,7 @@ LeaveLock:
     Dim i As Integer
 
     Dim svFilename As String
-    Dim x As Integer
+    Dim iFileNo As Integer
     Dim ierror As Integer
     Dim iRetry As Integer
 
@@ -490,14 +490,14 @@ LeaveLock:
     svFilename = svFilename & "var"
 
     '|Open file
-    x = FreeFile()
+    iFileNo = FreeFile()
 
     iRetry = 0
     Do
       On Error Resume Next
       ' Output mode truncates the file; up to 5 failed opens are retried before the error message
       ' is shown.
-      FileOpen(x, svFilename, OpenMode.Output)
+      FileOpen(iFileNo, svFilename, OpenMode.Output)
       ierror = Err.Number
       If ierror <> 0 Then
         iRetry = iRetry + 1
@@ -510,7 +510,7 @@ LeaveLock:
         GoTo WriteLines
       End If
     Loop
-    FileClose(x)
+    FileClose(iFileNo)
     GoTo OpenFailed
 
 WriteLines:
@@ -518,10 +518,10 @@ WriteLines:
 
     For i = 1 To lGLObVarInRAMArrayCount
       ' Lines are written in sorted array order, including the "version" entry.
-      PrintLine(x, arrGLObVarInRAMArray(1, i) & "=" & arrGLObVarInRAMArray(2, i))
+      PrintLine(iFileNo, arrGLObVarInRAMArray(1, i) & "=" & arrGLObVarInRAMArray(2, i))
     Next i
 
-    FileClose(x)
+    FileClose(iFileNo)
     Exit Sub
 
 OpenFailed:
